@@ -1,0 +1,4 @@
+Partial Class CommonForm
+    Inherits System.Windows.Forms.Form
+
+End Class

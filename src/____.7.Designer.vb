@@ -1,0 +1,43 @@
+Partial Class 路線計算
+    Inherits IxleVan.CommonForm
+    Friend WithEvents Bt_calc As System.Windows.Forms.Button
+    Friend WithEvents Bt_終了 As System.Windows.Forms.Button
+    Friend WithEvents RouteSheetComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents Gp_路線 As System.Windows.Forms.GroupBox
+    Friend WithEvents Lb_Msg As System.Windows.Forms.Label
+    Friend WithEvents DataTabControl As System.Windows.Forms.TabControl
+    Friend WithEvents AlignmentDataTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents DGView_線形 As System.Windows.Forms.DataGridView
+    Friend WithEvents ElevationDataTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents Pg_結果 As System.Windows.Forms.TabPage
+    Friend WithEvents Bt_出力 As System.Windows.Forms.Button
+    Friend WithEvents OutputSheetComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents ExcelOutputSettingsGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents Gp_出力測点 As System.Windows.Forms.GroupBox
+    Friend WithEvents Lb_From As System.Windows.Forms.Label
+    Friend WithEvents Gp_計算設定 As System.Windows.Forms.GroupBox
+    Friend WithEvents Rb_右側 As System.Windows.Forms.RadioButton
+    Friend WithEvents Rb_左側 As System.Windows.Forms.RadioButton
+    Friend WithEvents Tb_SokDivN As System.Windows.Forms.TextBox
+    Friend WithEvents Gp_測点間分割 As System.Windows.Forms.GroupBox
+    Friend WithEvents DGView_任意 As System.Windows.Forms.DataGridView
+    Friend WithEvents DGView_標高 As System.Windows.Forms.DataGridView
+    Friend WithEvents DGView_結果 As System.Windows.Forms.DataGridView
+    Friend WithEvents Pg_計算 As System.Windows.Forms.TabPage
+    Friend WithEvents Gp_測点 As System.Windows.Forms.GroupBox
+    Friend WithEvents Rb_任意測点 As System.Windows.Forms.RadioButton
+    Friend WithEvents Rb_線形測点 As System.Windows.Forms.RadioButton
+    Friend WithEvents Gp_出力設定 As System.Windows.Forms.GroupBox
+    Friend WithEvents Rb_縦断 As System.Windows.Forms.RadioButton
+    Friend WithEvents Rb_No測点 As System.Windows.Forms.RadioButton
+    Friend WithEvents Rb_分割測点 As System.Windows.Forms.RadioButton
+    Friend WithEvents Rb_幅員測点 As System.Windows.Forms.RadioButton
+    Friend WithEvents Rb_標高測点 As System.Windows.Forms.RadioButton
+    Friend WithEvents WidthDataTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents DGView_幅員 As System.Windows.Forms.DataGridView
+    Friend WithEvents Gp_測点距離関係 As System.Windows.Forms.GroupBox
+    Friend WithEvents Tb_距離測点 As System.Windows.Forms.TextBox
+    Friend WithEvents Cb_測点関係 As System.Windows.Forms.ComboBox
+    Friend WithEvents Lb_距離測点 As System.Windows.Forms.Label
+    Friend WithEvents Lb_記号測点 As System.Windows.Forms.Label
+End Class
