@@ -1,4 +1,3 @@
-Imports Excel = Microsoft.Office.Interop.Excel
 Partial Public Class 路線計算
     Inherits CommonForm
 #Region " Windows フォーム デザイナで生成されたコード "

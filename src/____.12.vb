@@ -438,7 +438,7 @@ Partial Public Class 路線計算
 #End Region
 
 #Region "タブ設定処理"
-    Private Sub Tb_Ctl_ﾃﾞｰﾀ_Selecting(ByVal sender As Object, ByVal e As System.Windows.Forms.TabControlCancelEventArgs) Handles Tb_Ctl_ﾃﾞｰﾀ.Selecting
+    Private Sub Tb_Ctl_ﾃﾞｰﾀ_Selecting(ByVal sender As Object, ByVal e As System.Windows.Forms.TabControlCancelEventArgs) Handles DataTabControl.Selecting
         ' Tab changes are refused until a column 0 station check in the elevation, width or
         ' arbitrary grid has passed and set TabChgFlg.
         If TabChgFlg = False Then

@@ -1,4 +1,4 @@
-Public Class 測点取得
+Friend Class 測点取得
 
     Inherits 座標取得
 

@@ -727,22 +727,4 @@ Partial Public Class fm_main
 
 #End Region
 
-    Friend Overridable ReadOnly Property xlapp() As Excel.Application
-        Get
-            Return Me._xlapp
-        End Get
-    End Property
-
-    Friend Overridable ReadOnly Property cadapp() As zwDrawCAD.Application
-        Get
-            Return Me._cadapp
-        End Get
-    End Property
-    Friend Overridable ReadOnly Property cadDoc() As zwDrawCAD.Document
-        Get
-            Return Me._cadDoc
-        End Get
-    End Property
-
-
 End Class

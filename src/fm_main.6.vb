@@ -475,7 +475,7 @@ Err_caddoc_close:
         Call Msg_Box(Lb_Msg, "Error cadDoc_Close(Eldatec2)", 1)
     End Sub
 
-    Private Sub cad_dra_mrk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cad_dra_mrk.Click
+    Private Sub cad_dra_mrk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CadDrawMarkItem.Click
 
         Dim ID As Integer
 

@@ -447,7 +447,7 @@ L0:
         Msg_Box(Lb_Msg, "Error M_Calc_新点_Click", 1)
     End Sub
 
-    Private Sub Bt_HMen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Bt_HMen.Click
+    Private Sub Bt_HMen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HelpMenuButton.Click
         On Error GoTo L0
         初期設定.Public_Timer_Msg.Label = Msg_Label_Get()
         初期設定.DeleTimerON = AddressOf Idx_Make_Timer_ON
@@ -674,7 +674,7 @@ L0:
 
     End Sub
 
-    Private Sub OnPartsSheetShowClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Parts_ｼｰﾄ表示.Click
+    Private Sub OnPartsSheetShowClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PartsShowSheetItem.Click
         On Error GoTo L0
         Dim work_sheet As Excel.Worksheet
         Dim myRange As Excel.Range
