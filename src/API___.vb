@@ -85,17 +85,11 @@ Module API関係
     Public Const SWP_SHOWWINDOW As Integer = &H40
     Public Const SWP_NOSIZE As Long = 1
     Public Const SWP_NOMOVE As Long = 2
-    Declare Function SetForegroundWindow Lib "user32" (ByVal hWnd As IntPtr) As Int32       'API関数の宣言
-    Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr       'API関数の宣言
 
     ''' <summary>
     ''' CloseWindow minimizes the window; closing it takes WM_CLOSE.
     ''' </summary>
-    Declare Function CloseWindow Lib "user32.dll" (ByVal hWnd As IntPtr) As IntPtr       'API関数の宣言
-    Declare Function OpenIcon Lib "user32" (ByVal hWnd As IntPtr) As IntPtr       'API関数の宣言
-    Declare Function IsIconic Lib "user32" (ByVal hWnd As IntPtr) As IntPtr       'API関数の宣言
 
-    Declare Function GetForegroundWindow Lib "user32" Alias "GetForegroundWindow" () As IntPtr '最前面ウィンドウハンドル獲得関数
     Public Const WM_CLOSE As Long = &H10
     Public Const SC_CLOSE As Long = &HF060
     Public Const WM_SYSCOMAND As Long = &H112
@@ -143,7 +137,6 @@ Module API関係
 
     Private Const SW_SHOWNORMAL As Integer = 1
 
-    Declare Function PostMessage Lib "user32.dll" Alias "PostMessageA" (ByVal hWnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
 
 
     Declare Sub FatalExit Lib "KERNEL32" Alias "FatalExit" (ByVal Hwnd As Long)
@@ -156,9 +149,7 @@ Module API関係
     Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As Long, ByVal lpszOp As String, ByVal lpszFile As String, ByVal lpszParams As String, ByVal lpszDir As String, ByVal FsShowCmd As Long) As Long
 
     'スレッドID（プロセスID）を製するAPIの宣言
-    Private Declare Function GetWindowThreadProcessId Lib "user32" (ByVal hWnd As IntPtr, ByVal lpdwProcessId As Integer) As Integer
     'TASKスイッチを無効にするためのAPI
-    Private Declare Function AttachThreadInput Lib "user32" (ByVal idAttach As Integer, ByVal idAttachTo As Integer, ByVal fAttach As Boolean) As Integer
 
     Declare Function FormatMessage Lib "Kernel32.dll" Alias "FormatMessageA" (ByVal dwFlags As FormatMessageOptions, ByRef lpSource As IntPtr, ByVal dwMessageId As Integer, ByVal dwLanguageId As Integer, ByVal lpBuffer As System.Text.StringBuilder, ByVal nSize As Integer, ByRef Arguments As IntPtr) As Integer
 
