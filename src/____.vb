@@ -78,6 +78,37 @@ Module 初期設定
         R = 42
         Ka = 43
         Ke = 44                     'L,Rと対にすること
+        なし = 0                    'Cent以外（L/R付き測点名）
+        NUN = -999                  '作図ﾓｰﾄﾞ無し
+        Free = -999
+    End Enum
+    Public Enum RadioNum            '線種ﾗｼﾞｵﾎﾞﾀﾝ（LnCFlg）
+        None = 0                    '未選択（ｺﾝﾎﾞ先頭）
+        RP_直線 = LineCurveFlag.直線
+        RP_単曲線 = LineCurveFlag.単曲線
+        RP_直単 = LineCurveFlag.直単
+        RP_単直 = LineCurveFlag.単直
+        RP_曲単曲線 = LineCurveFlag.曲単曲線
+    End Enum
+    Public Enum 路線線種
+        IP点 = LineCal.線形
+    End Enum
+    Public Enum Idx_KeyNo           'XLIdx().ctrl()の番号
+        do_LNo = 0                  '最終行-1
+        do_ID = 1                   'ｼｰﾄ種別
+    End Enum
+    Public Enum XLCTRL
+        ｼｰﾄ種別ｲﾝﾃﾞｯｸｽ = Idx_KeyNo.do_ID
+    End Enum
+    Public Enum XLTP                'XLIdx().ctrl(1)の値
+        ﾃﾞｰﾀｰｼｰﾄ = SheetType.ZData
+    End Enum
+    Public Enum Idx_xlKeyNo         'H_GetPoi()の番号
+        sw_sten = 1                 '求点
+    End Enum
+    Public Enum ERR_処理コード
+        処理続行 = Operation.OK                 'xls_sten_get 測点有り
+        該当無し測点で終了 = -100               'JmpErrMsg.ErrNo 測点無し
     End Enum
     Public Enum MsgColor
         通常 = 1
@@ -112,6 +143,7 @@ Module 初期設定
     End Enum
     Public Enum Operation
         OK = 9
+        Y = 9
         NG = -9
         RUN = 100
         NEWW = 10
@@ -244,6 +276,14 @@ Module 初期設定
     Public Const XL文字列 = "@"
     Public Const XL数値 = "0_ "
     Public Const XL部品表 = "ｶﾞﾌﾞ部品表"
+    '-----XLS_open: results and runapp states (9 = done / running, -9 = failed / not running)
+    Public Const RET_OK As Integer = 9
+    Public Const RET_NO As Integer = -9
+    Public Const JMPNG As Integer = -9
+    Public Const DISP_NONE As Integer = -9
+    Public Const DISP_BLNK As Integer = 9
+    Public Const DIAL_ｴｸｾﾙ選択読込 As Integer = -10     'xl_get_old: open a file chosen in the dialog
+    Public Const Def_Abort As Integer = MessageControl.異常ｴﾗｰ
     Public LineIPGetFlg As 処理種別
 #End Region
 

@@ -17,6 +17,11 @@ Partial Public Class 作業平面設定
         Tb_基点2
         CAD作図設定
     End Enum
+    Const k_Err As Integer = Operation.NG               'CheckLineState / Pric_Chk の失敗
+    Const k_End As Integer = Operation.Y                'Same_Sten_Get 測点有り
+    Const prcLvl As Integer = 処理種別.作業平面
+    Const k_SheetData As Integer = SheetType.ZData      'ﾃﾞｰﾀｼｰﾄ
+    Const k_NewSheet As Integer = 定数.ﾛｰｶﾙ平面          'OperationHelpMenu ﾛｰｶﾙ平面
 
     Private Sub 作業平面_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo L0
