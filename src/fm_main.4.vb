@@ -465,6 +465,7 @@ ErrorHandler:
     End Sub
 #End Region
 
+    Private Delegate Sub Sft_Set_Delegate(ByVal XLIndex As Integer, ByVal XLAp As Excel.Application)
     Private Sub Sft_Set_Ctl(ByVal XLIndex As Integer, ByVal XLAp As Excel.Application)
         Try
 

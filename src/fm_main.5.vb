@@ -158,11 +158,11 @@ ErrTp:
             If runapp.xlapp = -9 Then '-----エクセルが動いていない---------------
                 .xl_get_new.Enabled = True
                 .xl_get_old.Enabled = True
-                SftLocal(NowTask).sten = "" '新規測点無し
+                SftLocal(NowTask)(0).sten = "" '新規測点無し
             ElseIf runapp.xldoc = -9 Then '-----Excel　動いているがブックオープンしていない
                 .xl_get_new.Enabled = True
                 .xl_get_old.Enabled = True
-                SftLocal(NowTask).sten = "" '新規測点無し
+                SftLocal(NowTask)(0).sten = "" '新規測点無し
             ElseIf runapp.cdapp = 9 And runapp.cddoc = 9 Then '-----CAD動いていてブックオープン----
                 .xl_make_sheet.Enabled = True
                 .xl_make_Line_sheet.Enabled = True
@@ -240,7 +240,7 @@ ErrTp:
 
                 .PartsShowSheetItem.Enabled = True
 
-                SftLocal(NowTask).sten = "" '新規測点無し
+                SftLocal(NowTask)(0).sten = "" '新規測点無し
             End If
 
             '------CAD設定チェックON/OFF-----------
@@ -331,6 +331,31 @@ ErrTp:
         Exit Sub
 ErrTp:
     End Sub
+    ''' <summary>
+    ''' The control sheet: the active sheet when the index marks it as a data sheet, else -9.
+    ''' </summary>
+    Private Function SheetChk() As Integer
+        SheetChk = -9
+        Try
+            Dim xlct As Excel.Worksheet = CType(xlapp.ActiveSheet, Excel.Worksheet)
+            If XLIdx(xlct.Index).ctrl(1) = SheetType.ZData Then SheetChk = xlct.Index
+            Marshal.ReleaseComObject(CObj(xlct))
+        Catch ex As Exception
+        End Try
+    End Function
+    ''' <summary>
+    ''' Recolours the header button for the control sheet and gives back the plane it shows.
+    ''' </summary>
+    Private Function SftMenColor(ByVal XLIndex As Integer) As Integer
+        Me.Invoke(New Sft_Set_Delegate(AddressOf Sft_Set_Ctl), New Object() {XLIndex, xlapp})
+        Return OperationHelpMenu
+    End Function
+    Private Sub ClipBoardSV()
+        Try
+            ClipBoardData = Clipboard.GetDataObject()
+        Catch ex As Exception
+        End Try
+    End Sub
     Private Sub Main_Menu_Asist()
         If runapp.xldoc = -9 Then '-----エクセルブックがオープンしていない---------------
             ' Main_Menu_Ctrl enables both open items when no book is open, so disabling them for
@@ -345,6 +370,7 @@ ErrTp:
             End If
         End If
     End Sub
+    Private Delegate Sub Parts_作表_Menu_Ctrl_Delegate(ByVal ONOFF As Integer)
     Private Sub Parts_作表_Menu_Ctrl(ByVal ONOFF As Integer)
         Try
             With Me

@@ -193,6 +193,11 @@ Partial Public Class fm_main
     Friend HelpProcess As Process
     Friend HelpID As Integer
     Dim EndFlg As Integer = -9
+    ''' <summary>
+    ''' The SftLocal set in use; every drawing and calc path reads SftLocal(0).
+    ''' </summary>
+    Dim NowTask As Integer = 0
+    Dim ClipBoardData As IDataObject
 
     ''' <summary>
     ''' In this jagged array the outer array and each inner row are allocated separately. The outer
