@@ -365,7 +365,7 @@ L0:     Select Case Errno
     End Sub
     '-----------------------------------------------------------------------
     Private Delegate Sub Msg_Box_Delegate(ByVal lb_msg As Label, ByRef Msg As String, ByVal ColorNo As Integer)
-    Friend Sub Msg_Box(ByVal lb_msg As Label, ByRef Msg As String, ByVal ColorNo As Integer)
+    Friend Sub Msg_Box(ByVal lb_msg As Label, ByRef Msg As String, Optional ByVal ColorNo As Integer = 0)
         Try
             If Me.InvokeRequired Then
                 Me.Invoke(New Msg_Box_Delegate(AddressOf Msg_Box_Ope), lb_msg, Msg, ColorNo)

@@ -316,7 +316,7 @@ Module ExcelOperations
         Dim Tmr As New System.Timers.Timer
         AddHandler Tmr.Elapsed, AddressOf fmMain.StaEnd_OnTimer
         ' Raises Elapsed on the form's thread so the handler can touch controls.
-        Tmr.SynchronizingObject = fm_main
+        Tmr.SynchronizingObject = fmMain
 
         JmpErrMsg.ErrMsg = ""
         JmpErrMsg.ErrNo = JMPNG
@@ -483,7 +483,7 @@ no_sub:
         Dim ins_p As Integer
         Dim xyz_in() As Point3D
         Dim cnt As Integer
-        Dim exl_max As System.Array
+        Dim exl_max(,) As Object
 
         Try
 
@@ -587,7 +587,7 @@ No_set_File:
         Dim ins_p As Integer
         Dim xyz_in() As Point3D
         Dim cnt As Integer
-        Dim exl_max As System.Array
+        Dim exl_max(,) As Object
 
         Try
 
@@ -733,7 +733,7 @@ No_set_File:
         Dim Data_cnt As Integer
         Dim ins_pt As Integer
         Dim CnvCsv As spacsv
-        Dim exl_max As System.Array
+        Dim exl_max(,) As Object
 
         Try
             buffer = ""

@@ -193,7 +193,7 @@ L0:
                         ' "$A$1:$B$2" splits into 6 parts, with start at parts 1 and 2 and end at
                         ' parts 4 and 5. A single-cell "$A$1" gives 3 parts, so the start is
                         ' copied to the end.
-                        Dim tmpSt() As String = XLData(xlRow)(xlCol).MergeArea.Split("$", ":")
+                        Dim tmpSt() As String = XLData(xlRow)(xlCol).MergeArea.Split("$"c, ":"c)
                         If tmpSt.Length <= 3 Then
                             ReDim Preserve tmpSt(5)
                             tmpSt(4) = tmpSt(1)

@@ -716,7 +716,7 @@ L0:
 
         M_form.IntStep = -100
 
-        Barcd = WritePointCells(Me.Z1xlapp, Me.ExcelPointData, Me.SetLineNo)
+        Call WritePointCells(Me.Z1xlapp, Me.ExcelPointData, Me.SetLineNo)
         Rtrn = XLS_shtidex_add(ActId, Me.ExcelPointData, SetLineNo)
         ' On -9 the line number is not advanced and the code falls through to L0. On success the
         ' next import goes one line lower.

@@ -421,7 +421,7 @@ Partial Public Class 路線計算
                     DeleTimerON = AddressOf Idx_Make_Timer_ON
                     DeleTimerOFF = AddressOf Idx_Make_Timer_OFF
 
-                    Make_Line_Sheet(M_form, Z1xlapp, MakeShtName, Nothing, DeleTimerON, DeleTimerOFF)
+                    Make_Line_Sheet(M_form, Z1xlapp, MakeShtName, SheetName, DeleTimerON, DeleTimerOFF)
                     Line_Lb_Msg("ｼｰﾄ名　：　" & SheetName & "　で" & vbNewLine & "新規路線ｼｰﾄを作成しました。OK?", MessageControl.通常ｴﾗｰ)
                     RouteSheetComboBox.Items.Clear()
                     Dim lng As Integer

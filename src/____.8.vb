@@ -124,7 +124,7 @@ Partial Public Class 路線計算
 
             ' The index written to is taken from the active sheet after this call, so
             ' Make_Line_Sheet has to leave the new sheet active.
-            Make_Line_Sheet(Me.M_form, Me.Z1xlapp, , , DeleTimerON, DeleTimerOFF)
+            Make_Line_Sheet(Me.M_form, Me.Z1xlapp, Nothing, Nothing, DeleTimerON, DeleTimerOFF)
             Dim Sheet As Excel.Worksheet = CType(Z1xlapp.ActiveSheet, Excel.Worksheet)
             Dim Idx As Integer = Sheet.Index
             Marshal.ReleaseComObject(Sheet)

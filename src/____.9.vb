@@ -149,7 +149,7 @@ Partial Public Class 路線計算
 
             初期設定.CEndFlg = False
 
-            初期設定.PatJudgeWriter = AddressOf ResolvePatData
+            初期設定.PatJudgeWriter = AddressOf Pat_Data_Chk
 
             初期設定.Dele_Dg_Cb_Set = AddressOf Dg_Cb_Set
             初期設定.Dele_Dg_Cb_Set_Line = AddressOf Dg_Cb_Set_Line

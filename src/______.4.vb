@@ -64,11 +64,11 @@ Partial Module 路線計算部品
         Dim B_Data As 路線計算部品.C_Brake
         Dim ope As 初期設定.Operation
         If BSource Is Nothing Then Exit Function
-        Dim Pix As Integer
+        Dim Pix As Integer, WkXYZ() As 初期設定.Point3D
         Dim Inm As Integer
         Try
             BSource_to_xyz = Nothing
-            BSource_to_xyz = New 初期設定.Point3D(BSource.Count - 1) {}
+            WkXYZ = New 初期設定.Point3D(BSource.Count - 1) {}
             Pix = 0
             Select Case DataPat
                 Case 初期設定.LineCal.線形
@@ -88,7 +88,7 @@ Partial Module 路線計算部品
                                 Catch ex As Exception
 
                                 End Try
-                                With BSource_to_xyz(Pix)
+                                With WkXYZ(Pix)
                                     .sten = lineitem.IP点名
                                     .ctl = lineitem.IP点名
                                     .x = lineitem.x
@@ -136,8 +136,8 @@ Partial Module 路線計算部品
                                                 ' reverse, next point first, so the calculation
                                                 ' starts from the side whose A is known. The
                                                 ' exit-side case below feeds them in forward order.
-                                                St(2) = BSource_to_xyz(Pix - 1)                       'Set X,Y
-                                                St(1) = BSource_to_xyz(Pix)                           'Set X,Y
+                                                St(2) = WkXYZ(Pix - 1)                                'Set X,Y
+                                                St(1) = WkXYZ(Pix)                                    'Set X,Y
                                                 Try
                                                     St(1).Data(1) = lineitem.出側A
                                                     nextitem = BSource(Inm + 1)
@@ -166,8 +166,8 @@ Partial Module 路線計算部品
                                                 .Data(1) = Double.Parse(lineitem.入側A)
                                                 .Data(2) = 0
                                             Else
-                                                St(0) = BSource_to_xyz(Pix - 1)                       'Set X,Y
-                                                St(1) = BSource_to_xyz(Pix)                           'Set X,Y
+                                                St(0) = WkXYZ(Pix - 1)                                'Set X,Y
+                                                St(1) = WkXYZ(Pix)                                    'Set X,Y
                                                 Try
                                                     St(1).Data(1) = lineitem.入側A
                                                     nextitem = BSource(Inm + 1)
@@ -199,7 +199,7 @@ Partial Module 路線計算部品
                         Hdata_item = BSource.Item(Inm)
                         If Not Hdata_item.測点 Is Nothing Then
                             If Hdata_item.測点 <> "" Then
-                                With BSource_to_xyz(Pix)
+                                With WkXYZ(Pix)
                                     .sten = Hdata_item.測点
                                     .z = Hdata_item.標高
                                     ' In elevation rows Vec carries ﾊﾞｰﾁｶﾙ, not a direction.
@@ -215,7 +215,7 @@ Partial Module 路線計算部品
                         Wdata_item = BSource.Item(Inm)
                         If Not Wdata_item.測点 Is Nothing Then
                             If Wdata_item.測点 <> "" Then
-                                With BSource_to_xyz(Pix)
+                                With WkXYZ(Pix)
                                     .sten = Wdata_item.測点
                                     .Line_New(初期設定.定数.ONN)
                                     ' Readers split this string by position, so the order 左幅員,
@@ -231,7 +231,7 @@ Partial Module 路線計算部品
                         Fdata_item = BSource.Item(Inm)
                         If Not Fdata_item.測点 Is Nothing Then
                             If Fdata_item.測点 <> "" Then
-                                With BSource_to_xyz(Pix)
+                                With WkXYZ(Pix)
                                     .sten = Fdata_item.測点
                                     .Line_New(初期設定.定数.ONN)
                                     ' Six fields in the order 左幅, 左高ﾊﾟﾀｰﾝ, 左ｵﾌｾｯﾄ高, then the same
@@ -248,7 +248,7 @@ Partial Module 路線計算部品
 
                         ' Result rows are copied by row index, blank stations included. Pix stays
                         ' 0, so the trim below is skipped and every row is kept.
-                        With BSource_to_xyz(Inm)
+                        With WkXYZ(Inm)
                             .sten = ansitem.測点
                             .ctl = ansitem.備考
                             .x = ansitem.x
@@ -262,7 +262,7 @@ Partial Module 路線計算部品
                         B_Data = BSource.Item(Inm)
                         If Not B_Data.No測点 Is Nothing Then
                             If B_Data.No測点 <> "" Then
-                                With BSource_to_xyz(Inm)
+                                With WkXYZ(Pix)
                                     .sten = B_Data.No測点
                                     .x = B_Data.測点間距離
                                     .Line_New(初期設定.定数.ONN)
@@ -275,8 +275,9 @@ Partial Module 路線計算部品
             ' Trims the array to the rows written. With Pix at 0 the array keeps its full length
             ' of default points.
             If Pix > 0 Then
-                ReDim Preserve BSource_to_xyz(Pix - 1)
+                ReDim Preserve WkXYZ(Pix - 1)
             End If
+            BSource_to_xyz = WkXYZ
             Exit Function
 
         Catch ex As Exception

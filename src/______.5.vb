@@ -108,7 +108,7 @@ Partial Module 路線計算部品
                         WID_Tbl2(k2)(0) = WID_Tbl(i)(j - 1)
                         WID_Tbl2(k2)(1) = 9
                         k2 += 1
-                        If PatJudgeWriter(InData(WID_Tbl(i)(j - 1))) Then
+                        If PatJudgeWriter(InData(WID_Tbl(i)(j - 1)), LineCurveFlag.線形測点, 0) Then
                             llflg = True
                         Else
                             llflg = False
@@ -116,7 +116,7 @@ Partial Module 路線計算部品
                         ' The first pass sets widths on the intermediate stations that pass
                         ' PatJudgeWriter and records them in WID_Tbl2 with flag 9 or -9.
                         For I2 = WID_Tbl(i)(j - 1) + 1 To WID_Tbl(i)(j) - 1
-                            If PatJudgeWriter(InData(I2)) Then
+                            If PatJudgeWriter(InData(I2), LineCurveFlag.線形測点, 0) Then
                                 ReDim WID_Tbl2(k2)(1)
                                 WID_Tbl2(k2)(0) = I2
                                 If Not llflg Then
@@ -139,7 +139,7 @@ Partial Module 路線計算部品
                         ReDim WID_Tbl2(k2)(1)
 
                         WID_Tbl2(k2)(0) = WID_Tbl(i)(j)
-                        If PatJudgeWriter(InData(WID_Tbl(i)(j))) Then
+                        If PatJudgeWriter(InData(WID_Tbl(i)(j)), LineCurveFlag.線形測点, 0) Then
                             WID_Tbl2(k2)(1) = 9
                         Else
                             WID_Tbl2(k2)(1) = -9
@@ -317,7 +317,7 @@ Partial Module 路線計算部品
 
                         OutXYZ(0) = inXYZ(k)
 
-                        objdata(Lcnt + j, 0) = "'" & DspSten_Get_From_DspSokt(inXYZ(k), Pat)
+                        objdata(Lcnt + j, 0) = "'" & DspSten_Get_From_DspSokt(inXYZ(k), Pat, LineCurveFlag.Cent)
 
                         objdata(Lcnt + j, 1) = inXYZ(k).z
 
@@ -348,8 +348,8 @@ Partial Module 路線計算部品
                 ' row on a new chainage.
                 i = k - 1
                 If OutXYZ(1).Sokt Is Nothing = False Then
-                    objdata(Lcnt + j, 2) = cal_lng(OutXYZ(0), OutXYZ(1))
-                    kyori = cal_lng(OutXYZ(0), OutXYZ(1))
+                    objdata(Lcnt + j, 2) = cal_lng(OutXYZ(0), OutXYZ(1), False)
+                    kyori = cal_lng(OutXYZ(0), OutXYZ(1), False)
                     ' A width below CadParameters.精度 gets slope 0 instead of a division by a
                     ' near-zero distance.
                     If kyori < CadParameters.精度 Then
@@ -361,8 +361,8 @@ Partial Module 路線計算部品
                     End If
                 End If
                 If OutXYZ(2).Sokt Is Nothing = False Then
-                    objdata(Lcnt + j, 5) = cal_lng(OutXYZ(0), OutXYZ(2))
-                    kyori = cal_lng(OutXYZ(0), OutXYZ(2))
+                    objdata(Lcnt + j, 5) = cal_lng(OutXYZ(0), OutXYZ(2), False)
+                    kyori = cal_lng(OutXYZ(0), OutXYZ(2), False)
                     If kyori < CadParameters.精度 Then
                         objdata(Lcnt + j, 6) = 0
                     Else
