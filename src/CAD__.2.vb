@@ -559,6 +559,36 @@ L0:
 
     End Function
 
+    ''' <summary>
+    ''' Draws the straight from row Index - 1 to row Index, taking each row's ctrl0 element as the
+    ''' caller has already swapped and shifted it, with dx and dy from Sft_Set_Chk. Like the arc
+    ''' writers it keeps on row Index's element 0 the group (ctrl1, which L_Del_HGP removes), the
+    ''' length to the previous row (r), the direction (Vec) and ctl "1" for a straight.
+    ''' </summary>
+    Public Sub L_Wrt_2(ByVal cadDoc As zwDrawCAD.Document, ByVal WrtPP()() As Point3D,
+                       ByVal dx As Double, ByVal dy As Double, ByVal Index As Integer, ByVal GPOnF As Boolean)
+        On Error GoTo L0
+        Dim PXYZ0 As Point3D, PXYZ1 As Point3D
+
+        PXYZ0 = WrtPP(Index - 1)(WrtPP(Index - 1)(0).ctrl0)
+        PXYZ1 = WrtPP(Index - 0)(WrtPP(Index - 0)(0).ctrl0)
+
+        WrtPP(Index)(0).ctrl1 = GP_ONF_DB_Get(cadDoc, GPOnF)
+        WrtPP(Index)(0).r = cal_lng(PXYZ0, PXYZ1, False)
+        WrtPP(Index)(0).Vec = cal_ang(PXYZ0, PXYZ1)
+        WrtPP(Index)(0).ctl = "1"
+
+        cadDoc.AddGroupLine(WrtPP(Index)(0).ctrl1,
+                                (PXYZ0.x * CadParameters.X倍率 + dx) * CadParameters.単位,
+                                (PXYZ0.y * CadParameters.Y倍率 + dy) * CadParameters.単位,
+                                (PXYZ1.x * CadParameters.X倍率 + dx) * CadParameters.単位,
+                                (PXYZ1.y * CadParameters.Y倍率 + dy) * CadParameters.単位)
+
+        Exit Sub
+L0:
+        MsgBox("Error L_Wrt_2(CAD部品)")
+    End Sub
+
     Public Sub L_Wrt_3(ByVal cadDoc As zwDrawCAD.Document,
                        ByVal WrtPP()() As Point3D, ByVal Index As Integer, ByVal ShtIdx As Integer)
         On Error GoTo L0

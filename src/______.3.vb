@@ -257,5 +257,45 @@ L0:
         MsgBox("Error Wrt_DMN_DataP(縦断出力部品)")
     End Sub
 
+    ''' <summary>
+    ''' Writes the profile table to a new data sheet, one row per picked point from row 7. Each row
+    ''' is the chosen point with "_J" added, x the running distance and y the height above the
+    ''' first row as in Wrt_Jyu_DataP, z its elevation, swapped for 座標系 like
+    ''' ConvertHorizontalToVertical.
+    ''' </summary>
+    Public Sub Out_J_Xls_Sheet(ByVal xlapp As Excel.Application,
+                               ByVal H_GP()() As 初期設定.Point3D)
+        On Error GoTo L0
+
+        Dim HpN As Integer
+        Dim i As Integer
+        Dim T_H As Double
+        Dim ST_EL As Double
+        Dim T_HGP() As 初期設定.Point3D
+
+        HpN = H_GP.Length
+        ReDim T_HGP(HpN - 1)
+        T_H = 0.0
+        ST_EL = H_GP(0)(H_GP(0)(0).ctrl0).z
+        For i = 0 To HpN - 1
+            T_HGP(i) = H_GP(i)(H_GP(i)(0).ctrl0)
+            T_HGP(i).sten = T_HGP(i).sten & "_J"
+            T_HGP(i).x = H_GP(i)(0).r + T_H     ''累加距離
+            T_H = T_HGP(i).x
+            T_HGP(i).y = T_HGP(i).z - ST_EL
+            T_HGP(i) = 関数.SwapXY(T_HGP(i), 初期設定.CadParameters.座標系)
+        Next
+
+        ExlNewSheetMake(Nothing)
+        ExcelParts.ExlKmK_Write(xlapp, -999)
+        ExlEvnt_ONF(False)
+        ExcelOperations.xl_Range_Write(xlapp, T_HGP)
+        ExlEvnt_ONF(True)
+
+        Exit Sub
+L0:
+        MsgBox("Error Out_J_Xls_Sheet(縦断出力部品)")
+    End Sub
+
 
 End Module
