@@ -17,9 +17,9 @@ Partial Public Class fm_main
     Private Sub CAD_sz_get_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CAD_sz_get.Click
         On Error GoTo L0
 
-        ' While LineIPGetFlg equals 座標取得, the data-sheet check is skipped. AndAlso then never
-        ' indexes XLIdx, so this command also opens from a sheet that has no data-sheet entry.
-        If 初期設定.LineIPGetFlg <> 初期設定.処理種別.座標取得 AndAlso 初期設定.XLIdx(ExcelParts.Get_ActId(xlapp)).ctrl(1) <> 1 Then
+        ' While LineIPGetFlg equals 座標取得 or 測点取得, the data-sheet check is skipped. AndAlso then
+        ' never indexes XLIdx, so this command also opens from a sheet that has no data-sheet entry.
+        If 初期設定.LineIPGetFlg <> 初期設定.処理種別.座標取得 AndAlso 初期設定.LineIPGetFlg <> 初期設定.処理種別.測点取得 AndAlso 初期設定.XLIdx(ExcelParts.Get_ActId(xlapp)).ctrl(1) <> 1 Then
             Msg_Box(Lb_Msg, "ﾃﾞｰﾀｼｰﾄではありません！" & ControlChars.CrLf & _
                "ﾃﾞｰﾀｼｰﾄを開いてから作業してください。OK?", 0)
             Exit Sub
@@ -28,7 +28,8 @@ Partial Public Class fm_main
         ' two windows never compete to stay on top.
         Me.TopMost = False
         Me.Visible = False
-        cad_clip = New 座標取得
+        ' A station pickup asked for by 路線計算 uses the 測点取得 subclass.
+        cad_clip = If(初期設定.LineIPGetFlg = 初期設定.処理種別.測点取得, New 測点取得, New 座標取得)
         cad_clip.M_form = Me
         cad_clip.Z1xlapp = xlapp
         ' ActiveDocument is read on each click, so the dialog binds to whichever drawing is active
@@ -754,6 +755,168 @@ L1:
         ' Both COM references are released on the creation path. L0 also falls through to here.
         Marshal.ReleaseComObject(myRange)
         Marshal.ReleaseComObject(work_sheet)
+    End Sub
+
+    Private Sub Parts_配置_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Parts_配置.Click
+        On Error GoTo L0
+
+        Me.TopMost = False
+        Me.Visible = False
+        PartsSt = New 部品配置
+        PartsSt.M_form = Me
+        PartsSt.Z1xlapp = xlapp
+        cadDoc = cadapp.ActiveDocument
+        PartsSt.Z1cddoc = cadDoc
+        PartsSt.cad_get = Me.cadTool
+
+        PartsSt.Visible = True
+        PartsSt.TopMost = True
+        OperationNo = 50
+        ExcelParts.XL_Line_INOUT(xlapp)
+        Exit Sub
+L0:
+        Msg_Box(Lb_Msg, "Error Parts_配置_Click", 1)
+    End Sub
+
+    Private Sub Parts_削除_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Parts_削除.Click
+        On Error GoTo L0
+
+        Me.TopMost = False
+        Me.Visible = False
+        PartsDl = New 部品削除
+        PartsDl.M_form = Me
+        PartsDl.Z1xlapp = xlapp
+        cadDoc = cadapp.ActiveDocument
+        PartsDl.Z1cddoc = cadDoc
+        PartsDl.cad_get = Me.cadTool
+
+        PartsDl.Visible = True
+        PartsDl.TopMost = True
+        OperationNo = 51
+        ExcelParts.XL_Line_INOUT(xlapp)
+        Exit Sub
+L0:
+        Msg_Box(Lb_Msg, "Error Parts_削除_Click", 1)
+    End Sub
+
+    Private Sub Parts_拾い込み_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Parts_拾い込み.Click
+        On Error GoTo L0
+
+        Me.TopMost = False
+        Me.Visible = False
+        PartsGt = New 部品拾い
+        PartsGt.M_form = Me
+        PartsGt.Z1xlapp = xlapp
+        cadDoc = cadapp.ActiveDocument
+        PartsGt.Z1cddoc = cadDoc
+        PartsGt.cad_get = Me.cadTool
+
+        PartsGt.Visible = True
+        PartsGt.TopMost = True
+        OperationNo = 52
+        ExcelParts.XL_Line_INOUT(xlapp)
+        Exit Sub
+L0:
+        Msg_Box(Lb_Msg, "Error Parts_拾い込み_Click", 1)
+    End Sub
+
+    ''' <summary>
+    ''' The counter works on the drawing only, so it is given no Excel.
+    ''' </summary>
+    Private Sub PartsValueCountItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PartsValueCountItem.Click
+        On Error GoTo L0
+
+        Me.TopMost = False
+        Me.Visible = False
+        NoAdd = New NumberCountForm
+        NoAdd.M_form = Me
+        cadDoc = cadapp.ActiveDocument
+        NoAdd.Z1cddoc = cadDoc
+        NoAdd.cad_get = Me.cadTool
+
+        NoAdd.Visible = True
+        NoAdd.TopMost = True
+        OperationNo = 53
+        ExcelParts.XL_Line_INOUT(xlapp)
+        Exit Sub
+L0:
+        Msg_Box(Lb_Msg, "Error PartsValueCountItem_Click", 1)
+    End Sub
+
+    ''' <summary>
+    ''' No data-sheet check here: the text pickup form refuses data sheets itself.
+    ''' </summary>
+    Private Sub Parts_TextGet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Parts_TextGet.Click
+        On Error GoTo L0
+
+        Me.TopMost = False
+        Me.Visible = False
+        TextGt = New TextPickupForm
+        TextGt.M_form = Me
+        TextGt.Z1xlapp = xlapp
+        cadDoc = cadapp.ActiveDocument
+        TextGt.Z1cddoc = cadDoc
+        TextGt.cad_get = Me.cadTool
+
+        TextGt.Visible = True
+        TextGt.TopMost = True
+        OperationNo = 54
+        ExcelParts.XL_Line_INOUT(xlapp)
+        Exit Sub
+L0:
+        Msg_Box(Lb_Msg, "Error Parts_TextGet_Click", 1)
+    End Sub
+
+    Private Sub Parts_TextOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Parts_TextOut.Click
+        On Error GoTo L0
+
+        Me.TopMost = False
+        Me.Visible = False
+        TextOt = New TextOutputForm
+        TextOt.M_form = Me
+        TextOt.Z1xlapp = xlapp
+        cadDoc = cadapp.ActiveDocument
+        TextOt.Z1cddoc = cadDoc
+        TextOt.cad_get = Me.cadTool
+
+        TextOt.Visible = True
+        TextOt.TopMost = True
+        OperationNo = 55
+        ExcelParts.XL_Line_INOUT(xlapp)
+        Exit Sub
+L0:
+        Msg_Box(Lb_Msg, "Error Parts_TextOut_Click", 1)
+    End Sub
+
+    ''' <summary>
+    ''' The table is the selected range of the active sheet. The form is never shown: this form
+    ''' stays up with its menus disabled and carries the prompt on Lb_Msg until the click in CAD
+    ''' draws the table and fm_main_Activated (case 56) cleans up.
+    ''' </summary>
+    Private Sub Parts_部品作表_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Parts_部品作表.Click
+        On Error GoTo L0
+
+        XL_Cell_Data = ExcelPartsB.Get_XL_Cell_Data(xlapp, ExcelPartsB.Get_XL_Table(ExcelPartsB.Get_Selected_Range(xlapp, False)))
+        ' XL_Merge_Chk reports its own error, including a selection that could not be read.
+        If ExcelPartsB.XL_Merge_Chk(XL_Cell_Data) <> 9 Then Exit Sub
+
+        PartsTMk = New 部品作表
+        PartsTMk.M_form = Me
+        PartsTMk.xlapp = xlapp
+        cadDoc = cadapp.ActiveDocument
+        PartsTMk.cddoc = cadDoc
+        PartsTMk.cad_get = Me.cadTool
+        PartsTMk.XL_Cell_Data = XL_Cell_Data
+        ' Setting Draw connects the tool, so the next click in CAD places the table.
+        PartsTMk.Draw = 9
+
+        OperationNo = 56
+        Parts_作表_Menu_Ctrl(-9)
+        Msg_Box(Lb_Msg, "作表位置をｸﾘｯｸしてください。", 0)
+        ExcelParts.XL_Line_INOUT(xlapp)
+        Exit Sub
+L0:
+        Msg_Box(Lb_Msg, "Error Parts_部品作表_Click", 1)
     End Sub
 
 
