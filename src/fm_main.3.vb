@@ -149,6 +149,27 @@ err1:
 
     End Sub
 
+    Private Sub Lb_Msg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Lb_Msg.Click
+        ' The message cannot be dismissed while xlHld is -100 or a timer message is pending.
+        If runapp.xlHld = -100 Then Exit Sub
+        If Public_Timer_Msg.Msg <> "" Then Exit Sub
+        Lb_Msg.Visible = False
+        ' A left click on the exit message confirms it: the menu ends and leaves CAD and Excel
+        ' running.
+        If EndFlg = 9 Then
+            EndFlg = -100
+            End_Ope()
+        End If
+    End Sub
+
+    Private Sub Lb_Msg_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Lb_Msg.MouseDown
+        ' A right click cancels the exit message; the Click that follows then finds EndFlg -9.
+        If e.Button = Windows.Forms.MouseButtons.Right Then
+            Lb_Msg.Visible = False
+            EndFlg = -9
+        End If
+    End Sub
+
     Private Sub fm_main_VisibleChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
         If Me.Visible = True Then
             ' The delegate is set again each time the form becomes visible.
@@ -224,6 +245,9 @@ err2:
             XlsCheckFlag = True
             XlsTimer.Start()
         End If
+        ' Disposing the main form ends the message loop, and so the program. Closing it would not:
+        ' fm_main_Closing always cancels.
+        Me.Dispose()
 
         Exit Sub
 ' Any failure during shutdown disposes the timer and ends the process at once.
@@ -340,8 +364,8 @@ err1:
                     RouteCalc.Dispose()
                     RouteCalc = Nothing
                     ' After 路線計算 closes with a pickup requested, the pickup is started directly
-                    ' from here.
-                    If LineIPGetFlg = 処理種別.座標取得 Then
+                    ' from here; CAD_sz_get_Click makes a 測点取得 for a station pickup.
+                    If LineIPGetFlg = 処理種別.座標取得 Or LineIPGetFlg = 処理種別.測点取得 Then
                         CAD_sz_get_Click(Nothing, Nothing)
                     End If
                 Case 50
