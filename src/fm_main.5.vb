@@ -471,7 +471,7 @@ ErrTp:
         ' Dropping the reference and collecting lets the runtime wrapper for Excel be finalized.
         GC.Collect()
     End Function
-    Private Sub xlapp_WorkbookDeactivate(ByVal Wb As Excel.Workbook) 'デリゲートの引数名合せ 
+    Private Sub xlapp_WorkbookDeactivate(ByVal Wb As Excel.Workbook) Handles xlapp.WorkbookDeactivate 'デリゲートの引数名合せ 
         Dim lngret As Long
         Dim nullstr As String = Nothing
         Dim HwndTmp As IntPtr
@@ -514,7 +514,7 @@ ErrTp:
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub xlapp_NewWorkbook(ByVal Wb As Excel.Workbook)
+    Private Sub xlapp_NewWorkbook(ByVal Wb As Excel.Workbook) Handles xlapp.NewWorkbook
         Dim rtnHwnd As Long, lngret As Long
         On Error GoTo Err
         ' A second book while one is attached detaches the attached one. The flags are cleared
@@ -551,7 +551,7 @@ ErrTp:
 Err:
         Msg_Box(Lb_Msg, "Error xlapp_NewWorkbook(Eldatec2)", 1)
     End Sub
-    Private Sub xlapp_WorkbookOpen(ByVal Wb As Excel.Workbook)
+    Private Sub xlapp_WorkbookOpen(ByVal Wb As Excel.Workbook) Handles xlapp.WorkbookOpen
         Dim rtnHwnd As Long, lngret As Long
         On Error GoTo Err
         ' This follows the same detach rule as xlapp_NewWorkbook.

@@ -9,7 +9,7 @@ Partial Public Class fm_main
 
 #End Region
 
-    Private Sub xlapp_SheetChange(ByVal Sh As Object, ByVal Target As Excel.Range)
+    Private Sub xlapp_SheetChange(ByVal Sh As Object, ByVal Target As Excel.Range) Handles xlapp.SheetChange
 
         Static myflg As Boolean
 
@@ -64,7 +64,7 @@ Partial Public Class fm_main
             Msg_Box(Lb_Msg, JmpErrMsg.ErrMsg, JmpErrMsg.ErrNo)
         End Try
     End Sub
-    Private Sub xlapp_SheetSelectionChange(ByVal Sh As Object, ByVal Target As Excel.Range)
+    Private Sub xlapp_SheetSelectionChange(ByVal Sh As Object, ByVal Target As Excel.Range) Handles xlapp.SheetSelectionChange
 
         If ExcelEventsSuppressed Then Exit Sub
 
@@ -92,7 +92,7 @@ Partial Public Class fm_main
         If XLIdx(Get_ActId(xlapp)).ctrl(1) = 1 Then XL_Line_INOUT(xlapp)
 
     End Sub
-    Private Sub xlapp_WorkbookNewSheet(ByVal Wb As Excel.Workbook, ByVal Sh As Object)
+    Private Sub xlapp_WorkbookNewSheet(ByVal Wb As Excel.Workbook, ByVal Sh As Object) Handles xlapp.WorkbookNewSheet
 
         If ExcelEventsSuppressed Then Exit Sub
 
@@ -115,7 +115,7 @@ Err_xlapp_WorkbookNewSheet:
     ''' Not gated by ExcelEventsSuppressed or IntStep. The name stored here is what SheetActivate
     ''' compares against the parts sheet name.
     ''' </summary>
-    Private Sub xlapp_SheetDeactivate(ByVal Sh As Object)
+    Private Sub xlapp_SheetDeactivate(ByVal Sh As Object) Handles xlapp.SheetDeactivate
 
         Dim wksK As Excel.Worksheet
 
@@ -124,7 +124,7 @@ Err_xlapp_WorkbookNewSheet:
         Marshal.ReleaseComObject(wksK)
 
     End Sub
-    Private Sub xlapp_SheetActivate(ByVal Sh As Object)
+    Private Sub xlapp_SheetActivate(ByVal Sh As Object) Handles xlapp.SheetActivate
         Try
             If ExcelEventsSuppressed Then Exit Sub
 
@@ -238,7 +238,7 @@ Err_FileMenuPopup:
         Msg_Box(Lb_Msg, "Error ﾌｧｲﾙ_Popup(Eldatec2)", 1)
     End Sub
 
-    Private Sub xlapp_SheetBeforeDoubleClick(ByVal Sh As Object, ByVal Target As Excel.Range, ByRef Cancel As Boolean)
+    Private Sub xlapp_SheetBeforeDoubleClick(ByVal Sh As Object, ByVal Target As Excel.Range, ByRef Cancel As Boolean) Handles xlapp.SheetBeforeDoubleClick
         If ExcelEventsSuppressed Then Exit Sub
     End Sub
 
@@ -435,7 +435,7 @@ Xls_KillTimer_Err:
         End Try
     End Sub
 
-    Private Sub cadapp_Quit()
+    Private Sub cadapp_Quit() Handles cadapp.Quit
         On Error GoTo Err_caddoc_close
 
         Call CAD_Relea(cadTool, cadDoc, cadapp)
@@ -446,7 +446,7 @@ Xls_KillTimer_Err:
 Err_caddoc_close:
         Call Msg_Box(Lb_Msg, "Error cadapp_Quit", 1)
     End Sub
-    Private Sub cadDoc_Close()
+    Private Sub cadDoc_Close() Handles cadDoc.Close
         On Error GoTo Err_caddoc_close
 
         Dim Cnt As Integer
@@ -739,6 +739,88 @@ Cancel_catch:
         ' Operation 80 makes sheet edits and selection changes run Lb_Msg_Click while this form is
         ' hidden.
         OperationNo = 80
+    End Sub
+
+    Private Sub M_Help_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles M_Help.Popup
+        Public_Timer_Msg.Label = Msg_Label_Get()
+        DeleTimerON = AddressOf Idx_Make_Timer_ON
+        DeleTimerOFF = AddressOf Idx_Make_Timer_OFF
+
+        If CheckLineState(DeleTimerON, DeleTimerOFF, xlapp) = -9 Then
+            Msg_Box(Lb_Msg, JmpErrMsg.ErrMsg, JmpErrMsg.ErrNo)
+        Else
+            If Cad_Pro_Msg_Ctl() = -9 Then Msg_Box(Lb_Msg, "Error M_Help_Popup(Eldatec2)", 1)
+        End If
+        Main_Menu_Asist()
+    End Sub
+
+    Private Sub Help_目次_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Help_目次.Click
+        Try
+            ' A viewer started here that is still running is brought forward instead of starting
+            ' a second one.
+            If HelpProcess IsNot Nothing AndAlso Not HelpProcess.HasExited Then
+                SetForegroundWindow(FindWindow(Nothing, HelpWindowName))
+                Exit Sub
+            End If
+            HelpProcess = Process.Start(HelpExe, HelpFile)
+            HelpID = HelpProcess.Id
+        Catch ex As Exception
+            Msg_Box(Lb_Msg, ex.Message & " Help_目次_Click", 1)
+        End Try
+    End Sub
+
+    Private Sub Help_Online_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Help_Online.Click
+        Try
+            Process.Start(HelpOnline)
+        Catch ex As Exception
+            Msg_Box(Lb_Msg, ex.Message & " Help_Online_Click", 1)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' AutoCheck is off, so the click itself toggles the check, and TopMost follows it.
+    ''' </summary>
+    Private Sub RB_最前面表示_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles RB_最前面表示.Click
+        RB_最前面表示.Checked = Not RB_最前面表示.Checked
+        Me.TopMost = RB_最前面表示.Checked
+    End Sub
+
+    ''' <summary>
+    ''' One handler for the four 関数書き込み items. The caption picks the headings; the
+    ''' second-to-last heading selects xl_kan_wrt's formula set and the last column holds its result.
+    ''' The headings go in the active row and two rows of formulas below them, so that block must
+    ''' be empty.
+    ''' </summary>
+    Private Sub xl_add_k_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles xl_add_k_Hlon.Click, xl_add_k_Ho.Click, xl_add_k_Block.Click, xl_add_k_Co.Click
+        Dim komok() As String
+        Try
+            Select Case CType(sender, System.Windows.Forms.MenuItem).Text
+                Case "ﾍﾛﾝ面積"
+                    komok = New String() {"測点", "辺長1", "辺長2", "辺長3", "S", "面積"}
+                Case "舗装面積(幅員×距離)"
+                    komok = New String() {"測点", "距離", "幅員", "平均幅員", "面積"}
+                Case "ﾌﾞﾛｯｸ積み面積"
+                    komok = New String() {"測点", "上端延長", "下端延長", "平均延長", "法長", "平均法長", "勾配", "直高", "面積", _
+                                          "天端高", "基礎高", "裏込長", "平均裏込長", "裏込面積"}
+                Case Else
+                    komok = New String() {"測点", "上端延長", "下端延長", "平均延長", "高さ", "勾配", "天端幅", "底幅", "断面積", "平均断面積", "体積", _
+                                          "法長", "型枠高", "平均型枠高", "型枠面積", "砕石余幅", "砕石幅", "平均砕石幅", "砕石面積"}
+            End Select
+
+            ' x stays 0 when the block is not empty.
+            Dim SetPos As 初期設定.Point3D = Get_XL_Set_Cell_Range(xlapp, komok.Length, 3)
+            If SetPos.x = 0 Then
+                Msg_Box(Lb_Msg, "書き込み先のｾﾙにﾃﾞｰﾀがあります。" & vbCrLf & "空いているｾﾙを選択してください。OK?", 0)
+                Exit Sub
+            End If
+
+            ExlEvnt_ONF.Invoke(False)
+            WriteKomokuRowAt(xlapp, komok, SetPos.y, SetPos.x)
+            xl_kan_wrt(xlapp, komok, SetPos.y + 1, SetPos.x, 2)
+            ExlEvnt_ONF.Invoke(True)
+        Catch ex As Exception
+            Msg_Box(Lb_Msg, ex.Message & " xl_add_k_Click", 1)
+        End Try
     End Sub
 
 End Class
