@@ -207,7 +207,7 @@ Handles Bt_横断出力.Click
         End If
     End Sub
 
-    Private Sub cad_get_DisConnect(ByVal vw As zwDrawCAD.View)
+    Private Sub cad_get_DisConnect(ByVal vw As zwDrawCAD.View) Handles cad_get.DisConnect
         Dim Ttl As String
         Dim wkBl() As Boolean
         Try
@@ -306,7 +306,7 @@ lblerr: 'On Error GoTo の行き先
         End If
     End Sub
 
-    Private Sub cad_get_LButtonDown(ByVal vw As zwDrawCAD.View, ByVal DownPoint As zwDrawCAD.DPoint)
+    Private Sub cad_get_LButtonDown(ByVal vw As zwDrawCAD.View, ByVal DownPoint As zwDrawCAD.DPoint) Handles cad_get.LButtonDown
         ' Control.Invoke runs LButtonDown on the thread that owns the form and waits for it to
         ' finish. Lb_mmsg, Cb_横断測点 and the radio buttons are therefore read on their own thread.
         Invoke(New Dele_LButtonDown(AddressOf LButtonDown), New Object() {vw, DownPoint})

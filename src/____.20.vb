@@ -263,7 +263,7 @@ L0:
         Msg_Box(Lb_Msg, "Error Cb_部品名_SelectedIndexChanged(部品配置)")
     End Sub
 
-    Private Sub Tb_配置数量_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub Tb_配置数量_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TB_配置数量.KeyPress
         On Error GoTo L1
         If CStr(e.KeyChar) = vbCr Then
             e.Handled = True

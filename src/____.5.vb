@@ -2,7 +2,11 @@ Friend Class 測点取得
 
     Inherits 座標取得
 
-    Public Overrides Sub Bt_中止_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Bt_中止.Click
+    ''' <summary>
+    ''' No Handles clause here: the base class's Handles Bt_中止.Click already calls this override, so
+    ''' a second one would run it twice per click.
+    ''' </summary>
+    Public Overrides Sub Bt_中止_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
             With Me
                 .cad_get.RemoveAllPointMark()

@@ -1,6 +1,11 @@
 Partial Class 座標取得
     Inherits CommonForm
 
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
     'Form はコンポーネント一覧をクリーンアップするために dispose をオーバーライドします。
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         If disposing Then

@@ -1,6 +1,11 @@
 Partial Class 作業平面設定
     Inherits IxleVan.CommonForm
 
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
     'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         If disposing AndAlso components IsNot Nothing Then

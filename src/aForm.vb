@@ -190,7 +190,7 @@ L1:
     End Sub
 
 
-    Private Sub cad_get_DisConnect(ByVal vw As zwDrawCAD.View)
+    Private Sub cad_get_DisConnect(ByVal vw As zwDrawCAD.View) Handles cad_get.DisConnect
         If CAD_Con_Flg = False Then
 
             Exit Sub
@@ -326,7 +326,7 @@ L1:
 
     End Sub
 
-    Private Sub cad_get_LButtonDown(ByVal vw As View, ByVal DownPoint As DPoint)
+    Private Sub cad_get_LButtonDown(ByVal vw As View, ByVal DownPoint As DPoint) Handles cad_get.LButtonDown
         ' Runs the handler on the form's thread through Invoke.
         Invoke(New Dele_LButtonDown(AddressOf LButtonDown), New Object() {vw, DownPoint})
 
@@ -407,7 +407,7 @@ L0:
         Msg_Box(Lb_Msg, "Error cad_get_LButtonDblck(断面から座標計算)", 1)
 
     End Sub
-    Private Sub cad_get_LButtonDblck(ByVal vw As View, ByVal DownPoint As DPoint)
+    Private Sub cad_get_LButtonDblck(ByVal vw As View, ByVal DownPoint As DPoint) Handles cad_get.LButtonDblck
         ' Reuses Dele_LButtonDown because the signature is the same.
         Invoke(New Dele_LButtonDown(AddressOf LButtonDblck), New Object() {vw, DownPoint})
     End Sub
