@@ -1,0 +1,102 @@
+' Test helpers: the user's hand on the program's own windows. They start fm_main as the program
+' does, pump its messages, answer its modal dialogs (MsgBox, file dialogs) as a person would, and
+' put every window away after a test.
+Imports System.Reflection
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Friend Module Ui
+    ''' <summary>The text of every message box shown, in order.</summary>
+    Public ReadOnly Messages As New List(Of String)
+    Private ReadOnly answers As New Queue(Of Func(Of Form, Boolean))
+    Private ReadOnly seen As New HashSet(Of Form)
+    Private WithEvents tm As Timer
+
+    ''' <summary>Runs the message loop for a while, so timers, invokes and events go through.</summary>
+    Public Sub Pump(Optional ms As Integer = 50)
+        Dim until = DateTime.Now.AddMilliseconds(ms)
+        Do
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+        Loop While DateTime.Now < until
+    End Sub
+
+    ''' <summary>Starts the program's main form as the program does, and shows it.</summary>
+    Public Function StartMain() As fm_main
+        Messages.Clear()
+        answers.Clear()
+        If tm Is Nothing Then tm = New Timer With {.Interval = 40}
+        tm.Start()
+        Dim fm As New fm_main
+        fm.Show()
+        Pump()
+        Return fm
+    End Function
+
+    ''' <summary>The next message box is answered with this button.</summary>
+    Public Sub AnswerMsg(result As DialogResult)
+        answers.Enqueue(Function(f)
+                            If f.GetType().Name <> "MessageBoxForm" Then Return False
+                            f.DialogResult = result
+                            Return True
+                        End Function)
+    End Sub
+
+    ''' <summary>The next file dialog gets this path typed as its file name and is confirmed.</summary>
+    Public Sub AnswerFile(path As String)
+        answers.Enqueue(Function(f)
+                            If f.GetType().Name <> "DialogForm" Then Return False
+                            Dim name = AllControls(f).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown AndAlso c.GetType() Is GetType(ComboBox))
+                            name.Text = path
+                            AllControls(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open" OrElse b.Text.Replace("&", "") = "Save").PerformClick()
+                            Return True
+                        End Function)
+    End Sub
+
+    ''' <summary>The next file dialog is cancelled.</summary>
+    Public Sub CancelFile()
+        answers.Enqueue(Function(f)
+                            If f.GetType().Name <> "DialogForm" Then Return False
+                            f.DialogResult = DialogResult.Cancel
+                            Return True
+                        End Function)
+    End Sub
+
+    Private Sub tm_Tick(sender As Object, e As EventArgs) Handles tm.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+            If Not f.Modal OrElse Not f.Visible Then Continue For
+            If f.GetType().Name = "MessageBoxForm" Then
+                If seen.Add(f) Then Messages.Add(CStr(Field(f, "msgbox_text")))
+            End If
+            If answers.Count > 0 AndAlso answers.Peek()(f) Then
+                answers.Dequeue()
+            ElseIf f.GetType().Name = "MessageBoxForm" Then
+                CType(Field(f, "buttons"), Button())(0).PerformClick()   ' one no test expected: its first button
+            End If
+            Exit For
+        Next
+    End Sub
+
+    Private Function Field(o As Object, name As String) As Object
+        Return o.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(o)
+    End Function
+
+    Public Iterator Function AllControls(c As Control) As IEnumerable(Of Control)
+        For Each x As Control In c.Controls
+            Yield x
+            For Each y In AllControls(x)
+                Yield y
+            Next
+        Next
+    End Function
+
+    ''' <summary>Puts every window of the test away.</summary>
+    Public Sub Cleanup()
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+            f.Dispose()
+        Next
+        tm?.Stop()
+        seen.Clear()
+        Pump(20)
+    End Sub
+End Module
