@@ -90,11 +90,43 @@ Friend Module Ui
         Next
     End Function
 
+    ''' <summary>File > new data file: Excel starts with a new book holding one data sheet.</summary>
+    Public Function NewBook(fm As fm_main) As Excel.Worksheet
+        fm.xl_get_new.PerformClick()
+        Pump(100)
+        Return fm.xlapp.ActiveSheet
+    End Function
+
+    ''' <summary>The user types station rows (name, x, y, z) into the active sheet from row 7 on.</summary>
+    Public Sub TypeRows(fm As fm_main, ParamArray rows As Object()())
+        Dim sh As Excel.Worksheet = fm.xlapp.ActiveSheet
+        For i = 0 To rows.Length - 1
+            For c = 0 To rows(i).Length - 1
+                sh.Cells(7 + i, c + 1).Value = rows(i)(c)
+            Next
+        Next
+        Pump(100)
+    End Sub
+
+    ''' <summary>CAD > open > new drawing; returns the drawing.</summary>
+    Public Function NewDrawing(fm As fm_main) As zwDrawCAD.Document
+        fm.CAD_opn_new.PerformClick()
+        Pump(100)
+        Return zwDrawCAD.Application.Current.ActiveDocument
+    End Function
+
     ''' <summary>Puts every window of the test away.</summary>
     Public Sub Cleanup()
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+            Dim fm = TryCast(f, fm_main)
+            If fm IsNot Nothing Then        ' the program lets go of Excel and the CAD first
+                fm.xlapp = Nothing
+                fm.cadapp = Nothing
+                fm.cadDoc = Nothing
+            End If
             f.Dispose()
         Next
+        zwDrawCAD.Application.Current?.UserQuit()
         tm?.Stop()
         seen.Clear()
         Pump(20)
