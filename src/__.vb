@@ -374,6 +374,7 @@ L0:
             Case Else
                 Me.Speed4800Radio.Checked = True
         End Select
+        R_Speed_Click(Nothing, Nothing)
     End Sub
     Private Sub R_Speed_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Speed4800Radio.Click, Speed9600Radio.Click, Speed19200Radio.Click
         If Me.Speed4800Radio.Checked Then SerialPortSettings.Speed = 4800
