@@ -97,6 +97,8 @@ Public Class ComTests
             If Not p.HasExited Then p.Kill()
             p.WaitForExit()
         Next
-        File.Delete(pts)
+        For Each f In {pts, port, instEnd}                 ' socat, killed, leaves its links
+            File.Delete(f)
+        Next
     End Sub
 End Class
