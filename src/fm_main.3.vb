@@ -17,7 +17,7 @@ Partial Public Class fm_main
         Try
             stArrayFileName = exeName.Split("."c)
             xx = 0
-            AllProcess = System.Diagnostics.Process.GetProcesses()
+            AllProcess = System.Diagnostics.Process.GetProcessesByName(stArrayFileName(0))
             xx = 1
             'ゴブ２起動処理
             Dim kai As Integer = 0
@@ -220,7 +220,7 @@ err2:
         ' CADName skips this.
         If runapp.cdapp = -9 And runapp.cddoc = -9 Then
             If CadParameters.CADName <> "" Then
-                AllProcess = Process.GetProcesses() 'アクティブなプロセスを取得
+                AllProcess = Process.GetProcessesByName(CadParameters.CADName) 'アクティブなプロセスを取得
                 For i As Integer = 0 To AllProcess.Length - 1 'プロセスの数だけ繰り返す
                     '実行ファイル名と一致するプロセスを強制終了
                     If AllProcess(i).ProcessName = CadParameters.CADName Then

@@ -447,7 +447,7 @@ ErrorHandler:
 
     Private Sub EndProcess()
         On Error GoTo ErrorHandler
-        AllProcess = System.Diagnostics.Process.GetProcesses()
+        AllProcess = System.Diagnostics.Process.GetProcessesByName(CadParameters.CADName)
         For Sft As Integer = 0 To AllProcess.Length - 1
             If CadParameters.CADName = AllProcess(Sft).ProcessName Then
                 ' A process with no main window has an empty MainWindowTitle. Only the first such

@@ -361,7 +361,7 @@ Err_FileMenuPopup:
     Private Function XLS_KillProcess(ByVal ID As Integer) As Integer
         'Excelの開放
         Dim Cnt As Integer
-        AllProcess = Process.GetProcesses
+        AllProcess = Process.GetProcessesByName(XlsSettings.PrsName)
         XLS_KillProcess = -9
         For Cnt = 0 To AllProcess.Length - 1
             If AllProcess(Cnt).ProcessName = XlsSettings.PrsName Then
