@@ -16,8 +16,8 @@ Public Class KeyRelease
 #Region "各ｲﾍﾞﾝﾄ処理"
 
     Private Sub ｷｰ解除_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' This also catches a serial shorter than 14 characters, because the Substring calls below
-        ' would throw.
+        ' This also catches a serial Dsp_Serial_Get could not give (Nothing), because the
+        ' Substring calls below would throw.
         On Error GoTo L0
 		Dim ser As String = Dsp_Serial_Get(ExeSettings.EldatecKey, ExeSettings.UserID)
 		With Me

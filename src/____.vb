@@ -965,15 +965,16 @@ ErrStep:
     ''' <summary>
     ''' A UID of exactly 14 characters is returned as the derived key. Otherwise the key is built
     ''' from checksums over parts of Serial plus its last two characters, then forced to 14
-    ''' characters by cutting or padding with "5". Serial needs at least 14 characters; shorter
-    ''' input raises an error, shows a message and returns Nothing.
+    ''' characters by cutting or padding with "5". A Serial that is not 14 characters long is
+    ''' replaced by a new one, which is used from then on.
     ''' </summary>
     Public Function Dsp_Serial_Get(ByVal Serial As String, ByVal UID As String) As String
         On Error GoTo ErrStep
-        ' This replaces the stored ExeSettings.EldatecKey, while the rest of this call still uses
-        ' Serial as passed.
+        ' This replaces the stored ExeSettings.EldatecKey, and the rest of this call uses the new
+        ' serial.
         If Serial.Length <> 14 Then
             ExeSettings.EldatecKey = Serial_Get(PName_Make(), 10, "")
+            Serial = ExeSettings.EldatecKey
         End If
         Dim tmpKey As String
         If UID.Length = 14 Then
