@@ -130,15 +130,15 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub AlwaysOnTop_TopMostFollowsItsCheck()
+    Public Sub AlwaysOnTop_EachClickTogglesTheCheckAndTopMost()
         Dim fm = Ui.StartMain()
-        fm.TopMost = False                               ' a tool form had taken the front
-        ' (Mono's RadioButton flips its own check on a click even with AutoCheck off, so under Mono
-        ' the two flips cancel and the check stays; what holds on both is TopMost following it)
+        fm.TopMost = fm.RB_最前面表示.Checked           ' as fm_main_Activated leaves it: checked, on top
         fm.RB_最前面表示.PerformClick()
-        Assert.Equal(fm.RB_最前面表示.Checked, fm.TopMost)
+        Assert.False(fm.RB_最前面表示.Checked)
+        Assert.False(fm.TopMost)
         fm.RB_最前面表示.PerformClick()
-        Assert.Equal(fm.RB_最前面表示.Checked, fm.TopMost)
+        Assert.True(fm.RB_最前面表示.Checked)
+        Assert.True(fm.TopMost)
     End Sub
 
     <Fact>
