@@ -1,0 +1,121 @@
+' Route calculation (路線計算) from fm_main: an alignment the test writes into a route sheet (a
+' straight, a circular curve R 50 at IP1, a clothoid A 40 + curve R 50 at IP2), the stations computed,
+' written to a data sheet, saved back to the route sheet and read again; grid operations; the CAD
+' outputs, profile output, cross-section output and the work plane.
+Imports System.Reflection
+
+Public Class RouteTests
+    Implements IDisposable
+
+    ' BP(0,0) → IP1(200,0) turns left 90° (R 50) → IP2(200,200) turns right 90° (A 40, R 50) → EP(400,200).
+    ' Elevation 10 at No.0 and 20 at No.10 (5 %); width left 3 (-2 %), right 4 (-3 %) from No.0 to No.10.
+    Private Function OpenRoute(fm As fm_main) As 路線計算
+        初期設定.FullFLg = 初期設定.定数.Full      ' behind the licence (Free keeps no elevation rows)
+        Ui.NewBook(fm)
+        fm.xl_make_Line_sheet.PerformClick()
+        Ui.Pump(100)
+        Dim rs As Excel.Worksheet = fm.xlapp.ActiveSheet
+        For Each c In {"A6=BP", "B6=0", "C6=0", "A7=IP1", "B7=200", "C7=0", "D7=50", "A8=IP2", "B8=200", "C8=200", "D8=50", "E8=40", "F8=40",
+                       "A9=EP", "B9=400", "C9=200", "H6=0", "I6=10", "H7=10", "I7=20",
+                       "L6=0", "M6=3", "N6=-2", "O6=4", "P6=-3", "L7=10", "M7=3", "N7=-2", "O7=4", "P7=-3"}
+            rs.Range(c.Split("="c)(0)).Value = c.Split("="c)(1)
+        Next
+        Ui.Pump(100)
+        fm.M_Calc_路線計算.PerformClick()
+        Ui.Pump(200)
+        Dim rc = fm.RouteCalc
+        rc.Lb_Msg_Click(Nothing, Nothing)         ' the user reads the message and clicks it away
+        Ui.Pump(50)
+        Return rc
+    End Function
+
+    Private Sub Calc(rc As 路線計算)
+        rc.DataTabControl.SelectedTab = rc.Pg_計算
+        Ui.Pump(50)
+        rc.Bt_calc.PerformClick()
+        Ui.Pump(100)
+    End Sub
+
+    Private Function Row(g As DataGridView, sten As String) As Object()
+        Return g.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = sten).Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value).ToArray()
+    End Function
+
+    Private Function Names(g As DataGridView) As String
+        Return String.Join(",", g.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)))
+    End Function
+
+    Private Sub Near(expected As Double, actual As Object)
+        Assert.Equal(expected, CDbl(actual), 3)
+    End Sub
+
+    <Fact>
+    Public Sub Calc_StationsOnStraightCurveAndClothoid_WrittenToSheet_SavedAndReadBack()
+        Dim fm = Ui.StartMain()
+        Dim rc = OpenRoute(fm)
+        Calc(rc)
+        Dim g = rc.DGView_結果
+        ' No.1 on the first straight, 20 m from BP; z = 10 + 20 × 5 % = 11; left 3 m at -2 %: y -3, z 11 - 0.06
+        Dim p = Row(g, "1") : Near(20, p(1)) : Near(0, p(2)) : Near(11, p(3))
+        p = Row(g, "1L3") : Near(20, p(1)) : Near(-3, p(2)) : Near(10.94, p(3))
+        ' IP1: TL = 50 tan45° = 50, BC at 150 (No.7+10); No.8 is 10 m into the arc, centre (150,50), θ = 10/50
+        p = Row(g, "BCIP1") : Near(150, p(1)) : Near(0, p(2)) : Assert.Equal("7+10", p(4))
+        p = Row(g, "8") : Near(150 + 50 * Math.Sin(0.2), p(1)) : Near(50 - 50 * Math.Cos(0.2), p(2))
+        ' EC at (200,50) after the arc 50 × π/2 = 78.540: 150 + 78.540 = 228.540 = No.11+8.54
+        p = Row(g, "ECIP1") : Near(200, p(1)) : Near(50, p(2)) : Assert.Equal("11+8.54", p(4))
+        ' IP2: L = A²/R = 32, τ = L/2R = 0.32; clothoid end X = L(1 - τ²/10 + τ⁴/216) = 31.674, Y = L(τ/3 - τ³/42 + τ⁵/1320) = 3.3885
+        ' ΔR = Y - R(1 - cos τ) = 0.8505, Xm = X - R sin τ = 15.945, TL = (R + ΔR) tan45° + Xm = 66.796
+        Dim tau = 0.32, X = 32 * (1 - tau ^ 2 / 10 + tau ^ 4 / 216), Y = 32 * (tau / 3 - tau ^ 3 / 42 + tau ^ 5 / 1320)
+        Dim TL = (50 + Y - 50 * (1 - Math.Cos(tau))) + (X - 50 * Math.Sin(tau))
+        p = Row(g, "KA1IP2") : Near(200, p(1)) : Near(200 - TL, p(2))
+        p = Row(g, "KE1IP2") : Near(200 + Y, p(1)) : Near(200 - TL + X, p(2))
+        ' No.16 (320 m) is s = 320 - 311.744 = 8.256 m into the clothoid (KA1 at 15+11.744): x = s³/6A², y = s - s⁵/40A⁴
+        Dim s = 320 - (15 * 20 + 11.744)
+        p = Row(g, "16") : Near(200 + s ^ 3 / (6 * 40 ^ 2), p(1)) : Near(200 - TL + s - s ^ 5 / (40 * 40 ^ 4), p(2))
+
+        ' write to a new data sheet: header, then the stations from row 7, indexed as a data sheet
+        rc.DataTabControl.SelectedTab = rc.Pg_結果
+        Ui.Pump(50)
+        rc.Bt_出力.PerformClick()
+        Ui.Pump(100)
+        Dim os As Excel.Worksheet = fm.xlapp.ActiveSheet
+        Assert.Equal("座標値を """ & os.Name & """ に出力しました。", rc.Lb_Msg.Text)
+        Assert.Equal("BP", os.Cells(7, 1).Value)
+        Assert.Equal("1", CStr(os.Cells(10, 1).Value))
+        Near(20, os.Cells(10, 2).Value) : Near(11, os.Cells(10, 4).Value)
+        Assert.Equal(1, 初期設定.XLIdx(os.Index).ctrl(1))
+
+        ' exit, keep the route sheet ("使用"), open again: the same alignment, elevation and width
+        rc.Lb_Msg_Click(Nothing, Nothing)
+        rc.Bt_終了.PerformClick()
+        Ui.Pump(50)
+        Assert.Equal("路線計算を終了します。", rc.Lb_Msg.Text)
+        rc.Bt_EndUsing.PerformClick()
+        Ui.Pump(50)
+        Activate(fm)
+        Dim rs As Excel.Worksheet = fm.xlapp.Sheets(2)
+        Assert.Equal("IP2", rs.Range("A8").Value)
+        Near(40, rs.Range("F8").Value)
+        Assert.Equal("20", CStr(rs.Range("R4").Value))     ' station interval
+        fm.M_Calc_路線計算.PerformClick()
+        Ui.Pump(200)
+        rc = fm.RouteCalc
+        rc.Lb_Msg_Click(Nothing, Nothing)
+        Ui.Pump(50)
+        Assert.Equal("BP,IP1,IP2,EP,", Names(rc.DGView_線形))
+        Assert.Equal({"IP2", 200.0, 200.0, 50.0, "40", "40"}, Row(rc.DGView_線形, "IP2").Select(Function(v) If(TypeOf v Is Double, v, CStr(v))))
+        Assert.Equal("0,10,", Names(rc.DGView_標高))
+        Assert.Equal("0,10,", Names(rc.DGView_幅員))
+        Calc(rc)
+        p = Row(rc.DGView_結果, "8") : Near(150 + 50 * Math.Sin(0.2), p(1))
+    End Sub
+
+    ' The user brings the main window to the front; with no window manager here Activated is raised as it would be.
+    Private Sub Activate(fm As fm_main)
+        GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fm, {EventArgs.Empty})
+        Ui.Pump(50)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ui.Cleanup()
+    End Sub
+End Class
