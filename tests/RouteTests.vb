@@ -9,15 +9,15 @@ Public Class RouteTests
 
     ' BP(0,0) → IP1(200,0) turns left 90° (R 50) → IP2(200,200) turns right 90° (A 40, R 50) → EP(400,200).
     ' Elevation 10 at No.0 and 20 at No.10 (5 %); width left 3 (-2 %), right 4 (-3 %) from No.0 to No.10.
-    Private Function OpenRoute(fm As fm_main) As 路線計算
-        初期設定.FullFLg = 初期設定.定数.Full      ' behind the licence (Free keeps no elevation rows)
-        Ui.NewBook(fm)
+    Private Function OpenRoute(fm As fm_main, ParamArray more As String()) As 路線計算
+        If fm.xlapp Is Nothing Then Ui.NewBook(fm)
+        If 初期設定.FullFLg = 初期設定.定数.Free Then 初期設定.FullFLg = 初期設定.定数.Full   ' behind the licence (Free keeps no elevation rows)
         fm.xl_make_Line_sheet.PerformClick()
         Ui.Pump(100)
         Dim rs As Excel.Worksheet = fm.xlapp.ActiveSheet
         For Each c In {"A6=BP", "B6=0", "C6=0", "A7=IP1", "B7=200", "C7=0", "D7=50", "A8=IP2", "B8=200", "C8=200", "D8=50", "E8=40", "F8=40",
                        "A9=EP", "B9=400", "C9=200", "H6=0", "I6=10", "H7=10", "I7=20",
-                       "L6=0", "M6=3", "N6=-2", "O6=4", "P6=-3", "L7=10", "M7=3", "N7=-2", "O7=4", "P7=-3"}
+                       "L6=0", "M6=3", "N6=-2", "O6=4", "P6=-3", "L7=10", "M7=3", "N7=-2", "O7=4", "P7=-3"}.Concat(more)
             rs.Range(c.Split("="c)(0)).Value = c.Split("="c)(1)
         Next
         Ui.Pump(100)
@@ -25,6 +25,11 @@ Public Class RouteTests
         Ui.Pump(200)
         Dim rc = fm.RouteCalc
         rc.Lb_Msg_Click(Nothing, Nothing)         ' the user reads the message and clicks it away
+        ' Mono's DataGridView makes no columns for a source filled after it was bound while shown
+        ' (.NET does at once); bind the grids to their sources again.
+        For Each g In {rc.DGView_線形, rc.DGView_標高, rc.DGView_幅員, rc.DGView_任意, rc.BrakeGrid}
+            Dim ds = g.DataSource : g.DataSource = Nothing : g.DataSource = ds
+        Next
         Ui.Pump(50)
         Return rc
     End Function
@@ -109,13 +114,61 @@ Public Class RouteTests
         p = Row(rc.DGView_結果, "8") : Near(150 + 50 * Math.Sin(0.2), p(1))
     End Sub
 
+    ' Right-click on the row headers of the given rows (selected), then the menu item.
+    Private Sub RowMenu(rc As 路線計算, g As DataGridView, item As String, ParamArray rows As Integer())
+        g.CurrentCell = g(0, rows(0))                      ' a left click on the row header makes it current and selects it
+        g.ClearSelection()
+        For Each r In rows
+            g.Rows(r).Selected = True
+        Next
+        GetType(DataGridView).GetMethod("OnCellContextMenuStripNeeded", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {New DataGridViewCellContextMenuStripNeededEventArgs(-1, rows(0))})
+        rc.ContMenu.Items.Cast(Of ToolStripItem).First(Function(i) i.Text = item).PerformClick()
+        Ui.Pump(50)
+    End Sub
+
+    <Fact>
+    Public Sub PlanOutput_ByCoordinates_DrawsTheCentreLineWithStationNames()
+        Dim fm = Ui.StartMain()
+        初期設定.FullFLg = 初期設定.定数.Temp      ' CAD output is behind the licence
+        Ui.NewBook(fm)
+        Dim doc = Ui.NewDrawing(fm)
+        Dim rc = OpenRoute(fm)
+        Calc(rc)
+        rc.DataTabControl.SelectedTab = rc.Pg_結果
+        Ui.Pump(50)
+        Assert.True(rc.Gp_CadOut.Enabled)
+        rc.Bt_Hｾﾝﾀｰ.PerformClick()                  ' centre line, placed by its coordinates
+        Ui.Pump(100)
+        ' survey x (north) is the drawing's y, in mm: No.8 (159.933, 0.997) is drawn at (997, 159933)
+        Dim texts = doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Text)
+        Assert.Equal(37, texts.Count)                  ' every centre station of the result
+        Dim t8 = texts.First(Function(t) t.Text = "8")
+        Assert.Equal((50 - 50 * Math.Cos(0.2)) * 1000, t8.X1, 0)
+        Assert.Equal((150 + 50 * Math.Sin(0.2)) * 1000, t8.Y1, 0)
+        Dim first = doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Line)(0)   ' BP → No.1
+        Assert.Equal({0.0, 0.0, 0.0, 20000.0}, {first.X1, first.Y1, Math.Round(first.X2, 6), first.Y2})
+        Assert.Equal(36, doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Line).Count)
+    End Sub
+
+    <Fact>
+    Public Sub Calc_SameIPNameTwice_IsRefused()
+        Dim fm = Ui.StartMain()
+        Dim rc = OpenRoute(fm, "A8=IP1")            ' IP2 typed as IP1 a second time
+        Calc(rc)
+        Assert.Contains("線形ﾃﾞｰﾀに重複しているIP点名があります。", rc.Lb_Msg.Text)
+        Assert.Equal(0, rc.DGView_結果.RowCount)
+    End Sub
+
     ' The user brings the main window to the front; with no window manager here Activated is raised as it would be.
     Private Sub Activate(fm As fm_main)
         GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fm, {EventArgs.Empty})
         Ui.Pump(50)
     End Sub
 
+    Private ReadOnly licence As 初期設定.定数 = 初期設定.FullFLg
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Ui.Cleanup()
+        初期設定.FullFLg = licence
     End Sub
 End Class
