@@ -159,6 +159,42 @@ Public Class RouteTests
         Assert.Equal(0, rc.DGView_結果.RowCount)
     End Sub
 
+    <Fact>
+    Public Sub WorkPlane_TwoPickedPointsAndTheirStations_GiveTheLocalPlane()
+        Dim fm = Ui.StartMain()
+        初期設定.FullFLg = 初期設定.定数.Temp          ' the work plane is behind the licence
+        Ui.NewBook(fm)
+        Ui.TypeRows(fm, {"A", 0.0, 0.0, 0.0}, {"B", 10.0, 0.0, 0.0})     ' B is 10 m north of A
+        Ui.NewDrawing(fm)
+        fm.HelpMenuButton.PerformClick()
+        Ui.Pump(100)
+        Dim wp = fm.WorkPlaneForm
+        GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(wp, {EventArgs.Empty})
+        Ui.Pump(50)
+        zwDrawCAD.Application.Current.Click(1000, 2000)      ' point 1 in the drawing (mm)
+        Ui.Pump(50)
+        Enter(wp.Tb_基点１, "A")
+        zwDrawCAD.Application.Current.Click(21000, 2000)     ' point 2, 20 m to the right of it
+        Ui.Pump(50)
+        Assert.Equal("21.0000 , 2.0000", wp.Lb_CADZ2.Text)
+        Enter(wp.Tb_基点２, "B")
+        wp.Bt_ﾛｰｶﾙ平面.PerformClick()
+        Ui.Pump(50)
+        ' scale: 20 m in the drawing / 10 m surveyed = 2; rotation: the drawing's x is the survey's y
+        ' (east), so A→B (north, 0°) is drawn towards 90°
+        Assert.Equal(-1, 初期設定.OperationHelpMenu)
+        Assert.Equal(2.0, 初期設定.SftLocal(0)(0).z, 9)
+        Assert.Equal(Math.PI / 2, Math.Abs(初期設定.SftLocal(0)(1).z), 9)
+        Assert.Contains("[2.0000倍]", fm.HelpMenuButton.Text)
+        Assert.Contains("測点[A]→CAD(1.0000,2.0000)", fm.HelpMenuButton.Text)
+    End Sub
+
+    Private Sub Enter(tb As TextBox, text As String)
+        tb.Text = text
+        GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tb, {New KeyPressEventArgs(ChrW(13))})
+        Ui.Pump(50)
+    End Sub
+
     ' The user brings the main window to the front; with no window manager here Activated is raised as it would be.
     Private Sub Activate(fm As fm_main)
         GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fm, {EventArgs.Empty})
