@@ -189,6 +189,52 @@ Public Class RouteTests
         Assert.Contains("測点[A]→CAD(1.0000,2.0000)", fm.HelpMenuButton.Text)
     End Sub
 
+    ' A data sheet with three stations on a line north (A 0 m, B 10 m, C 20 m; z 10, 12, 11) and a
+    ' drawing; the stations are picked where they lie in the drawing (survey x is the drawing's y, mm).
+    Private Function StationsAndDrawing(fm As fm_main) As zwDrawCAD.Document
+        初期設定.FullFLg = 初期設定.定数.Temp          ' profile and cross-section output are behind the licence
+        Ui.NewBook(fm)
+        Ui.TypeRows(fm, {"A", 0.0, 0.0, 10.0}, {"B", 10.0, 0.0, 12.0}, {"C", 20.0, 0.0, 11.0})
+        Dim doc = Ui.NewDrawing(fm)
+        Return doc
+    End Function
+
+    Private Sub Pick(tool As Form)
+        GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tool, {EventArgs.Empty})
+        Ui.Pump(50)
+        For Each y In {0, 10000, 20000}
+            zwDrawCAD.Application.Current.Click(0, y)
+            Ui.Pump(50)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ProfileOutput_PickedStations_TableSheetAndDrawingAtTheClick()
+        Dim fm = Ui.StartMain()
+        Dim doc = StationsAndDrawing(fm)
+        fm.CAD_JD_Out.PerformClick()
+        Ui.Pump(100)
+        Dim jo = fm.Jyu_Out
+        Pick(jo)
+        jo.M_Xls_Wrt.PerformClick()                    ' the profile table to a new sheet
+        Ui.Pump(100)
+        Dim t As Excel.Worksheet = fm.xlapp.Sheets(2)
+        Assert.Equal("計算ﾃﾞｰﾀを " & t.Name & " に出力しました。", jo.Lb_Msg.Text)
+        Assert.Equal(1, 初期設定.XLIdx(2).ctrl(1))      ' indexed as a data sheet
+        ' x = height above A, y = distance along: B (12 - 10, 10), C (11 - 10, 20)
+        Assert.Equal({"B_J", 2.0, 10.0, 12.0}, {t.Range("A8").Value, t.Range("B8").Value, t.Range("C8").Value, t.Range("D8").Value})
+        Assert.Equal({"C_J", 1.0, 20.0, 11.0}, {t.Range("A9").Value, t.Range("B9").Value, t.Range("C9").Value, t.Range("D9").Value})
+        jo.M_Jyu_Wrt.PerformClick()                    ' arm placement: the next click draws the profile
+        Ui.Pump(50)
+        Assert.Equal("配置点をクリックして下さい。", jo.Lb_mmsg.Text)
+        zwDrawCAD.Application.Current.Click(50000, 0)
+        Ui.Pump(100)
+        ' from the click: 1 mm a mm; B 10 m on and 2 m up, C 20 m on and 1 m up
+        Dim texts = doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Text).Select(Function(p) $"{p.Text} {p.X1},{p.Y1}")
+        Assert.Equal({"A 50000,0", "B 60000,2000", "C 70000,1000"}, texts)
+        Assert.Equal(2, doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Line).Count)
+    End Sub
+
     Private Sub Enter(tb As TextBox, text As String)
         tb.Text = text
         GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tb, {New KeyPressEventArgs(ChrW(13))})
