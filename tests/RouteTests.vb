@@ -114,18 +114,6 @@ Public Class RouteTests
         p = Row(rc.DGView_結果, "8") : Near(150 + 50 * Math.Sin(0.2), p(1))
     End Sub
 
-    ' Right-click on the row headers of the given rows (selected), then the menu item.
-    Private Sub RowMenu(rc As 路線計算, g As DataGridView, item As String, ParamArray rows As Integer())
-        g.CurrentCell = g(0, rows(0))                      ' a left click on the row header makes it current and selects it
-        g.ClearSelection()
-        For Each r In rows
-            g.Rows(r).Selected = True
-        Next
-        GetType(DataGridView).GetMethod("OnCellContextMenuStripNeeded", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {New DataGridViewCellContextMenuStripNeededEventArgs(-1, rows(0))})
-        rc.ContMenu.Items.Cast(Of ToolStripItem).First(Function(i) i.Text = item).PerformClick()
-        Ui.Pump(50)
-    End Sub
-
     <Fact>
     Public Sub PlanOutput_ByCoordinates_DrawsTheCentreLineWithStationNames()
         Dim fm = Ui.StartMain()
@@ -233,6 +221,27 @@ Public Class RouteTests
         Dim texts = doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Text).Select(Function(p) $"{p.Text} {p.X1},{p.Y1}")
         Assert.Equal({"A 50000,0", "B 60000,2000", "C 70000,1000"}, texts)
         Assert.Equal(2, doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Line).Count)
+    End Sub
+
+    <Fact>
+    Public Sub SectionOutput_PickedStations_DrawnAtTheClick()
+        Dim fm = Ui.StartMain()
+        Dim doc = StationsAndDrawing(fm)
+        fm.CAD_DM_Out.PerformClick()
+        Ui.Pump(100)
+        Dim dm = fm.DM_Out
+        Pick(dm)
+        Assert.Equal(4, dm.InpStep)                     ' three points taken
+        dm.WriteButton.PerformClick()                   ' the picking lines go, the next click places
+        Ui.Pump(50)
+        Assert.Equal("配置点をクリックして下さい。", dm.MainMessageLabel.Text)
+        Assert.Empty(doc.Items)
+        zwDrawCAD.Application.Current.Click(50000, 0)
+        Ui.Pump(100)
+        ' along A→B from the click, heights above A: B 10 m on, 2 m up; C 20 m on, 1 m up
+        Assert.Equal({"A 50000,0", "B 60000,2000", "C 70000,1000"}, doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Text).Select(Function(p) $"{p.Text} {p.X1},{p.Y1}"))
+        Assert.Equal({"50000,0 60000,2000", "60000,2000 70000,1000"}, doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Line).Select(Function(p) $"{p.X1},{p.Y1} {p.X2},{p.Y2}"))
+        Assert.Equal(3, doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Mark).Count)
     End Sub
 
     Private Sub Enter(tb As TextBox, text As String)
