@@ -139,6 +139,21 @@ Public Class RouteTests
     End Sub
 
     <Fact>
+    Public Sub WidthTable_ToANewSheet()
+        Dim fm = Ui.StartMain()
+        Dim rc = OpenRoute(fm)
+        Calc(rc)
+        rc.DataTabControl.SelectedTab = rc.Pg_結果
+        Ui.Pump(50)
+        rc.Bt_幅員勾配.PerformClick()
+        Ui.Pump(100)
+        Dim t As Excel.Worksheet = fm.xlapp.ActiveSheet
+        Assert.Equal("幅員、勾配を """ & t.Name & """ に出力しました。", rc.Lb_Msg.Text)
+        ' No.1: centre z 11; left 3 m at -2 % → 11 - 0.06; right 4 m at -3 % → 11 - 0.12
+        Assert.Equal({"1", "11", "3", "-0.02", "10.94", "4", "-0.03", "10.88"}, Enumerable.Range(1, 8).Select(Function(c) CStr(Math.Round(Val(CStr(t.Cells(4, c).Value)), 6))))
+    End Sub
+
+    <Fact>
     Public Sub Calc_SameIPNameTwice_IsRefused()
         Dim fm = Ui.StartMain()
         Dim rc = OpenRoute(fm, "A8=IP1")            ' IP2 typed as IP1 a second time
