@@ -703,7 +703,6 @@ L0:
             ' Sheets.Add returns an Object, which is cast to Worksheet so the name, index and
             ' range can be set.
             work_sheet = CType(work_sheets.Add, Excel.Worksheet)
-            ｼｰﾄcnt = work_sheet.Index
             ' Each Sheets collection reference is released right after use so that Excel does not
             ' keep an extra COM reference to it.
             Marshal.ReleaseComObject(work_sheets)
@@ -712,6 +711,7 @@ L0:
 
             'シート移動処理
             work_sheet.Move(After:=xlapp.Worksheets(change_sheets.Count))
+            ｼｰﾄcnt = work_sheet.Index
             Marshal.ReleaseComObject(change_sheets)
 
             ' 項目列の左寄せ
@@ -752,9 +752,10 @@ L0:
 L0:
         Msg_Box(Lb_Msg, "Error Parts_ｼｰﾄ作成_Click", 1)
 L1:
-        ' Both COM references are released on the creation path. L0 also falls through to here.
-        Marshal.ReleaseComObject(myRange)
-        Marshal.ReleaseComObject(work_sheet)
+        ' Both COM references are released on the creation path. L0 also falls through to here,
+        ' where either may not have been assigned yet.
+        If Not myRange Is Nothing Then Marshal.ReleaseComObject(myRange)
+        If Not work_sheet Is Nothing Then Marshal.ReleaseComObject(work_sheet)
     End Sub
 
     Private Sub Parts_配置_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Parts_配置.Click
