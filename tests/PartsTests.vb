@@ -1,4 +1,5 @@
-' Parts menu (部品表) jobs: parts sheet, place, pick, delete, text output/pickup, number count, table.
+' Parts menu (部品表) jobs: the parts sheet, placing, picking and deleting parts, text output and
+' pickup, number count and the table of the selected range.
 Public Class PartsTests
     Implements IDisposable
 
@@ -13,10 +14,134 @@ Public Class PartsTests
         Assert.Equal("ｶﾞﾌﾞ部品表", sh.Name)
         Assert.Equal(fm.xlapp.Sheets.Count, sh.Index)
         Assert.Equal("数量", sh.Cells(1, 4).Value)
+        ' the column alignments go to the new sheet, not to the sheet at its first index
         Assert.Equal(Excel.XlHAlign.xlHAlignLeft, sh.Cells(2, 1).HorizontalAlignment)
         Assert.Equal(Excel.XlHAlign.xlHAlignCenter, sh.Cells(2, 4).HorizontalAlignment)
         Assert.Equal("ｶﾞﾌﾞ部品表", 初期設定.XLIdx(sh.Index).SheetName)
         Assert.Empty(Ui.Messages)
+    End Sub
+
+    <Fact>
+    Public Sub Place_DrawsThePartTextAndAddsItsQuantity_UndoTakesBoth()
+        Dim fm As fm_main = Nothing
+        Dim doc = Start(fm, {"ボルト", "M8", "本", 5}, {"ナット", "M8", "個", 1})
+        Dim sh As Excel.Worksheet = fm.xlapp.ActiveSheet
+        CadParameters.PtSetStd = 110                        ' the settings: unit and spec with the name
+        fm.Parts_配置.PerformClick()
+        Ui.Pump(200)
+        Dim f = fm.PartsSt
+        Front(f)
+        f.Cb_部品名.SelectedIndex = 1
+        f.TB_配置数量.Text = "3"
+        zwDrawCAD.Application.Current.Click(10, 20)
+        Ui.Pump(100)
+        Dim t = doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Text).Single()
+        Assert.Equal("ナット M8 3個", t.Text)
+        Assert.Equal({10.0, 20.0}, {t.X1, t.Y1})
+        Assert.Equal(4.0, CDbl(sh.Cells(3, 4).Value))      ' 1 + 3
+        f.Bt_取り消し.PerformClick()
+        Ui.Pump(100)
+        Assert.Empty(doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Text))
+        Assert.Equal(1.0, CDbl(sh.Cells(3, 4).Value))      ' 4 - 3
+    End Sub
+
+    <Fact>
+    Public Sub Pick_AddsThePickedTextsQuantityToItsRow_TheSameTextTwiceIsRefused()
+        Dim fm As fm_main = Nothing
+        Dim doc = Start(fm, {"ボルト", "M8", "本", 5}, {"ナット", "M8", "個", 0})
+        Dim sh As Excel.Worksheet = fm.xlapp.ActiveSheet
+        Dim pos = doc.AddGroupfixedtext(0, "ボルト M8 2本", 0, 0, 0, 0)
+        fm.Parts_拾い込み.PerformClick()
+        Ui.Pump(200)
+        Dim f = fm.PartsGt
+        Front(f)
+        zwDrawCAD.Application.Current.Pick(pos)
+        Ui.Pump(100)
+        Assert.StartsWith("部品を拾い込みます。", f.Lb_Msg2.Text)
+        Click(f.Lb_Msg2)
+        Assert.Equal(7.0, CDbl(sh.Cells(2, 4).Value))      ' 5 + 2
+        zwDrawCAD.Application.Current.Pick(pos)
+        Ui.Pump(100)
+        Assert.Equal("拾い込み済みの部品です。OK?", f.Lb_Msg.Text)
+        Assert.False(f.Lb_Msg2.Visible)
+        Assert.Equal(7.0, CDbl(sh.Cells(2, 4).Value))
+    End Sub
+
+    <Fact>
+    Public Sub Pick_AnUnknownPartOffersANewRow_RightClickCancels()
+        Dim fm As fm_main = Nothing
+        Dim doc = Start(fm, {"ボルト", "M8", "本", 5})
+        Dim sh As Excel.Worksheet = fm.xlapp.ActiveSheet
+        Dim dimension = doc.AddDimension("ワッシャ M10 4枚")
+        Dim text = doc.AddGroupfixedtext(0, "ナット M8 6個", 0, 0, 0, 0)
+        fm.Parts_拾い込み.PerformClick()
+        Ui.Pump(200)
+        Dim f = fm.PartsGt
+        Front(f)
+        zwDrawCAD.Application.Current.Pick(text)
+        Ui.Pump(100)
+        Click(f.Lb_Msg2, MouseButtons.Right)
+        Assert.False(f.Lb_Msg2.Visible)
+        zwDrawCAD.Application.Current.Pick(dimension)
+        Ui.Pump(100)
+        Assert.StartsWith("新規部品を拾い込みます。", f.Lb_Msg2.Text)
+        Click(f.Lb_Msg2)
+        Assert.Equal({"ワッシャ", "M10", "枚", "4"}, {1, 2, 3, 4}.Select(Function(c) CStr(sh.Cells(3, c).Value)))
+        Assert.Null(sh.Cells(4, 1).Value)                  ' the cancelled pick wrote nothing
+    End Sub
+
+    <Fact>
+    Public Sub Delete_SubtractsThePickedQuantityAndRemovesTheText_BelowZeroIsRefused()
+        Dim fm As fm_main = Nothing
+        Dim doc = Start(fm, {"ボルト", "M8", "本", 5}, {"ナット", "M8", "個", 2})
+        Dim sh As Excel.Worksheet = fm.xlapp.ActiveSheet
+        Dim bolts = doc.AddGroupfixedtext(0, "ボルト M8 2本", 0, 0, 0, 0)
+        Dim nuts = doc.AddGroupfixedtext(0, "ナット M8 3個", 0, 0, 0, 0)
+        fm.Parts_削除.PerformClick()
+        Ui.Pump(200)
+        Dim f = fm.PartsDl
+        Front(f)
+        zwDrawCAD.Application.Current.Pick(bolts)
+        Ui.Pump(100)
+        Click(f.Lb_Msg2)
+        Assert.Equal(3.0, CDbl(sh.Cells(2, 4).Value))      ' 5 - 2
+        Assert.Equal(bolts, doc.Removed.Single().Position)
+        zwDrawCAD.Application.Current.Pick(nuts)
+        Ui.Pump(100)
+        Click(f.Lb_Msg2)
+        Assert.StartsWith("[ ナット ] の数量がﾏｲﾅｽになります。", f.Lb_Msg.Text)
+        Assert.Equal(2.0, CDbl(sh.Cells(3, 4).Value))      ' 2 - 3 < 0: left
+        Assert.NotNull(doc.Find(nuts))
+    End Sub
+
+    ''' <summary>Starts the program with a data file, a drawing and the parts sheet holding these rows (name, spec, unit, quantity) from row 2.</summary>
+    Private Function Start(ByRef fm As fm_main, ParamArray rows As Object()()) As zwDrawCAD.Document
+        fm = Ui.StartMain()
+        Ui.NewBook(fm)
+        Dim doc = Ui.NewDrawing(fm)
+        fm.PartsShowSheetItem.PerformClick()
+        Ui.Pump(100)
+        Dim sh As Excel.Worksheet = fm.xlapp.ActiveSheet
+        For i = 0 To rows.Length - 1
+            For c = 0 To 3
+                sh.Cells(2 + i, c + 1).Value = rows(i)(c)
+            Next
+        Next
+        Ui.Pump(100)
+        Return doc
+    End Function
+
+    ''' <summary>The user brings the form to the front (no window manager raises Activated here).</summary>
+    Private Sub Front(f As Form)
+        GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {EventArgs.Empty})
+        Ui.Pump(100)
+    End Sub
+
+    ''' <summary>The user clicks a message label (left: confirm; right: cancel).</summary>
+    Private Sub Click(l As Control, Optional button As MouseButtons = MouseButtons.Left)
+        Dim left = button = MouseButtons.Left
+        GetType(Control).GetMethod(If(left, "OnClick", "OnMouseDown"), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(l, {If(left, EventArgs.Empty, New MouseEventArgs(button, 1, 0, 0, 0))})
+        Ui.Pump(100)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
