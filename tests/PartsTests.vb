@@ -114,6 +114,63 @@ Public Class PartsTests
         Assert.NotNull(doc.Find(nuts))
     End Sub
 
+    <Fact>
+    Public Sub TextOutput_WritesTheActiveCellsTextAtEachClickAndMovesDown_CancelTakesTheLast()
+        Dim fm As fm_main = Nothing
+        Dim doc = Start(fm, {"ボルト", "M8", "本", 5}, {"ナット", "M8", "個", 0})
+        Dim sh As Excel.Worksheet = fm.xlapp.ActiveSheet
+        sh.Cells(2, 1).Select()
+        CadParameters.TxOutReadDir = 1                      ' the settings: move down
+        fm.Parts_TextOut.PerformClick()
+        Ui.Pump(200)
+        Dim f = fm.TextOt
+        Front(f)
+        zwDrawCAD.Application.Current.Click(5, 6)
+        Ui.Pump(200)
+        zwDrawCAD.Application.Current.Click(7, 8)
+        Ui.Pump(200)
+        Assert.Equal({"ボルト@5,6", "ナット@7,8"}, doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Text).Select(Function(p) p.Text & "@" & p.X1 & "," & p.Y1))
+        Assert.Equal("$A$4", fm.xlapp.ActiveCell.Address)   ' A2 down twice
+        f.Bt_Cancel.PerformClick()
+        Ui.Pump(100)
+        Assert.Equal({"ボルト"}, doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Text).Select(Function(p) p.Text))
+        Assert.Equal("1", f.Lb_No.Text)
+    End Sub
+
+    <Fact>
+    Public Sub TextPickup_SplitsPickedTextsIntoFreeRowsFromTheActiveCell_CancelClearsTheLast_DataSheetRefused()
+        Dim fm As fm_main = Nothing
+        Dim doc = Start(fm)
+        Dim sh As Excel.Worksheet = fm.xlapp.ActiveSheet
+        Dim text = doc.AddGroupfixedtext(0, "L=120 mm", 0, 0, 0, 0)
+        Dim dimension = doc.AddDimension("W=3.5")
+        sh.Cells(2, 6).Select()
+        CadParameters.TxGetSpltChar = "_ _　_=_＝_"           ' the settings: split at spaces and "=", rows down, no number split
+        CadParameters.TxGetOutDir = 0
+        CadParameters.TxGetOutTI = 1
+        fm.Parts_TextGet.PerformClick()
+        Ui.Pump(200)
+        Dim f = fm.TextGt
+        Front(f)
+        zwDrawCAD.Application.Current.Pick(text)
+        Ui.Pump(100)
+        zwDrawCAD.Application.Current.Pick(dimension)
+        Ui.Pump(100)
+        Dim row = Function(r As Integer) String.Join("|", {6, 7, 8}.Select(Function(c) CStr(sh.Cells(r, c).Value)))
+        Assert.Equal({"L|120|mm", "W|3.5|"}, {row(2), row(3)})
+        Assert.Equal("2", f.NumberLabel.Text)
+        f.Bt_Cancel.PerformClick()
+        Ui.Pump(100)
+        Assert.Equal({"L|120|mm", "||"}, {row(2), row(3)})
+        Dim data As Excel.Worksheet = fm.xlapp.Sheets(1)
+        data.Activate()
+        Ui.Pump(100)
+        zwDrawCAD.Application.Current.Pick(text)
+        Ui.Pump(100)
+        Assert.StartsWith("ﾃﾞｰﾀｼｰﾄには拾い込めません！", f.Lb_Msg.Text)
+        Assert.Equal("1", f.NumberLabel.Text)
+    End Sub
+
     ''' <summary>Starts the program with a data file, a drawing and the parts sheet holding these rows (name, spec, unit, quantity) from row 2.</summary>
     Private Function Start(ByRef fm As fm_main, ParamArray rows As Object()()) As zwDrawCAD.Document
         fm = Ui.StartMain()
