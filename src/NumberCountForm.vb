@@ -96,7 +96,7 @@ L1:
         Dim R1 As Long
         Dim ClassName As String
         ClassName = vbNullString
-        TaskWinndow1 = API関係.FindWindow(ClassName, CStr("数値カウント"))
+        TaskWinndow1 = API関係.FindWindow(ClassName, CStr("数値ｶｳﾝﾄ"))
         R1 = API関係.SetForegroundWindow(TaskWinndow1)
         Exit Sub
 L0:

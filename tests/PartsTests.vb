@@ -171,6 +171,36 @@ Public Class PartsTests
         Assert.Equal("1", f.NumberLabel.Text)
     End Sub
 
+    <Fact>
+    Public Sub NumberCount_AddsAndSubtractsPickedNumbers_CancelAndClear_TheSameTextTwiceIsRefused()
+        Dim fm As fm_main = Nothing
+        Dim doc = Start(fm)
+        Dim a = doc.AddGroupfixedtext(0, "L=12.5", 0, 0, 0, 0)
+        Dim b = doc.AddDimension("3")
+        Dim c = doc.AddGroupfixedtext(0, "2", 0, 0, 0, 0)
+        fm.PartsValueCountItem.PerformClick()
+        Ui.Pump(200)
+        Dim f = fm.NoAdd
+        Front(f)
+        Dim pick = Sub(pos As Integer)
+                       zwDrawCAD.Application.Current.Pick(pos)
+                       Ui.Pump(100)
+                   End Sub
+        pick(a) : pick(b)
+        Assert.Equal({"15.5000", "2"}, {f.Lb_Fm_合計.Text, f.CountLabel.Text})    ' 12.5 + 3
+        pick(a)
+        Assert.StartsWith("カウント済みです。", f.Lb_Msg.Text)
+        Assert.Equal("2", f.CountLabel.Text)
+        Click(f.Lb_Msg)
+        f.RB_Red.Checked = True : f.RB_Add.Checked = False  ' subtract (as a click leaves them)
+        pick(c)
+        Assert.Equal({"13.5000", "3"}, {f.Lb_Fm_合計.Text, f.CountLabel.Text})    ' 15.5 - 2
+        f.Bt_Cancel.PerformClick()
+        Assert.Equal({"15.5000", "2"}, {f.Lb_Fm_合計.Text, f.CountLabel.Text})
+        f.Bt_Clear.PerformClick()
+        Assert.Equal({"", ""}, {f.Lb_Fm_合計.Text, f.CountLabel.Text})
+    End Sub
+
     ''' <summary>Starts the program with a data file, a drawing and the parts sheet holding these rows (name, spec, unit, quantity) from row 2.</summary>
     Private Function Start(ByRef fm As fm_main, ParamArray rows As Object()()) As zwDrawCAD.Document
         fm = Ui.StartMain()
