@@ -201,6 +201,32 @@ Public Class PartsTests
         Assert.Equal({"", ""}, {f.Lb_Fm_合計.Text, f.CountLabel.Text})
     End Sub
 
+    <Fact>
+    Public Sub Table_DrawsTheSelectedCellsAtTheClickedPoint_MenusComeBack()
+        Dim fm As fm_main = Nothing
+        Dim doc = Start(fm, {"ボルト", "M8", "本", 5}, {"合計", "", "", 5})
+        Dim sh As Excel.Worksheet = fm.xlapp.ActiveSheet
+        sh.Range("A3:B3").Merge()
+        For Each b In {7, 8, 9, 10, 11, 12}                 ' every edge and inside line
+            sh.Range("A1:B3").Borders(b).LineStyle = Excel.XlLineStyle.xlContinuous
+        Next
+        sh.Range("A1:B3").Select()
+        fm.Parts_部品作表.PerformClick()
+        Ui.Pump(200)
+        Assert.False(fm.Parts.Enabled)                      ' the menus wait for the click
+        zwDrawCAD.Application.Current.Click(100, 200)
+        Ui.Pump(200)
+        Dim h = doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Line).Where(Function(l) l.Y1 = l.Y2).ToList()
+        Dim v = doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Line).Where(Function(l) l.X1 = l.X2).ToList()
+        Assert.Equal(4, h.Count)                            ' 3 rows: 4 borders across A:B
+        Assert.Equal({100.0, 200.0}, {h(0).X1, h(0).Y1})   ' the top left corner at the click
+        Assert.Equal(3, v.Count)
+        Assert.Equal({h(3).Y1, h(2).Y1, h(3).Y1}, v.Select(Function(l) l.Y2))   ' the line between A and B stops above the merged row 3
+        Assert.Equal({"項目", "規格", "ボルト", "M8", "合計"}, doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Text).Select(Function(t) t.Text))
+        Assert.True(fm.Parts.Enabled)
+        Assert.Null(fm.PartsTMk)
+    End Sub
+
     ''' <summary>Starts the program with a data file, a drawing and the parts sheet holding these rows (name, spec, unit, quantity) from row 2.</summary>
     Private Function Start(ByRef fm As fm_main, ParamArray rows As Object()()) As zwDrawCAD.Document
         fm = Ui.StartMain()
