@@ -43,6 +43,8 @@ Public Class PartsTests
         Ui.Pump(100)
         Assert.Empty(doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Text))
         Assert.Equal(1.0, CDbl(sh.Cells(3, 4).Value))      ' 4 - 3
+        Quit(fm, f.Bt_終了)
+        Assert.Null(fm.PartsSt)
     End Sub
 
     <Fact>
@@ -65,6 +67,8 @@ Public Class PartsTests
         Assert.Equal("拾い込み済みの部品です。OK?", f.Lb_Msg.Text)
         Assert.False(f.Lb_Msg2.Visible)
         Assert.Equal(7.0, CDbl(sh.Cells(2, 4).Value))
+        Quit(fm, f.Bt_終了)
+        Assert.Null(fm.PartsGt)
     End Sub
 
     <Fact>
@@ -112,6 +116,8 @@ Public Class PartsTests
         Assert.StartsWith("[ ナット ] の数量がﾏｲﾅｽになります。", f.Lb_Msg.Text)
         Assert.Equal(2.0, CDbl(sh.Cells(3, 4).Value))      ' 2 - 3 < 0: left
         Assert.NotNull(doc.Find(nuts))
+        Quit(fm, f.Bt_終了)
+        Assert.Null(fm.PartsDl)
     End Sub
 
     <Fact>
@@ -135,6 +141,8 @@ Public Class PartsTests
         Ui.Pump(100)
         Assert.Equal({"ボルト"}, doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Text).Select(Function(p) p.Text))
         Assert.Equal("1", f.Lb_No.Text)
+        Quit(fm, f.Bt_終了)
+        Assert.Null(fm.TextOt)
     End Sub
 
     <Fact>
@@ -169,6 +177,8 @@ Public Class PartsTests
         Ui.Pump(100)
         Assert.StartsWith("ﾃﾞｰﾀｼｰﾄには拾い込めません！", f.Lb_Msg.Text)
         Assert.Equal("1", f.NumberLabel.Text)
+        Quit(fm, f.Bt_終了)
+        Assert.Null(fm.TextGt)
     End Sub
 
     <Fact>
@@ -199,6 +209,8 @@ Public Class PartsTests
         Assert.Equal({"15.5000", "2"}, {f.Lb_Fm_合計.Text, f.CountLabel.Text})
         f.Bt_Clear.PerformClick()
         Assert.Equal({"", ""}, {f.Lb_Fm_合計.Text, f.CountLabel.Text})
+        Quit(fm, f.Bt_終了)
+        Assert.Null(fm.NoAdd)
     End Sub
 
     <Fact>
@@ -248,6 +260,16 @@ Public Class PartsTests
     Private Sub Front(f As Form)
         GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {EventArgs.Empty})
         Ui.Pump(100)
+    End Sub
+
+    ''' <summary>The user ends the job with its exit button and is back at the menu, whose form is active again.</summary>
+    Private Sub Quit(fm As fm_main, exitButton As Button)
+        exitButton.PerformClick()
+        Ui.Pump(100)
+        Assert.True(fm.Visible)
+        Front(fm)
+        Assert.False(CType(fm.cadTool, zwDrawCAD.ToolClass).Connected)
+        Assert.Empty(Ui.Messages)
     End Sub
 
     ''' <summary>The user clicks a message label (left: confirm; right: cancel).</summary>
