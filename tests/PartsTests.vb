@@ -8,6 +8,7 @@ Public Class PartsTests
         Dim fm = Ui.StartMain()
         Ui.NewBook(fm)
         Ui.NewDrawing(fm)
+        Assert.All(fm.Parts.MenuItems.Cast(Of MenuItem), Sub(m) Assert.True(m.Enabled, m.Text))
         fm.PartsShowSheetItem.PerformClick()
         Ui.Pump(100)
         Dim sh As Excel.Worksheet = fm.xlapp.ActiveSheet
@@ -18,6 +19,11 @@ Public Class PartsTests
         Assert.Equal(Excel.XlHAlign.xlHAlignLeft, sh.Cells(2, 1).HorizontalAlignment)
         Assert.Equal(Excel.XlHAlign.xlHAlignCenter, sh.Cells(2, 4).HorizontalAlignment)
         Assert.Equal("ｶﾞﾌﾞ部品表", 初期設定.XLIdx(sh.Index).SheetName)
+        CType(fm.xlapp.Sheets(1), Excel.Worksheet).Activate()
+        fm.PartsShowSheetItem.PerformClick()                ' again: the sheet there is shown
+        Ui.Pump(100)
+        Assert.Equal(sh.Index, CType(fm.xlapp.ActiveSheet, Excel.Worksheet).Index)
+        Assert.Equal(sh.Index, fm.xlapp.Sheets.Count)
         Assert.Empty(Ui.Messages)
     End Sub
 
