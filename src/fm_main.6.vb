@@ -781,9 +781,7 @@ Cancel_catch:
     ''' AutoCheck is off, so the click itself toggles the check, and TopMost follows it.
     ''' </summary>
     Private Sub RB_最前面表示_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles RB_最前面表示.Click
-        ' AutoCheck is off, but Mono's RadioButton toggles Checked itself before Click; while the
-        ' check still equals TopMost, this click has not toggled it yet.
-        If RB_最前面表示.Checked = Me.TopMost Then RB_最前面表示.Checked = Not RB_最前面表示.Checked
+        RB_最前面表示.Checked = Not RB_最前面表示.Checked
         Me.TopMost = RB_最前面表示.Checked
     End Sub
 

@@ -132,7 +132,7 @@ Public Class StartTests
     <Fact>
     Public Sub AlwaysOnTop_EachClickTogglesTheCheckAndTopMost()
         Dim fm = Ui.StartMain()
-        fm.TopMost = fm.RB_最前面表示.Checked           ' as fm_main_Activated leaves it: checked, on top
+        fm.TopMost = True                                ' checked at start; fm_main_Activated puts it on top
         fm.RB_最前面表示.PerformClick()
         Assert.False(fm.RB_最前面表示.Checked)
         Assert.False(fm.TopMost)
