@@ -9,7 +9,7 @@ Public Class CadMenuTests
 
     ''' <summary>Every text of the drawing as "text@x,y".</summary>
     Private Shared Function Texts(doc As Document) As String()
-        Return doc.AllOf(ZwClassType.ZwClassType_Text).Select(Function(p) $"{p.Text}@{p.X1},{p.Y1}").ToArray()
+        Return doc.AllOf(ZwClassType.ZwClassType_Text).Select(Function(p) $"{p.Text}@{Math.Round(p.X1, 6)},{Math.Round(p.Y1, 6)}").ToArray()
     End Function
 
     Private Shared Function Lines(doc As Document) As String()
@@ -116,6 +116,21 @@ Public Class CadMenuTests
     End Sub
 
     <Fact>
+    Public Sub DrawNew_LocalPlane_MovesTurnsAndScalesAroundItsBaseStation()
+        Dim fm = Start(False, False, True, {"P1", 10, 20, 1.5}, {"P2", 30, 20, 2.5})
+        Dim sh As Excel.Worksheet = fm.xlapp.ActiveSheet
+        For Each c In {(1, CObj("P1")), (2, CObj(100)), (3, CObj(200)), (4, CObj(90)), (5, CObj(2))}
+            sh.Cells(4, c.Item1).Value = c.Item2       ' row 4: base station, CAD x, y, angle, scale
+        Next
+        Ui.Pump()
+        fm.cad_dra_new.PerformClick()
+        Ui.Pump(200)
+        ' Survey system: P1 → (20, 10), P2 → (20, 30); P2 - P1 = (0, 20) turned 90° left = (-20, 0), times 2
+        ' = (-40, 0); P1 lands on the CAD point (100, 200), P2 on (60, 200); times 単位 1000.
+        Assert.Equal({"P1@100000,200000", "P2@60000,200000"}, Texts(Cad().ActiveDocument))
+    End Sub
+
+    <Fact>
     Public Sub DrawOld_CalcSystem_NamesOnly_NoLines_IntoTheChosenFile()
         Dim a = TempFile("old.zfd")
         Dim fm = Start(False, False, False, {"P1", 10, 20, 1.5}, {"P2", 30, 40, 2.5})
@@ -141,6 +156,171 @@ Public Class CadMenuTests
         Assert.Equal({"P2@40000,30000", "P3@20000,50000"}, Texts(doc))
         Assert.Equal({"40000,30000", "20000,50000"}, Marks(doc))
         Assert.Equal({"40000,30000-20000,50000"}, Lines(doc))
+    End Sub
+
+    <Fact>
+    Public Sub Capture_NewName_WritesARowAndDrawsItsMark()
+        Dim fm = Start(True, False, True, {"P1", 10, 20, 1.5}, {"P2", 30, 40, 2.5})
+        Dim doc = Ui.NewDrawing(fm)
+        fm.CAD_sz_get.PerformClick()
+        Ui.Pump()
+        Dim f = fm.cad_clip
+        Activate(f)
+        ' No station at drawing (60000, 50000): survey system, sheet x = 50, y = 60.
+        Cad().Click(60000, 50000)
+        Ui.Pump()
+        Assert.Equal("", f.Cb_求点.Text)
+        Assert.Equal("50.0000", f.Lb_To_x.Text)
+        Assert.Equal("60.0000", f.Lb_To_y.Text)
+        Assert.False(f.Bt_取込み.Enabled)
+        TypeEnter(f.Cb_求点, "N1")
+        Assert.True(f.Bt_取込み.Enabled)
+        f.Bt_取込み.PerformClick()
+        Ui.Pump()
+        Dim sh As Excel.Worksheet = fm.xlapp.ActiveSheet
+        ' The new row goes below the last one (rows 7, 8 → 9).
+        Assert.Equal({"N1", "50", "60", "0"}, {1, 2, 3, 4}.Select(Function(c) CStr(sh.Cells(9, c).Value)).ToArray())
+        Assert.Equal(9, XLIdx(sh.Index).ctrl(9))
+        Assert.Equal({"N1@60000,50000"}, Texts(doc))
+        Assert.Equal({"60000,50000"}, Marks(doc))
+    End Sub
+
+    <Fact>
+    Public Sub Capture_ExistingStation_OverwritesZAfterOk()
+        Dim fm = Start(True, False, True, {"P1", 10, 20, 1.5}, {"P2", 30, 40, 2.5})
+        Dim doc = Ui.NewDrawing(fm)
+        fm.CAD_sz_get.PerformClick()
+        Ui.Pump()
+        Dim f = fm.cad_clip
+        Activate(f)
+        Cad().Click(40000, 30000)                   ' P2 (x 30, y 40)
+        Ui.Pump()
+        Assert.Equal("P2", f.Cb_求点.Text)
+        Assert.Equal("2.5000", f.Tb_To_z.Text)
+        TypeEnter(f.Tb_To_z, "7.25")
+        Ui.AnswerMsg(DialogResult.OK)
+        f.Bt_取込み.PerformClick()
+        Ui.Pump()
+        Dim sh As Excel.Worksheet = fm.xlapp.ActiveSheet
+        Assert.Contains("ﾃﾞｰﾀを上書き取込みします。", Ui.Messages)
+        Assert.Equal(7.25, CDbl(sh.Cells(8, 4).Value))
+        Assert.Null(sh.Cells(9, 1).Value)
+    End Sub
+
+    <Fact>
+    Public Sub Capture_DuplicateName_IsRefused()
+        Dim fm = Start(True, False, True, {"P1", 10, 20, 1.5})
+        Ui.NewDrawing(fm)
+        fm.CAD_sz_get.PerformClick()
+        Ui.Pump()
+        Dim f = fm.cad_clip
+        Activate(f)
+        Cad().Click(60000, 50000)
+        Ui.Pump()
+        TypeEnter(f.Cb_求点, "P1")
+        Assert.Equal("同一測点名は" & vbCrLf & "設定できません。", f.Lb_Msg.Text)
+        Assert.Equal("", f.Cb_求点.Text)
+        Assert.False(f.Bt_取込み.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub SlopeDistance_DrawsTheLabelAlongTheBaseLine_CancelRemovesIt()
+        Dim fm = Start(True, False, True, {"P1", 0, 0, 10}, {"P2", 0, 3, 14})
+        Dim doc = Ui.NewDrawing(fm)
+        fm.CAD_Slen_Draw.PerformClick()
+        Ui.Pump()
+        Dim f = fm.SLenDra
+        Activate(f)
+        Cad().DoubleClick(0, 0)                     ' base 1: P1
+        Ui.Pump()
+        Cad().DoubleClick(3000, 0)                  ' base 2: P2 (sheet y 3 → drawing x 3000)
+        Ui.Pump()
+        Assert.Equal({"P1", "P2"}, {f.Cb_基点１.Text, f.Cb_基点２.Text})
+        Cad().Click(1500, 0)                        ' on the base line
+        Ui.Pump()
+        ' Distance 3, height 14 - 10 = 4: slope distance √(9 + 16) = 5, grade 4 / 3 = 133.3333 %.
+        Assert.Equal("3.0000", f.Lbb_距離.Text)
+        Assert.Equal("5.0000", f.Lbb_斜距離.Text)
+        Assert.Equal("133.3333", f.Lbb_勾配.Text)
+        Assert.Equal("基点間を直線として計算しています。", f.CommentLabel.Text)
+        Dim t = Assert.Single(doc.AllOf(ZwClassType.ZwClassType_Text))
+        Assert.Equal("5.0000@1500,0", $"{t.Text}@{t.X1},{t.Y1}")
+        Assert.Equal(0, t.Angle)
+        f.CancelButton.PerformClick()
+        Ui.Pump()
+        Assert.Empty(doc.AllOf(ZwClassType.ZwClassType_Text))
+        Assert.Same(t.Group, doc.Removed.Last())
+    End Sub
+
+    <Fact>
+    Public Sub SlopeDistance_SameBaseTwice_IsRefused()
+        Dim fm = Start(True, False, True, {"P1", 0, 0, 10}, {"P2", 0, 3, 14})
+        Ui.NewDrawing(fm)
+        fm.CAD_Slen_Draw.PerformClick()
+        Ui.Pump()
+        Dim f = fm.SLenDra
+        Activate(f)
+        Cad().DoubleClick(0, 0)
+        Ui.Pump()
+        Cad().DoubleClick(0, 0)
+        Ui.Pump()
+        Assert.Equal("基点１と同一点は選べません。OK?", f.Lb_Msg.Text)
+        Assert.Equal("", f.Cb_基点２.Text)
+    End Sub
+
+    <Fact>
+    Public Sub ContinuousLine_LineThenArc_CancelRemovesTheLastSegment_ConfirmGroupsThem()
+        Dim fm = Start(True, False, True, {"P1", 0, 0, 10})
+        Dim doc = Ui.NewDrawing(fm)
+        fm.CAD_LC_Draw.PerformClick()
+        Ui.Pump()
+        Dim f = fm.LCDraw
+        Activate(f)
+        For Each p In {(0, 0), (10000, 0), (10000, 10000)}
+            Cad().Click(p.Item1, p.Item2)
+            Ui.Pump()
+        Next
+        ' 直単 (the default): a line, then an arc leaving it tangentially: centre (10000, 5000), r 5000.
+        Assert.Equal({"0,0-10000,0"}, Lines(doc))
+        Dim arc = Assert.Single(doc.AllOf(ZwClassType.ZwClassType_Arc))
+        Assert.Equal({10000.0, 5000, 5000}, {arc.X1, arc.Y1, arc.Radius})
+        Assert.Equal({270.0, 450}, {arc.StartAngle, arc.EndAngle})   ' counter-clockwise from the line's end, bulging east
+        f.連続線_NG.PerformClick()
+        Ui.Pump()
+        Assert.Empty(doc.AllOf(ZwClassType.ZwClassType_Arc))
+        Assert.Equal({"0,0-10000,0"}, Lines(doc))
+        Cad().Click(20000, 0)
+        Ui.Pump()
+        f.Bt_Draw.PerformClick()
+        Ui.Pump()
+        ' The fourth point continues straight on; 確定 packs both segments into one group.
+        Assert.Equal({"0,0-10000,0", "10000,0-20000,0"}, Lines(doc))
+        Dim top = doc.AllOf(ZwClassType.ZwClassType_Line).Select(Function(l) If(l.Group.Group, l.Group)).Distinct()
+        Assert.Single(top)
+        Assert.Equal(1, f.InpStep)
+    End Sub
+
+    <Fact>
+    Public Sub ContinuousLine_EndAsksThenRemovesWhatWasNotConfirmed()
+        Dim fm = Start(True, False, True, {"P1", 0, 0, 10})
+        Dim doc = Ui.NewDrawing(fm)
+        fm.CAD_LC_Draw.PerformClick()
+        Ui.Pump()
+        Dim f = fm.LCDraw
+        Activate(f)
+        Cad().Click(0, 0) : Ui.Pump()
+        Cad().Click(10000, 0) : Ui.Pump()
+        Assert.Single(Lines(doc))
+        f.Bt_中止.PerformClick()
+        Ui.Pump()
+        Assert.StartsWith("破棄終了します。OK?", f.Lb_Msg.Text)
+        Assert.Single(Lines(doc))
+        ClickLabel(f.Lb_Msg)                        ' the user confirms by clicking the message
+        Assert.Empty(Lines(doc))
+        Assert.True(fm.Visible)
+        Activate(fm)
+        Assert.Null(fm.LCDraw)
+        Assert.True(f.IsDisposed)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
