@@ -224,6 +224,40 @@ Public Class CadMenuTests
     End Sub
 
     <Fact>
+    Public Sub Capture_FromRouteCalculation_WritesIPPoints_RefusingDuplicateNamesAndPoints()
+        Dim fm = Start(True, False, True, {"P1", 10, 20, 1.5})
+        Ui.NewDrawing(fm)
+        fm.xl_make_Line_sheet.PerformClick()
+        Ui.Pump(100)
+        Dim rs As Excel.Worksheet = fm.xlapp.ActiveSheet
+        rs.Range("A6").Value = "BP" : rs.Range("B6").Value = 0 : rs.Range("C6").Value = 0
+        Ui.Pump()
+        fm.M_Calc_路線計算.PerformClick()
+        Ui.Pump(200)
+        fm.RouteCalc.Lb_Msg_Click(Nothing, Nothing)
+        fm.RouteCalc.Bt_IPGet.PerformClick()         ' 路線計算 closes and asks for IP points
+        Ui.Pump()
+        Activate(fm)
+        Dim f = fm.cad_clip
+        Activate(f)
+        Cad().Click(30000, 40000)                   ' survey system: sheet x 40, y 30
+        Ui.Pump()
+        TypeEnter(f.Cb_求点, "BP")
+        Assert.Equal("同一IP点名は" & vbCrLf & "設定できません。", f.Lb_Msg.Text)
+        TypeEnter(f.Cb_求点, "IP1")
+        f.Bt_取込み.PerformClick()
+        Ui.Pump()
+        Assert.Equal({"IP1", "40", "30"}, {1, 2, 3}.Select(Function(c) CStr(rs.Cells(7, c).Value)).ToArray())
+        Cad().Click(30000, 40000)                   ' the same point again, under another name
+        Ui.Pump()
+        TypeEnter(f.Cb_求点, "IP2")
+        f.Bt_取込み.PerformClick()
+        Ui.Pump()
+        Assert.Equal("同一IP点は" & vbCrLf & "取り込めません。", f.Lb_Msg.Text)
+        Assert.Null(rs.Cells(8, 1).Value)
+    End Sub
+
+    <Fact>
     Public Sub SlopeDistance_DrawsTheLabelAlongTheBaseLine_CancelRemovesIt()
         Dim fm = Start(True, False, True, {"P1", 0, 0, 10}, {"P2", 0, 3, 14})
         Dim doc = Ui.NewDrawing(fm)
@@ -325,5 +359,7 @@ Public Class CadMenuTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Ui.Cleanup()
+        LineIPGetFlg = 処理種別.処理無              ' as a new program run starts (a pickup may be left open)
+        IPGetLineShtId = -9 : IPGetSftId = -9
     End Sub
 End Class
