@@ -183,6 +183,11 @@ Public Class CadMenuTests
         Assert.Equal(9, XLIdx(sh.Index).ctrl(9))
         Assert.Equal({"N1@60000,50000"}, Texts(doc))
         Assert.Equal({"60000,50000"}, Marks(doc))
+        f.Bt_中止.PerformClick()                     ' 中止: the tool lets go, the menu comes back and disposes the dialog
+        Assert.True(fm.Visible)
+        Activate(fm)
+        Assert.Null(fm.cad_clip)
+        Assert.True(f.IsDisposed)
     End Sub
 
     <Fact>
@@ -284,6 +289,16 @@ Public Class CadMenuTests
         Ui.Pump()
         Assert.Empty(doc.AllOf(ZwClassType.ZwClassType_Text))
         Assert.Same(t.Group, doc.Removed.Last())
+        ' Off the line, at drawing (1500, 1000): the circle through (0,0), (1500,1000), (3000,0) has its centre
+        ' at (1500, -625), r 1625; the arc spans 2·atan(1500/625) = 134.76° → 3.8220, slope √(3.822² + 4²) = 5.5324,
+        ' written level (the arc's tangent at its top).
+        Cad().Click(1500, 1000)
+        Ui.Pump()
+        Assert.Equal("3.8220", f.Lbb_距離.Text)
+        Assert.Equal("基点間を単曲線として計算しています。", f.CommentLabel.Text)
+        t = Assert.Single(doc.AllOf(ZwClassType.ZwClassType_Text))
+        Assert.Equal("5.5324@1500,1000", $"{t.Text}@{t.X1},{t.Y1}")
+        Assert.Equal(0, t.Angle, 6)
     End Sub
 
     <Fact>
@@ -300,6 +315,23 @@ Public Class CadMenuTests
         Ui.Pump()
         Assert.Equal("基点１と同一点は選べません。OK?", f.Lb_Msg.Text)
         Assert.Equal("", f.Cb_基点２.Text)
+    End Sub
+
+    <Fact>
+    Public Sub Dialog_WithTheDrawingClosed_SendsTheUserBackToTheMenu()
+        Dim fm = Start(True, False, True, {"P1", 0, 0, 10})
+        Dim doc = Ui.NewDrawing(fm)
+        fm.CAD_Slen_Draw.PerformClick()
+        Ui.Pump()
+        Dim f = fm.SLenDra
+        Activate(f)
+        Assert.True(f.CadConnected)
+        doc.UserClose()                             ' the user closes the drawing in the CAD
+        Ui.Pump()
+        Assert.Equal(-9, runapp.cddoc)
+        Activate(f)
+        Assert.False(f.CadConnected)
+        Assert.True(fm.Visible)
     End Sub
 
     <Fact>
