@@ -1,0 +1,100 @@
+' The 計算 menu's jobs (issue 11): points computed from stations picked in the drawing (the CAD
+' stand-in's user side), written to the data sheet and marked in the drawing.
+Imports System.Reflection
+Imports zwDrawCAD
+
+Public Class CalcMenuTests
+    Implements IDisposable
+
+    ' A data book with the stations typed from row 7, drawn into a new drawing (CAD > new drawing).
+    Private Function Begin(ParamArray rows As Object()()) As fm_main
+        Dim fm = Ui.StartMain()
+        Ui.NewBook(fm)
+        Ui.TypeRows(fm, rows)
+        fm.cad_dra_new.PerformClick()
+        Ui.Pump(100)
+        Return fm
+    End Function
+
+    Private ReadOnly Property Doc As Document
+        Get
+            Return Application.Current.ActiveDocument
+        End Get
+    End Property
+
+    ' Where the drawing shows a sheet point: the label drawn for the station, or sheet (x, y) itself
+    ' (the drawing swaps x and y and is in millimetres: 1000 to the metre).
+    Private Function At(name As String) As Double()
+        Dim t = Doc.AllOf(ZwClassType.ZwClassType_Text).First(Function(p) p.Text = name OrElse p.Text.StartsWith(name & " "))
+        Return {t.X1, t.Y1}
+    End Function
+    Private Function At(x As Double, y As Double) As Double()
+        Return {y * 1000, x * 1000}
+    End Function
+
+    ' The user brings the form to the front (no window manager raises Activated here).
+    Private Sub Front(f As Form)
+        GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {EventArgs.Empty})
+        Ui.Pump()
+    End Sub
+
+    Private Sub DoubleClick(p As Double())
+        Application.Current.DoubleClick(p(0), p(1))
+        Ui.Pump()
+    End Sub
+    Private Sub Click(p As Double())
+        Application.Current.Click(p(0), p(1))
+        Ui.Pump()
+    End Sub
+
+    ' The user types text into a field of a form and presses Enter.
+    Private Sub Type(c As Control, text As String)
+        c.Text = text
+        c.GetType().GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New KeyPressEventArgs(ChrW(13))})
+        Ui.Pump()
+    End Sub
+
+    ' The row of the sheet: name, x, y, z.
+    Private Function Row(fm As fm_main, r As Integer) As Object()
+        Dim sh As Excel.Worksheet = fm.xlapp.ActiveSheet
+        Return {sh.Cells(r, 1).Value, CDbl(sh.Cells(r, 2).Value), CDbl(sh.Cells(r, 3).Value), CDbl(sh.Cells(r, 4).Value)}
+    End Function
+
+    Private Sub AssertRow(fm As fm_main, r As Integer, name As String, x As Double, y As Double, z As Double)
+        Dim v = Row(fm, r)
+        Assert.Equal(name, CStr(v(0)))
+        Assert.Equal(x, CDbl(v(1)), 3)
+        Assert.Equal(y, CDbl(v(2)), 3)
+        Assert.Equal(z, CDbl(v(3)), 3)
+    End Sub
+
+    ' The station's mark drawn at sheet (x, y).
+    Private Sub AssertMark(x As Double, y As Double)
+        Dim p = At(x, y)
+        Assert.Contains(Doc.AllOf(ZwClassType.ZwClassType_Mark), Function(m) Math.Abs(m.X1 - p(0)) < 1 AndAlso Math.Abs(m.Y1 - p(1)) < 1)
+    End Sub
+
+    <Fact>
+    Public Sub FromOnePoint_SlopeGivesZ_NewRowAndMark()
+        Dim fm = Begin({"A", 100, 200, 10}, {"B", 130, 240, 12})
+        fm.M_Calc_1標高.PerformClick()
+        Ui.Pump()
+        Dim f = fm.Z1calc
+        Front(f)
+        DoubleClick(At("A"))
+        Click(At(106, 208))                 ' distance from A: √(6² + 8²) = 10
+        Assert.Equal(10, CDbl(f.Tb_距離.Text), 3)
+        Type(f.Cb_求点, "P1")
+        Type(f.Tb_勾配, "5")                ' z = 10 + 5 / 100 × 10 = 10.5
+        Assert.Equal(10.5, CDbl(f.ToZTextBox.Text), 3)
+        f.Bt_新取込み.PerformClick()
+        Ui.Pump()
+        AssertRow(fm, 9, "P1", 106, 208, 10.5)
+        AssertMark(106, 208)
+        Assert.Empty(Ui.Messages)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ui.Cleanup()
+    End Sub
+End Class
