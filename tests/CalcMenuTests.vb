@@ -10,6 +10,8 @@ Public Class CalcMenuTests
     Private Function Begin(ParamArray rows As Object()()) As fm_main
         Dim fm = Ui.StartMain()
         Ui.NewBook(fm)
+        fm.CadPointSearchItem.PerformClick()    ' survey coordinates: x north (drawing y), y east (drawing x)
+        fm.cad_p_sk_ZOF.PerformClick()          ' stations drawn with their names
         Ui.TypeRows(fm, rows)
         fm.cad_dra_new.PerformClick()
         Ui.Pump(100)
@@ -23,13 +25,13 @@ Public Class CalcMenuTests
     End Property
 
     ' Where the drawing shows a sheet point: the label drawn for the station, or sheet (x, y) itself
-    ' (the drawing swaps x and y and is in millimetres: 1000 to the metre).
+    ' (survey coordinates swap x and y in the drawing, scaled by the drawing unit).
     Private Function At(name As String) As Double()
         Dim t = Doc.AllOf(ZwClassType.ZwClassType_Text).First(Function(p) p.Text = name OrElse p.Text.StartsWith(name & " "))
         Return {t.X1, t.Y1}
     End Function
     Private Function At(x As Double, y As Double) As Double()
-        Return {y * 1000, x * 1000}
+        Return {y * 初期設定.CadParameters.単位, x * 初期設定.CadParameters.単位}
     End Function
 
     ' The user brings the form to the front (no window manager raises Activated here).
@@ -92,6 +94,90 @@ Public Class CalcMenuTests
         AssertRow(fm, 9, "P1", 106, 208, 10.5)
         AssertMark(106, 208)
         Assert.Empty(Ui.Messages)
+    End Sub
+
+    <Fact>
+    Public Sub FromTwoPoints_StraightLine_ZInterpolatedPlusHeight()
+        Dim fm = Begin({"A", 100, 200, 10}, {"B", 130, 240, 12})
+        fm.M_Calc_2標高.PerformClick()
+        Ui.Pump()
+        Dim f = fm.Z2calc
+        Front(f)
+        DoubleClick(At("A"))
+        DoubleClick(At("B"))
+        Click(At(115, 220))                 ' half way: 25 of the 50 from A to B
+        Type(f.Cb_求点, "P2")
+        Type(f.Tb_比高, "0.5")             ' z = 10 + (12 - 10) / 50 × 25 + 0.5 = 11.5
+        Assert.Equal(11.5, CDbl(f.Lb_To_z.Text), 3)
+        f.Bt_新取込み.PerformClick()
+        Ui.Pump()
+        AssertRow(fm, 9, "P2", 115, 220, 11.5)
+        AssertMark(115, 220)
+    End Sub
+
+    <Fact>
+    Public Sub FromTwoPoints_SameBaseTwice_IsRefused()
+        Dim fm = Begin({"A", 100, 200, 10}, {"B", 130, 240, 12})
+        fm.M_Calc_2標高.PerformClick()
+        Ui.Pump()
+        Dim f = fm.Z2calc
+        Front(f)
+        DoubleClick(At("A"))
+        DoubleClick(At("A"))
+        Assert.Equal("基点１と同一点は選べません。OK?", f.Lb_Msg.Text)
+        Assert.Equal("", f.Cb_基点２.Text)
+    End Sub
+
+    <Fact>
+    Public Sub FromThreePoints_Plane_ZPlusHeight()
+        ' The plane z = 10 + 0.1 (x - 100) + 0.05 (y - 200).
+        Dim fm = Begin({"A", 100, 200, 10}, {"B", 120, 200, 12}, {"C", 100, 240, 12})
+        fm.M_Calc_3標高.PerformClick()
+        Ui.Pump()
+        Dim f = fm.Z3calc
+        Front(f)
+        DoubleClick(At("A"))
+        DoubleClick(At("B"))
+        DoubleClick(At("C"))
+        Click(At(110, 220))
+        Type(f.Cb_求点, "P3")
+        Type(f.Tb_比高, "0.5")             ' z = 10 + 1 + 1 + 0.5 = 12.5
+        f.Bt_新取込み.PerformClick()
+        Ui.Pump()
+        AssertRow(fm, 10, "P3", 110, 220, 12.5)
+        AssertMark(110, 220)
+    End Sub
+
+    <Fact>
+    Public Sub FromThreePoints_CollinearBases_AreRefused()
+        Dim fm = Begin({"A", 100, 200, 10}, {"B", 120, 200, 12}, {"D", 140, 200, 14})
+        fm.M_Calc_3標高.PerformClick()
+        Ui.Pump()
+        Dim f = fm.Z3calc
+        Front(f)
+        DoubleClick(At("A"))
+        DoubleClick(At("B"))
+        DoubleClick(At("D"))
+        Assert.Equal("同一直線上の点は選べません。OK?", f.Lb_Msg.Text)
+    End Sub
+
+    <Fact>
+    Public Sub FromOnePointAndDirection_RunFromSlopeAndHeight()
+        Dim fm = Begin({"A", 100, 200, 10}, {"B", 130, 240, 12})
+        fm.M_Calc_1座標.PerformClick()
+        Ui.Pump()
+        Dim f = fm.OnePointDirectionForm
+        Front(f)
+        DoubleClick(At("A"))
+        Type(f.Tb_勾配, "15")
+        Type(f.Tb_比高, "2")               ' slope distance 2 × √(1 + 1.5²)
+        Assert.Equal(2 * Math.Sqrt(1 + 1.5 ^ 2), CDbl(f.Tb_斜距離.Text), 3)
+        Click(At(106, 208))                 ' direction (0.6, 0.8) from A; run = 15 / 10 × 2 = 3, z = 10 + 2
+        Type(f.Cb_求点, "P5")
+        f.Bt_新取込み.PerformClick()
+        Ui.Pump()
+        AssertRow(fm, 9, "P5", 101.8, 202.4, 12)
+        AssertMark(101.8, 202.4)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
