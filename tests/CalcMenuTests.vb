@@ -180,6 +180,25 @@ Public Class CalcMenuTests
         AssertMark(101.8, 202.4)
     End Sub
 
+    <Fact>
+    Public Sub NewPointFromKnownPoints_DistanceOnTheStraight_AlignmentDrawn()
+        Dim fm = Begin({"A", 100, 200, 10}, {"B", 130, 240, 12})
+        fm.M_Calc_新点.PerformClick()
+        Ui.Pump()
+        Dim f = fm.KnownPointForm
+        Front(f)
+        DoubleClick(At("A"))
+        DoubleClick(At("B"))
+        Dim a = At(100, 200), b = At(130, 240)
+        Assert.Contains(Doc.AllOf(ZwClassType.ZwClassType_Line), Function(l) Math.Abs(l.X1 - a(0)) < 1 AndAlso Math.Abs(l.Y1 - a(1)) < 1 AndAlso Math.Abs(l.X2 - b(0)) < 1 AndAlso Math.Abs(l.Y2 - b(1)) < 1)
+        Type(f.Tb_距離, "10")               ' from B on along A→B (0.6, 0.8): (136, 248); grade 2 / 50: z = 12 + 0.04 × 10
+        Type(f.Cb_求点, "P6")
+        f.Bt_新取込み.PerformClick()
+        Ui.Pump()
+        AssertRow(fm, 9, "P6", 136, 248, 12.4)
+        AssertMark(136, 248)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Ui.Cleanup()
     End Sub
