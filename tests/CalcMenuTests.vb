@@ -199,6 +199,46 @@ Public Class CalcMenuTests
         AssertMark(136, 248)
     End Sub
 
+    <Fact>
+    Public Sub HeronTyped_TwoClicksAndTwoSides_TriangleAreaToNewSheet()
+        Dim fm = Begin({"A", 100, 200, 10}, {"B", 130, 240, 12})
+        fm.M_Calc_He_New.PerformClick()
+        Ui.Pump()
+        Dim f = fm.HeronNewPointForm
+        Front(f)
+        Click(At(100, 200))
+        Type(f.Tb_辺長0, "30")
+        Click(At(130, 240))
+        Type(f.Tb_辺長1, "40")              ' P0 P1 is 50: a right angle at P2, area 30 × 40 / 2 = 600
+        f.CancelButton.PerformClick()         ' the other crossing of the circles: (91.6, 228.8) gives way to (130, 200)
+        Ui.Pump()
+        f.OkButton.PerformClick()
+        Ui.Pump()
+        Assert.Equal(1, f.workTable.Rows.Count)
+        Assert.Equal(600, CDbl(f.Calc_AllArea.Text), 3)
+        Dim p1 = At(130, 240), p2 = At(130, 200)
+        Assert.Contains(Doc.AllOf(ZwClassType.ZwClassType_Line), Function(l) Math.Abs(l.X1 - p2(0)) < 1 AndAlso Math.Abs(l.Y1 - p2(1)) < 1 AndAlso Math.Abs(l.X2 - p1(0)) < 1 AndAlso Math.Abs(l.Y2 - p1(1)) < 1)
+        f.Menu_Calc_Get.PerformClick()          ' 取込終了: the table goes to a new sheet
+        Ui.Pump()
+        Dim sh As Excel.Worksheet = fm.xlapp.ActiveSheet
+        Assert.Equal("面積", CStr(sh.Cells(1, 6).Value))
+        Assert.Equal(New Double() {1, 50, 40, 30, 60, 600, 1, 2, 3}, Enumerable.Range(1, 9).Select(Function(col) CDbl(sh.Cells(2, col).Value)).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub HeronTyped_SecondPointOnTheFirst_IsRefused()
+        Dim fm = Begin({"A", 100, 200, 10})
+        fm.M_Calc_He_New.PerformClick()
+        Ui.Pump()
+        Dim f = fm.HeronNewPointForm
+        Front(f)
+        Click(At(100, 200))
+        Type(f.Tb_辺長0, "30")
+        Click(At(100, 200))
+        Assert.Equal("1点目と同じ点は選べません。OK?", f.Lb_Msg.Text)
+        Assert.Equal("", f.Lb_P1.Text)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Ui.Cleanup()
     End Sub
