@@ -239,6 +239,33 @@ Public Class CalcMenuTests
         Assert.Equal("", f.Lb_P1.Text)
     End Sub
 
+    <Fact>
+    Public Sub HeronClicked_ThreeClicksThenAFourthChains_TotalAreaToNewSheet()
+        Dim fm = Begin({"A", 100, 200, 10})
+        fm.M_Calc_He_NewC.PerformClick()
+        Ui.Pump()
+        Dim f = fm.HNewCcalc
+        Front(f)
+        Click(At(100, 200))
+        Click(At(130, 240))
+        Click(At(130, 200))                 ' right angle at (130, 200): 40 × 30 / 2 = 600
+        f.OkButton.PerformClick()
+        Ui.Pump()
+        Click(At(100, 240))                 ' the next triangle on an edge of the first: 30 × 40 / 2 = 600 again
+        f.OkButton.PerformClick()
+        Ui.Pump()
+        Assert.Equal(2, f.workTable.Rows.Count)
+        Assert.Equal(1200, CDbl(f.Calc_AllArea.Text), 3)
+        ' drawn: the first triangle's 3 sides and the second's 2 new ones, the triangles' numbers
+        Assert.Equal(5, Doc.AllOf(ZwClassType.ZwClassType_Line).Count)
+        Assert.Equal({"1", "2"}, Doc.AllOf(ZwClassType.ZwClassType_Balloon).Select(Function(b) b.Text).ToArray())
+        f.Menu_Calc_Get.PerformClick()
+        Ui.Pump()
+        Dim sh As Excel.Worksheet = fm.xlapp.ActiveSheet
+        Assert.Equal(600, CDbl(sh.Cells(2, 6).Value), 3)
+        Assert.Equal(600, CDbl(sh.Cells(3, 6).Value), 3)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Ui.Cleanup()
     End Sub
