@@ -8,7 +8,12 @@ Public Class CalcMenuTests
 
     ' A data book with the stations typed from row 7, drawn into a new drawing (CAD > new drawing).
     Private Function Begin(ParamArray rows As Object()()) As fm_main
+        Return Begin(False, rows)
+    End Function
+    ' licence: the jobs of the trial/full licence are enabled (the test begins behind the key check).
+    Private Function Begin(licence As Boolean, ParamArray rows As Object()()) As fm_main
         Dim fm = Ui.StartMain()
+        If licence Then 初期設定.FullFLg = 定数.Temp
         Ui.NewBook(fm)
         fm.CadPointSearchItem.PerformClick()    ' survey coordinates: x north (drawing y), y east (drawing x)
         fm.cad_p_sk_ZOF.PerformClick()          ' stations drawn with their names
@@ -264,6 +269,29 @@ Public Class CalcMenuTests
         Dim sh As Excel.Worksheet = fm.xlapp.ActiveSheet
         Assert.Equal(600, CDbl(sh.Cells(2, 6).Value), 3)
         Assert.Equal(600, CDbl(sh.Cells(3, 6).Value), 3)
+    End Sub
+
+    <Fact>
+    Public Sub FromThreePointsVerticalCurve_EvenGrade_ZPlusHeight()
+        ' The three bases on one line, on one grade of 2 in 50: the profile through them is that grade.
+        Dim fm = Begin(True, {"A", 100, 200, 10}, {"B", 130, 240, 12}, {"C", 160, 280, 14})
+        Assert.True(fm.M_Calc_3Ver.Enabled)
+        fm.M_Calc_3Ver.PerformClick()
+        Ui.Pump()
+        Dim f = fm.Z3calcVer
+        Front(f)
+        DoubleClick(At("A"))
+        DoubleClick(At("B"))
+        DoubleClick(At("C"))
+        Dim lines = Doc.AllOf(ZwClassType.ZwClassType_Line).Count
+        Click(At(115, 220))                 ' 25 from A: z = 10 + 2 / 50 × 25 = 11
+        Assert.True(Doc.AllOf(ZwClassType.ZwClassType_Line).Count > lines)     ' the helper line
+        Type(f.Cb_求点, "P4")
+        Type(f.Tb_比高, "0.5")
+        f.Bt_新取込み.PerformClick()
+        Ui.Pump()
+        AssertRow(fm, 10, "P4", 115, 220, 11.5)
+        AssertMark(115, 220)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
