@@ -294,6 +294,31 @@ Public Class CalcMenuTests
         AssertMark(115, 220)
     End Sub
 
+    <Fact>
+    Public Sub FromCrossSection_TwoSectionPointsNamed_TargetOnTheSection()
+        ' The section from L to R drawn at 1 : 1 in millimetres, across by height: L at (0, 10000),
+        ' R 20 m across and 2 m up at (20000, 12000), as long as L R in space: √(20² + 2²).
+        Dim fm = Begin(True, {"L", 100, 200, 10}, {"R", 100, 220, 12})
+        Assert.True(fm.M_Calc_D座標.Enabled)
+        fm.M_Calc_D座標.PerformClick()
+        Ui.Pump()
+        Dim f = fm.CrossSectionCalcForm
+        Front(f)
+        DoubleClick({0, 10000})
+        Type(f.Cb_基点１, "L")
+        DoubleClick({20000, 12000})
+        Type(f.Cb_基点２, "R")
+        Assert.False(f.Lb_Msg.Visible)
+        Click({5000, 13000})                ' 5 m across from L towards R, 3 m above L: (100, 205), z 13
+        Type(f.Cb_求点, "P10")
+        f.Bt_新取込み.PerformClick()
+        Ui.Pump()
+        AssertRow(fm, 9, "P10", 100, 205, 13)
+        Dim t = Doc.AllOf(ZwClassType.ZwClassType_Text).Last()
+        Assert.Equal({"P10", "5000", "13000"}, {t.Text, CStr(t.X1), CStr(t.Y1)})
+        Assert.Contains(t.Group.Items, Function(m) m.ClassType = ZwClassType.ZwClassType_Mark AndAlso m.X1 = 5000 AndAlso m.Y1 = 13000)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Ui.Cleanup()
     End Sub
