@@ -319,6 +319,60 @@ Public Class CalcMenuTests
         Assert.Contains(t.Group.Items, Function(m) m.ClassType = ZwClassType.ZwClassType_Mark AndAlso m.X1 = 5000 AndAlso m.Y1 = 13000)
     End Sub
 
+    <Fact>
+    Public Sub HeronFromKnownPoints_TwoTriangles_LayoutDrawn_RowDeleted()
+        ' one height, so the areas are the same with or without z
+        Dim fm = Begin(True, {"A", 100, 200, 10}, {"B", 130, 240, 10}, {"C", 130, 200, 10}, {"D", 100, 240, 10})
+        Assert.True(fm.M_Calc_He.Enabled)
+        fm.M_Calc_He.PerformClick()
+        Ui.Pump()
+        Dim f = fm.HeronForm
+        Front(f)
+        Click(At("A"))
+        Click(At("B"))
+        Click(At("C"))                      ' right angle at C: 40 × 30 / 2 = 600
+        f.OkButton.PerformClick()
+        Ui.Pump()
+        Click(At("D"))                      ' the next triangle on an edge of the first: 600 again
+        f.OkButton.PerformClick()
+        Ui.Pump()
+        Assert.Equal(2, f.workTable.Rows.Count)
+        Assert.Equal(1200, CDbl(f.Calc_AllArea.Text), 3)
+        Dim lines = Doc.AllOf(ZwClassType.ZwClassType_Line).Count
+        f.Bt_ten_OUT.PerformClick()             ' 展開図出力 at a clicked point
+        Ui.Pump()
+        Click(At(0, 0))
+        Assert.Equal(lines + 5, Doc.AllOf(ZwClassType.ZwClassType_Line).Count)
+        f.M_Sten_Del.PerformClick()             ' the first row (the grid's row 0) is deleted
+        Ui.Pump()
+        f.H_Row_Ope.Bt_OK.PerformClick()
+        Ui.Pump()
+        Assert.Equal(1, f.workTable.Rows.Count)
+        Assert.Equal(600, CDbl(f.Calc_AllArea.Text), 3)
+        f.Menu_Calc_Get.PerformClick()
+        Ui.Pump()
+        Dim sh As Excel.Worksheet = fm.xlapp.ActiveSheet
+        Assert.Equal({2.0, 600.0}, {CDbl(sh.Cells(2, 1).Value), CDbl(sh.Cells(2, 6).Value)})   ' the second triangle left
+    End Sub
+
+    <Fact>
+    Public Sub FromOnePoint_EmptyZ_IsRefusedAndPutBack()
+        Dim fm = Begin({"A", 100, 200, 10})
+        fm.M_Calc_1標高.PerformClick()
+        Ui.Pump()
+        Dim f = fm.Z1calc
+        Front(f)
+        DoubleClick(At("A"))
+        Click(At(106, 208))
+        Type(f.Cb_求点, "P1")
+        Type(f.Tb_勾配, "5")
+        f.ToZTextBox.Focus()                ' the z it had is kept
+        Ui.Pump()
+        Type(f.ToZTextBox, "")
+        Assert.Equal("zの入力に誤りがあります。OK?", f.Lb_Msg.Text)
+        Assert.Equal(10.5, CDbl(f.ToZTextBox.Text), 3)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Ui.Cleanup()
     End Sub
