@@ -373,6 +373,27 @@ Public Class CalcMenuTests
         Assert.Equal(10.5, CDbl(f.ToZTextBox.Text), 3)
     End Sub
 
+    <Fact>
+    Public Sub FromOnePoint_OnAStation_OverwritesItsZAfterAsking()
+        Dim fm = Begin({"A", 100, 200, 10}, {"B", 130, 240, 12})
+        fm.M_Calc_1標高.PerformClick()
+        Ui.Pump()
+        Dim f = fm.Z1calc
+        Front(f)
+        DoubleClick(At("A"))
+        Click(At("B"))                      ' 50 from A
+        f.Cb_求点.SelectedIndex = 1          ' the user picks B in the list (0 is the bare clicked point)
+        Ui.Pump()
+        Type(f.Tb_勾配, "10")               ' z = 10 + 10 / 100 × 50 = 15
+        Assert.False(f.Bt_新取込み.Enabled)
+        Ui.AnswerMsg(DialogResult.OK)
+        f.Bt_上取込み.PerformClick()
+        Ui.Pump()
+        Assert.Equal({"ﾃﾞｰﾀを上書き取込みします。"}, Ui.Messages)
+        AssertRow(fm, 8, "B", 130, 240, 15)
+        Assert.Null(CType(fm.xlapp.ActiveSheet, Excel.Worksheet).Cells(9, 1).Value)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Ui.Cleanup()
     End Sub
