@@ -394,6 +394,22 @@ Public Class CalcMenuTests
         Assert.Null(CType(fm.xlapp.ActiveSheet, Excel.Worksheet).Cells(9, 1).Value)
     End Sub
 
+    <Fact>
+    Public Sub FromTwoPoints_OnTheArc_ZByArcLength()
+        ' A and B a quarter circle apart on the circle of radius 50 about (100, 200); the target half way round.
+        Dim fm = Begin({"A", 150, 200, 10}, {"B", 100, 250, 12})
+        fm.M_Calc_2標高.PerformClick()
+        Ui.Pump()
+        Dim f = fm.Z2calc
+        Front(f)
+        DoubleClick(At("A"))
+        DoubleClick(At("B"))
+        Dim h = 50 * Math.Sqrt(0.5)
+        Click(At(100 + h, 200 + h))
+        Assert.False(f.Rb_直線.Checked)
+        Assert.Equal(11, CDbl(f.Lb_To_z.Text), 3)       ' half the arc: z = 10 + (12 - 10) / 2
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Ui.Cleanup()
     End Sub
