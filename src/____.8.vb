@@ -346,8 +346,8 @@ Partial Public Class 路線計算
             With DGView
                 ' The old source is disposed and replaced with a new empty one, so the grid shows
                 ' no rows.
-                Dim a0 As BindingSource = CType(.DataSource, BindingSource) : a0.Dispose()
-                .DataSource = New BindingSource
+                Dim a0 As BindingSource = CType(.DataSource, BindingSource)
+                .DataSource = New BindingSource(a0.DataSource, Nothing) : a0.Dispose()
             End With
         Catch ex As Exception
             Line_Lb_Msg(ex.Message & " " & "DGView_Clear_one", MessageControl.異常ｴﾗｰ)
@@ -359,25 +359,25 @@ Partial Public Class 路線計算
             ' them.
             If Pat = Operation.ALL Then
                 With DGView_線形
-                    Dim a1 As BindingSource = CType(.DataSource, BindingSource) : a1.Dispose()
-                    .DataSource = New BindingSource
+                    Dim a1 As BindingSource = CType(.DataSource, BindingSource)
+                    .DataSource = New BindingSource(a1.DataSource, Nothing) : a1.Dispose()
                 End With
                 With BrakeGrid
-                    Dim a6 As BindingSource = CType(.DataSource, BindingSource) : a6.Dispose()
-                    .DataSource = New BindingSource
+                    Dim a6 As BindingSource = CType(.DataSource, BindingSource)
+                    .DataSource = New BindingSource(a6.DataSource, Nothing) : a6.Dispose()
                 End With
             End If
             With DGView_任意
-                Dim a2 As BindingSource = CType(.DataSource, BindingSource) : a2.Dispose()
-                .DataSource = New BindingSource
+                Dim a2 As BindingSource = CType(.DataSource, BindingSource)
+                .DataSource = New BindingSource(a2.DataSource, Nothing) : a2.Dispose()
             End With
             With DGView_標高
-                Dim a3 As BindingSource = CType(.DataSource, BindingSource) : a3.Dispose()
-                .DataSource = New BindingSource
+                Dim a3 As BindingSource = CType(.DataSource, BindingSource)
+                .DataSource = New BindingSource(a3.DataSource, Nothing) : a3.Dispose()
             End With
             With DGView_幅員
-                Dim a4 As BindingSource = CType(.DataSource, BindingSource) : a4.Dispose()
-                .DataSource = New BindingSource
+                Dim a4 As BindingSource = CType(.DataSource, BindingSource)
+                .DataSource = New BindingSource(a4.DataSource, Nothing) : a4.Dispose()
             End With
             ' The result grid keeps its source, and only the list is emptied. Any error here is
             ' ignored so the text boxes below are still reset.

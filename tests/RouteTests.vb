@@ -25,11 +25,6 @@ Public Class RouteTests
         Ui.Pump(200)
         Dim rc = fm.RouteCalc
         rc.Lb_Msg_Click(Nothing, Nothing)         ' the user reads the message and clicks it away
-        ' Mono's DataGridView makes no columns for a source filled after it was bound while shown
-        ' (.NET does at once); bind the grids to their sources again.
-        For Each g In {rc.DGView_線形, rc.DGView_標高, rc.DGView_幅員, rc.DGView_任意, rc.BrakeGrid}
-            Dim ds = g.DataSource : g.DataSource = Nothing : g.DataSource = ds
-        Next
         Ui.Pump(50)
         Return rc
     End Function
