@@ -28,7 +28,7 @@ Partial Module 路線計算部品
                                     ' For 線形 the whole stored point replaces the entry, so the
                                     ' sten set above is overwritten by the row's own data.
                                     Selx = BSource_to_xyz(CType(InDGV.DataSource, BindingSource), 初期設定.LineCal.線形)
-                                    PasteTbl(i) = Selx(IdTbl(i) - 1)
+                                    PasteTbl(i) = Selx(InDGV.Rows.Cast(Of DataGridViewRow).Take(IdTbl(i) - 1).Count(Function(r) CStr(r.Cells(0).Value) <> ""))    'Selxは空行を除く
                                 Case "DGView_標高"
                                     ' The elevation is passed as DtSet's third argument; C_HData
                                     ' reads 標高 back from z.
@@ -129,6 +129,7 @@ Partial Module 路線計算部品
                 ' removed; Paste reads it from here.
                 ReDim DGDataTbl(Me(InDGV))(0 To InDGV.Rows.Count - 1)
                 Get_IdSokTbl(InDGV, IdTbl, SokTbl, DGDataTbl(Me(InDGV)))
+                Array.Sort(IdTbl, SokTbl) : Array.Reverse(IdTbl) : Array.Reverse(SokTbl)    '下の行から削除(行番号がずれない様に)
 
                 ' Only the grids other than 線形 and ﾌﾞﾚｰｷ have a combo-box first column; DGColumn
                 ' is set only for them.
@@ -146,12 +147,12 @@ Partial Module 路線計算部品
                     ' then added back, so the grid always ends with a blank row for entry.
                     If IdTbl(i) = InDGV.RowCount Then
                         If SokTbl(i) <> "" Then
-                            InDGV.Rows.RemoveAt(IdTbl(i) - 1)
+                            CType(InDGV.DataSource, BindingSource).RemoveAt(IdTbl(i) - 1)
                             Dele_DG_EmtyLine_Add.Invoke(DGPat)
                         End If
 
                     Else
-                        InDGV.Rows.RemoveAt(IdTbl(i) - 1)
+                        CType(InDGV.DataSource, BindingSource).RemoveAt(IdTbl(i) - 1)
                     End If
 
                     If InDGV.Name <> "DGView_線形" Then

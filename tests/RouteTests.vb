@@ -254,6 +254,50 @@ Public Class RouteTests
         Assert.Equal(3, doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Mark).Count)
     End Sub
 
+    ' The user selects rows by their headers, right-clicks a row header and picks a menu item.
+    Private Sub Menu(g As DataGridView, item As String, ParamArray rows As Integer())
+        g.ClearSelection()
+        For Each r In rows : g.Rows(r).Selected = True : Next
+        Dim e As New DataGridViewCellContextMenuStripNeededEventArgs(-1, rows(0))
+        GetType(DataGridView).GetMethod("OnCellContextMenuStripNeeded", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {e})
+        Dim mi = e.ContextMenuStrip.Items.Cast(Of ToolStripItem).First(Function(i) i.Text = item)
+        Assert.True(mi.Enabled, item)
+        mi.PerformClick()
+        Ui.Pump(50)
+    End Sub
+
+    Private Function Ctls(rc As 路線計算) As String
+        Return String.Join(",", rc.OutXYZ.Select(Function(p) p.ctl))
+    End Function
+
+    <Fact>
+    Public Sub GridOperations_InsertCutPasteUndoRedoSort_RecalculateTheAlignment()
+        Dim fm = Ui.StartMain()
+        Dim rc = OpenRoute(fm, "H8=5", "I8=15")      ' elevation rows typed out of order: 0, 10, 5
+        Dim g = rc.DGView_線形
+        Dim full = "BP,BCIP1,SPIP1,ECIP1,KA1IP2,KE1IP2,SPIP2,KE2IP2,KA2IP2,EP"
+        Assert.Equal(full, Ctls(rc))
+        Menu(g, "挿入", 2)                           ' a blank row above IP2
+        Assert.Equal("BP,IP1,,IP2,EP,", Names(g))
+        Menu(g, "切り取り", 3, 2)                    ' IP2 selected, then the blank row above it
+        Assert.Equal("BP,IP1,EP,", Names(g))
+        ' BP → IP1 → EP(400,200): IP1 turns 45°, TL = 50 tan 22.5° = 20.711, BC at x 179.289
+        Assert.Equal("BP,BCIP1,SPIP1,ECIP1,EP", Ctls(rc))
+        Near(200 - 50 * Math.Tan(Math.PI / 8), rc.OutXYZ(1).x)
+        Menu(g, "貼り付け", 2)                       ' IP2 back above EP
+        Assert.Equal("BP,IP1,IP2,EP,", Names(g))
+        Assert.Equal({"IP2", 200.0, 200.0, 50.0, "40", "40"}, Row(g, "IP2").Select(Function(v) If(TypeOf v Is Double, v, CStr(v))))
+        Assert.Equal(full, Ctls(rc))
+        Menu(g, "UnDo", 0)
+        Assert.Equal("BP,IP1,EP,", Names(g))
+        Assert.Equal("BP,BCIP1,SPIP1,ECIP1,EP", Ctls(rc))
+        Menu(g, "ReDo", 0)
+        Assert.Equal("BP,IP1,IP2,EP,", Names(g))
+        Assert.Equal(full, Ctls(rc))
+        Menu(rc.DGView_標高, "並べ替え", 0)
+        Assert.Equal("0,5,10,", Names(rc.DGView_標高))
+    End Sub
+
     Private Sub Enter(tb As TextBox, text As String)
         tb.Text = text
         GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tb, {New KeyPressEventArgs(ChrW(13))})
