@@ -298,6 +298,42 @@ Public Class RouteTests
         Assert.Equal("0,5,10,", Names(rc.DGView_標高))
     End Sub
 
+    <Fact>
+    Public Sub IPGet_PickedInTheDrawing_JoinsTheAlignmentWhenRouteCalculationReopens()
+        Dim fm = Ui.StartMain()
+        Ui.NewBook(fm)
+        Ui.NewDrawing(fm)
+        Dim rc = OpenRoute(fm)
+        rc.Bt_IPGet.PerformClick()                   ' the route is saved and route calculation closes
+        Ui.Pump(50)
+        Activate(fm)                                  ' the main window opens the coordinate capture
+        Dim cc = fm.cad_clip
+        GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(cc, {EventArgs.Empty})
+        Ui.Pump(50)
+        zwDrawCAD.Application.Current.Click(300000, 500000)     ' drawing (300 m, 500 m) is survey x 500, y 300
+        Ui.Pump(50)
+        Assert.Equal({"500.0000", "300.0000"}, {cc.Lb_To_x.Text, cc.Lb_To_y.Text})
+        Dim typeName = Sub(n As String)
+                           cc.Cb_求点.Text = n
+                           GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(cc.Cb_求点, {New KeyPressEventArgs(ChrW(13))})
+                           Ui.Pump(50)
+                       End Sub
+        typeName("1")                                 ' "IP1" is on the route already
+        Assert.Equal("同一IP点名は" & vbCrLf & "設定できません。", cc.Lb_Msg.Text)
+        typeName("IP3")
+        cc.Bt_取込み.PerformClick()
+        Ui.Pump(50)
+        Dim rs As Excel.Worksheet = fm.xlapp.Sheets(2)
+        Assert.Equal({"IP3", "500", "300"}, {rs.Range("A10").Value, CStr(rs.Range("B10").Value), CStr(rs.Range("C10").Value)})
+        cc.Bt_中止.PerformClick()
+        Ui.Pump(50)
+        Activate(fm)                                  ' route calculation opens again on the route sheet
+        rc = fm.RouteCalc
+        Assert.Equal("BP,IP1,IP2,EP,IP3,", Names(rc.DGView_線形))
+        Assert.Equal({500.0, 300.0}, Row(rc.DGView_線形, "IP3").Skip(1).Take(2))
+        Assert.EndsWith(",KA2IP2,EP,IP3", Ctls(rc))   ' EP is now a plain angle point, IP3 the end
+    End Sub
+
     Private Sub Enter(tb As TextBox, text As String)
         tb.Text = text
         GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tb, {New KeyPressEventArgs(ChrW(13))})
