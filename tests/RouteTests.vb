@@ -134,6 +134,56 @@ Public Class RouteTests
     End Sub
 
     <Fact>
+    Public Sub PlanAndSectionOutput_PlacedByClicksInTheDrawing()
+        Dim fm = Ui.StartMain()
+        初期設定.FullFLg = 初期設定.定数.Temp
+        Ui.NewBook(fm)
+        Dim doc = Ui.NewDrawing(fm)
+        Dim rc = OpenRoute(fm)
+        Calc(rc)
+        rc.DataTabControl.SelectedTab = rc.Pg_結果
+        GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(rc, {EventArgs.Empty})
+        Ui.Pump(50)
+        rc.Rb_ｸﾘｯｸ位置.Checked = True
+        rc.Bt_Hｾﾝﾀｰ.PerformClick()
+        Ui.Pump(50)
+        Assert.Equal("配置点をクリックして下さい。", rc.Lb_mmsg.Text)
+        zwDrawCAD.Application.Current.Click(100000, 100000)
+        Ui.Pump(100)
+        ' BP goes to the click; No.8 (159.933, 0.997) follows it: (100000 + 997, 100000 + 159933)
+        Dim t8 = doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Text).First(Function(t) t.Text = "8")
+        Assert.Equal({100000 + (50 - 50 * Math.Cos(0.2)) * 1000, 100000 + (150 + 50 * Math.Sin(0.2)) * 1000}, {t8.X1, t8.Y1}, New RoundedComparer())
+        Assert.Equal("", rc.Lb_mmsg.Text)
+
+        ' cross-sections from BP on, one a click: the centre at the click, left 3 m at -2 %
+        ' (60 mm down) to its left, right 4 m at -3 % (120 mm down) to its right
+        Dim n = doc.Items.Count
+        rc.Bt_横断出力.PerformClick()
+        Ui.Pump(50)
+        zwDrawCAD.Application.Current.Click(0, -50000)
+        Ui.Pump(100)
+        Dim sec = doc.Items.Skip(n).Cast(Of zwDrawCAD.GroupData).SelectMany(Function(gr) gr.Items).ToList()
+        Assert.Equal({"BPL3 -3000,-50060", "BP 0,-50000", "BPR4 4000,-50120"}, sec.Where(Function(p) p.ClassType = zwDrawCAD.ZwClassType.ZwClassType_Text).Select(Function(p) $"{p.Text} {p.X1},{p.Y1}"))
+        Assert.Equal({"-3000,-50060 0,-50000", "0,-50000 4000,-50120"}, sec.Where(Function(p) p.ClassType = zwDrawCAD.ZwClassType.ZwClassType_Line).Select(Function(p) $"{p.X1},{p.Y1} {p.X2},{p.Y2}"))
+        Assert.Equal("次の配置点をクリックして下さい。", rc.Lb_mmsg.Text)
+        Assert.Equal("1", rc.Cb_横断測点.Text)
+        zwDrawCAD.Application.Current.Click(0, -60000)
+        Ui.Pump(100)
+        Assert.Contains(doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Text), Function(p) p.Text = "1" AndAlso p.X1 = 0 AndAlso p.Y1 = -60000)
+        Assert.Equal("2", rc.Cb_横断測点.Text)
+    End Sub
+
+    Private Class RoundedComparer
+        Implements IEqualityComparer(Of Double)
+        Public Overloads Function Equals(a As Double, b As Double) As Boolean Implements IEqualityComparer(Of Double).Equals
+            Return Math.Abs(a - b) < 0.001
+        End Function
+        Public Overloads Function GetHashCode(o As Double) As Integer Implements IEqualityComparer(Of Double).GetHashCode
+            Return 0
+        End Function
+    End Class
+
+    <Fact>
     Public Sub WidthTable_ToANewSheet()
         Dim fm = Ui.StartMain()
         Dim rc = OpenRoute(fm)
