@@ -208,7 +208,7 @@ Public Class RouteTests
     End Sub
 
     <Fact>
-    Public Sub WorkPlane_TwoPickedPointsAndTheirStations_GiveTheLocalPlane()
+    Public Sub WorkPlane_LocalPlaneFromTwoPicks_DrawingFollowsIt_SetWriteAndClear()
         Dim fm = Ui.StartMain()
         初期設定.FullFLg = 初期設定.定数.Temp          ' the work plane is behind the licence
         Ui.NewBook(fm)
@@ -235,6 +235,32 @@ Public Class RouteTests
         Assert.Equal(Math.PI / 2, Math.Abs(初期設定.SftLocal(0)(1).z), 9)
         Assert.Contains("[2.0000倍]", fm.HelpMenuButton.Text)
         Assert.Contains("測点[A]→CAD(1.0000,2.0000)", fm.HelpMenuButton.Text)
+        ' drawing the data sheet into the drawing follows the local plane: A at (1, 2) m, B 20 m right of it
+        Activate(fm)
+        Dim doc = zwDrawCAD.Application.Current.ActiveDocument
+        fm.cad_dra_old.PerformClick()
+        Ui.Pump(100)
+        Assert.Equal({"A 1000,2000", "B 21000,2000"}, doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Text).Select(Function(t) $"{t.Text} {Math.Round(t.X1, 6)},{Math.Round(t.Y1, 6)}"))
+
+        ' opened again it shows the two base points; SetWrite writes them to row 4 of the data sheet
+        fm.HelpMenuButton.PerformClick()
+        Ui.Pump(100)
+        wp = fm.WorkPlaneForm
+        Assert.Equal({"A", "B"}, {wp.Tb_基点１.Text, wp.Tb_基点２.Text})
+        wp.Bt_SetWrite.PerformClick()
+        Ui.Pump(50)
+        Dim ws As Excel.Worksheet = fm.xlapp.ActiveSheet
+        ' name, CAD x, y (m), rotation written as -z in degrees (-90), scale
+        Assert.Equal("A,1,2,-90,2", String.Join(",", Enumerable.Range(1, 5).Select(Function(c) CStr(ws.Cells(4, c).Value))))
+        Assert.Contains("ﾛｰｶﾙｼｰﾄ [-90.0000度] [2.0000倍]", fm.HelpMenuButton.Text)
+        ' クリア empties the points and leaves only 基準平面 and the first base point open
+        Activate(fm)
+        fm.HelpMenuButton.PerformClick()
+        Ui.Pump(100)
+        wp = fm.WorkPlaneForm
+        wp.Bt_クリア.PerformClick()
+        Ui.Pump(50)
+        Assert.Equal({"", "", "False", "False", "False"}, {wp.Tb_基点１.Text, wp.Lb_CADZ1.Text, CStr(wp.Bt_ﾛｰｶﾙ平面.Enabled), CStr(wp.Bt_SetWrite.Enabled), CStr(wp.Tb_基点２.Enabled)})
     End Sub
 
     ' A data sheet with three stations on a line north (A 0 m, B 10 m, C 20 m; z 10, 12, 11) and a
