@@ -25,11 +25,6 @@ Public Class RouteTests
         Ui.Pump(200)
         Dim rc = fm.RouteCalc
         rc.Lb_Msg_Click(Nothing, Nothing)         ' the user reads the message and clicks it away
-        ' Mono's DataGridView makes no columns for a source filled after it was bound while shown
-        ' (.NET does at once); bind the grids to their sources again.
-        For Each g In {rc.DGView_線形, rc.DGView_標高, rc.DGView_幅員, rc.DGView_任意, rc.BrakeGrid}
-            Dim ds = g.DataSource : g.DataSource = Nothing : g.DataSource = ds
-        Next
         Ui.Pump(50)
         Return rc
     End Function
@@ -139,6 +134,56 @@ Public Class RouteTests
     End Sub
 
     <Fact>
+    Public Sub PlanAndSectionOutput_PlacedByClicksInTheDrawing()
+        Dim fm = Ui.StartMain()
+        初期設定.FullFLg = 初期設定.定数.Temp
+        Ui.NewBook(fm)
+        Dim doc = Ui.NewDrawing(fm)
+        Dim rc = OpenRoute(fm)
+        Calc(rc)
+        rc.DataTabControl.SelectedTab = rc.Pg_結果
+        GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(rc, {EventArgs.Empty})
+        Ui.Pump(50)
+        rc.Rb_ｸﾘｯｸ位置.Checked = True
+        rc.Bt_Hｾﾝﾀｰ.PerformClick()
+        Ui.Pump(50)
+        Assert.Equal("配置点をクリックして下さい。", rc.Lb_mmsg.Text)
+        zwDrawCAD.Application.Current.Click(100000, 100000)
+        Ui.Pump(100)
+        ' BP goes to the click; No.8 (159.933, 0.997) follows it: (100000 + 997, 100000 + 159933)
+        Dim t8 = doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Text).First(Function(t) t.Text = "8")
+        Assert.Equal({100000 + (50 - 50 * Math.Cos(0.2)) * 1000, 100000 + (150 + 50 * Math.Sin(0.2)) * 1000}, {t8.X1, t8.Y1}, New RoundedComparer())
+        Assert.Equal("", rc.Lb_mmsg.Text)
+
+        ' cross-sections from BP on, one a click: the centre at the click, left 3 m at -2 %
+        ' (60 mm down) to its left, right 4 m at -3 % (120 mm down) to its right
+        Dim n = doc.Items.Count
+        rc.Bt_横断出力.PerformClick()
+        Ui.Pump(50)
+        zwDrawCAD.Application.Current.Click(0, -50000)
+        Ui.Pump(100)
+        Dim sec = doc.Items.Skip(n).Cast(Of zwDrawCAD.GroupData).SelectMany(Function(gr) gr.Items).ToList()
+        Assert.Equal({"BPL3 -3000,-50060", "BP 0,-50000", "BPR4 4000,-50120"}, sec.Where(Function(p) p.ClassType = zwDrawCAD.ZwClassType.ZwClassType_Text).Select(Function(p) $"{p.Text} {p.X1},{p.Y1}"))
+        Assert.Equal({"-3000,-50060 0,-50000", "0,-50000 4000,-50120"}, sec.Where(Function(p) p.ClassType = zwDrawCAD.ZwClassType.ZwClassType_Line).Select(Function(p) $"{p.X1},{p.Y1} {p.X2},{p.Y2}"))
+        Assert.Equal("次の配置点をクリックして下さい。", rc.Lb_mmsg.Text)
+        Assert.Equal("1", rc.Cb_横断測点.Text)
+        zwDrawCAD.Application.Current.Click(0, -60000)
+        Ui.Pump(100)
+        Assert.Contains(doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Text), Function(p) p.Text = "1" AndAlso p.X1 = 0 AndAlso p.Y1 = -60000)
+        Assert.Equal("2", rc.Cb_横断測点.Text)
+    End Sub
+
+    Private Class RoundedComparer
+        Implements IEqualityComparer(Of Double)
+        Public Overloads Function Equals(a As Double, b As Double) As Boolean Implements IEqualityComparer(Of Double).Equals
+            Return Math.Abs(a - b) < 0.001
+        End Function
+        Public Overloads Function GetHashCode(o As Double) As Integer Implements IEqualityComparer(Of Double).GetHashCode
+            Return 0
+        End Function
+    End Class
+
+    <Fact>
     Public Sub WidthTable_ToANewSheet()
         Dim fm = Ui.StartMain()
         Dim rc = OpenRoute(fm)
@@ -163,7 +208,7 @@ Public Class RouteTests
     End Sub
 
     <Fact>
-    Public Sub WorkPlane_TwoPickedPointsAndTheirStations_GiveTheLocalPlane()
+    Public Sub WorkPlane_LocalPlaneFromTwoPicks_DrawingFollowsIt_SetWriteAndClear()
         Dim fm = Ui.StartMain()
         初期設定.FullFLg = 初期設定.定数.Temp          ' the work plane is behind the licence
         Ui.NewBook(fm)
@@ -190,6 +235,32 @@ Public Class RouteTests
         Assert.Equal(Math.PI / 2, Math.Abs(初期設定.SftLocal(0)(1).z), 9)
         Assert.Contains("[2.0000倍]", fm.HelpMenuButton.Text)
         Assert.Contains("測点[A]→CAD(1.0000,2.0000)", fm.HelpMenuButton.Text)
+        ' drawing the data sheet into the drawing follows the local plane: A at (1, 2) m, B 20 m right of it
+        Activate(fm)
+        Dim doc = zwDrawCAD.Application.Current.ActiveDocument
+        fm.cad_dra_old.PerformClick()
+        Ui.Pump(100)
+        Assert.Equal({"A 1000,2000", "B 21000,2000"}, doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Text).Select(Function(t) $"{t.Text} {Math.Round(t.X1, 6)},{Math.Round(t.Y1, 6)}"))
+
+        ' opened again it shows the two base points; SetWrite writes them to row 4 of the data sheet
+        fm.HelpMenuButton.PerformClick()
+        Ui.Pump(100)
+        wp = fm.WorkPlaneForm
+        Assert.Equal({"A", "B"}, {wp.Tb_基点１.Text, wp.Tb_基点２.Text})
+        wp.Bt_SetWrite.PerformClick()
+        Ui.Pump(50)
+        Dim ws As Excel.Worksheet = fm.xlapp.ActiveSheet
+        ' name, CAD x, y (m), rotation written as -z in degrees (-90), scale
+        Assert.Equal("A,1,2,-90,2", String.Join(",", Enumerable.Range(1, 5).Select(Function(c) CStr(ws.Cells(4, c).Value))))
+        Assert.Contains("ﾛｰｶﾙｼｰﾄ [-90.0000度] [2.0000倍]", fm.HelpMenuButton.Text)
+        ' クリア empties the points and leaves only 基準平面 and the first base point open
+        Activate(fm)
+        fm.HelpMenuButton.PerformClick()
+        Ui.Pump(100)
+        wp = fm.WorkPlaneForm
+        wp.Bt_クリア.PerformClick()
+        Ui.Pump(50)
+        Assert.Equal({"", "", "False", "False", "False"}, {wp.Tb_基点１.Text, wp.Lb_CADZ1.Text, CStr(wp.Bt_ﾛｰｶﾙ平面.Enabled), CStr(wp.Bt_SetWrite.Enabled), CStr(wp.Tb_基点２.Enabled)})
     End Sub
 
     ' A data sheet with three stations on a line north (A 0 m, B 10 m, C 20 m; z 10, 12, 11) and a
@@ -257,6 +328,86 @@ Public Class RouteTests
         Assert.Equal({"A 50000,0", "B 60000,2000", "C 70000,1000"}, doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Text).Select(Function(p) $"{p.Text} {p.X1},{p.Y1}"))
         Assert.Equal({"50000,0 60000,2000", "60000,2000 70000,1000"}, doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Line).Select(Function(p) $"{p.X1},{p.Y1} {p.X2},{p.Y2}"))
         Assert.Equal(3, doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Mark).Count)
+    End Sub
+
+    ' The user selects rows by their headers, right-clicks a row header and picks a menu item.
+    Private Sub Menu(g As DataGridView, item As String, ParamArray rows As Integer())
+        g.ClearSelection()
+        For Each r In rows : g.Rows(r).Selected = True : Next
+        Dim e As New DataGridViewCellContextMenuStripNeededEventArgs(-1, rows(0))
+        GetType(DataGridView).GetMethod("OnCellContextMenuStripNeeded", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {e})
+        Dim mi = e.ContextMenuStrip.Items.Cast(Of ToolStripItem).First(Function(i) i.Text = item)
+        Assert.True(mi.Enabled, item)
+        mi.PerformClick()
+        Ui.Pump(50)
+    End Sub
+
+    Private Function Ctls(rc As 路線計算) As String
+        Return String.Join(",", rc.OutXYZ.Select(Function(p) p.ctl))
+    End Function
+
+    <Fact>
+    Public Sub GridOperations_InsertCutPasteUndoRedoSort_RecalculateTheAlignment()
+        Dim fm = Ui.StartMain()
+        Dim rc = OpenRoute(fm, "H8=5", "I8=15")      ' elevation rows typed out of order: 0, 10, 5
+        Dim g = rc.DGView_線形
+        Dim full = "BP,BCIP1,SPIP1,ECIP1,KA1IP2,KE1IP2,SPIP2,KE2IP2,KA2IP2,EP"
+        Assert.Equal(full, Ctls(rc))
+        Menu(g, "挿入", 2)                           ' a blank row above IP2
+        Assert.Equal("BP,IP1,,IP2,EP,", Names(g))
+        Menu(g, "切り取り", 3, 2)                    ' IP2 selected, then the blank row above it
+        Assert.Equal("BP,IP1,EP,", Names(g))
+        ' BP → IP1 → EP(400,200): IP1 turns 45°, TL = 50 tan 22.5° = 20.711, BC at x 179.289
+        Assert.Equal("BP,BCIP1,SPIP1,ECIP1,EP", Ctls(rc))
+        Near(200 - 50 * Math.Tan(Math.PI / 8), rc.OutXYZ(1).x)
+        Menu(g, "貼り付け", 2)                       ' IP2 back above EP
+        Assert.Equal("BP,IP1,IP2,EP,", Names(g))
+        Assert.Equal({"IP2", 200.0, 200.0, 50.0, "40", "40"}, Row(g, "IP2").Select(Function(v) If(TypeOf v Is Double, v, CStr(v))))
+        Assert.Equal(full, Ctls(rc))
+        Menu(g, "UnDo", 0)
+        Assert.Equal("BP,IP1,EP,", Names(g))
+        Assert.Equal("BP,BCIP1,SPIP1,ECIP1,EP", Ctls(rc))
+        Menu(g, "ReDo", 0)
+        Assert.Equal("BP,IP1,IP2,EP,", Names(g))
+        Assert.Equal(full, Ctls(rc))
+        Menu(rc.DGView_標高, "並べ替え", 0)
+        Assert.Equal("0,5,10,", Names(rc.DGView_標高))
+    End Sub
+
+    <Fact>
+    Public Sub IPGet_PickedInTheDrawing_JoinsTheAlignmentWhenRouteCalculationReopens()
+        Dim fm = Ui.StartMain()
+        Ui.NewBook(fm)
+        Ui.NewDrawing(fm)
+        Dim rc = OpenRoute(fm)
+        rc.Bt_IPGet.PerformClick()                   ' the route is saved and route calculation closes
+        Ui.Pump(50)
+        Activate(fm)                                  ' the main window opens the coordinate capture
+        Dim cc = fm.cad_clip
+        GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(cc, {EventArgs.Empty})
+        Ui.Pump(50)
+        zwDrawCAD.Application.Current.Click(300000, 500000)     ' drawing (300 m, 500 m) is survey x 500, y 300
+        Ui.Pump(50)
+        Assert.Equal({"500.0000", "300.0000"}, {cc.Lb_To_x.Text, cc.Lb_To_y.Text})
+        Dim typeName = Sub(n As String)
+                           cc.Cb_求点.Text = n
+                           GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(cc.Cb_求点, {New KeyPressEventArgs(ChrW(13))})
+                           Ui.Pump(50)
+                       End Sub
+        typeName("1")                                 ' "IP1" is on the route already
+        Assert.Equal("同一IP点名は" & vbCrLf & "設定できません。", cc.Lb_Msg.Text)
+        typeName("IP3")
+        cc.Bt_取込み.PerformClick()
+        Ui.Pump(50)
+        Dim rs As Excel.Worksheet = fm.xlapp.Sheets(2)
+        Assert.Equal({"IP3", "500", "300"}, {rs.Range("A10").Value, CStr(rs.Range("B10").Value), CStr(rs.Range("C10").Value)})
+        cc.Bt_中止.PerformClick()
+        Ui.Pump(50)
+        Activate(fm)                                  ' route calculation opens again on the route sheet
+        rc = fm.RouteCalc
+        Assert.Equal("BP,IP1,IP2,EP,IP3,", Names(rc.DGView_線形))
+        Assert.Equal({500.0, 300.0}, Row(rc.DGView_線形, "IP3").Skip(1).Take(2))
+        Assert.EndsWith(",KA2IP2,EP,IP3", Ctls(rc))   ' EP is now a plain angle point, IP3 the end
     End Sub
 
     Private Sub Enter(tb As TextBox, text As String)
