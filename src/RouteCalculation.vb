@@ -1508,7 +1508,7 @@ Module RouteCalculation
                     Next
                     OudAns = WkAOu
                 Else
-                    OudAns = WAOu.Where(Function(p) (p.sten & "").Contains("L")).Reverse().Concat(WAOu.Where(Function(p) Not (p.sten & "").Contains("L") AndAlso Not (p.sten & "").Contains("R"))).Concat(WAOu.Where(Function(p) (p.sten & "").Contains("R"))).ToArray()    '左(外側から)→中心→右の順
+                    OudAns = WAOu.Where(Function(p) (p.sten & "").Contains("L")).Concat(WAOu.Where(Function(p) Not (p.sten & "").Contains("L") AndAlso Not (p.sten & "").Contains("R"))).Concat(WAOu.Where(Function(p) (p.sten & "").Contains("R"))).ToArray()    '上の枝と同じく 左→中心→右の順
                 End If
             Else
                 OudAns = WAOu
