@@ -20,19 +20,6 @@ Public Class CadMenuTests
         Return doc.AllOf(ZwClassType.ZwClassType_Mark).Select(Function(p) $"{p.X1},{p.Y1}").ToArray()
     End Function
 
-    ''' <summary>The user brings the form to the front (no window manager raises Activated here).</summary>
-    Private Shared Sub Activate(f As Form)
-        GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {EventArgs.Empty})
-        Ui.Pump()
-    End Sub
-
-    ''' <summary>The user types text into the box and presses Enter.</summary>
-    Private Shared Sub TypeEnter(c As Control, text As String)
-        c.Text = text
-        GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New KeyPressEventArgs(ChrW(13))})
-        Ui.Pump()
-    End Sub
-
     Private Shared Sub ClickLabel(c As Control)
         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
         Ui.Pump()

@@ -40,24 +40,12 @@ Public Class CalcMenuTests
     End Function
 
     ' The user brings the form to the front (no window manager raises Activated here).
-    Private Sub Front(f As Form)
-        GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {EventArgs.Empty})
-        Ui.Pump()
-    End Sub
-
     Private Sub DoubleClick(p As Double())
         Application.Current.DoubleClick(p(0), p(1))
         Ui.Pump()
     End Sub
     Private Sub Click(p As Double())
         Application.Current.Click(p(0), p(1))
-        Ui.Pump()
-    End Sub
-
-    ' The user types text into a field of a form and presses Enter.
-    Private Sub Type(c As Control, text As String)
-        c.Text = text
-        c.GetType().GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New KeyPressEventArgs(ChrW(13))})
         Ui.Pump()
     End Sub
 
@@ -87,12 +75,12 @@ Public Class CalcMenuTests
         fm.M_Calc_1標高.PerformClick()
         Ui.Pump()
         Dim f = fm.Z1calc
-        Front(f)
+        Activate(f)
         DoubleClick(At("A"))
         Click(At(106, 208))                 ' distance from A: √(6² + 8²) = 10
         Assert.Equal(10, CDbl(f.Tb_距離.Text), 3)
-        Type(f.Cb_求点, "P1")
-        Type(f.Tb_勾配, "5")                ' z = 10 + 5 / 100 × 10 = 10.5
+        TypeEnter(f.Cb_求点, "P1")
+        TypeEnter(f.Tb_勾配, "5")                ' z = 10 + 5 / 100 × 10 = 10.5
         Assert.Equal(10.5, CDbl(f.ToZTextBox.Text), 3)
         f.Bt_新取込み.PerformClick()
         Ui.Pump()
@@ -107,12 +95,12 @@ Public Class CalcMenuTests
         fm.M_Calc_2標高.PerformClick()
         Ui.Pump()
         Dim f = fm.Z2calc
-        Front(f)
+        Activate(f)
         DoubleClick(At("A"))
         DoubleClick(At("B"))
         Click(At(115, 220))                 ' half way: 25 of the 50 from A to B
-        Type(f.Cb_求点, "P2")
-        Type(f.Tb_比高, "0.5")             ' z = 10 + (12 - 10) / 50 × 25 + 0.5 = 11.5
+        TypeEnter(f.Cb_求点, "P2")
+        TypeEnter(f.Tb_比高, "0.5")             ' z = 10 + (12 - 10) / 50 × 25 + 0.5 = 11.5
         Assert.Equal(11.5, CDbl(f.Lb_To_z.Text), 3)
         f.Bt_新取込み.PerformClick()
         Ui.Pump()
@@ -126,7 +114,7 @@ Public Class CalcMenuTests
         fm.M_Calc_2標高.PerformClick()
         Ui.Pump()
         Dim f = fm.Z2calc
-        Front(f)
+        Activate(f)
         DoubleClick(At("A"))
         DoubleClick(At("A"))
         Assert.Equal("基点１と同一点は選べません。OK?", f.Lb_Msg.Text)
@@ -140,13 +128,13 @@ Public Class CalcMenuTests
         fm.M_Calc_3標高.PerformClick()
         Ui.Pump()
         Dim f = fm.Z3calc
-        Front(f)
+        Activate(f)
         DoubleClick(At("A"))
         DoubleClick(At("B"))
         DoubleClick(At("C"))
         Click(At(110, 220))
-        Type(f.Cb_求点, "P3")
-        Type(f.Tb_比高, "0.5")             ' z = 10 + 1 + 1 + 0.5 = 12.5
+        TypeEnter(f.Cb_求点, "P3")
+        TypeEnter(f.Tb_比高, "0.5")             ' z = 10 + 1 + 1 + 0.5 = 12.5
         f.Bt_新取込み.PerformClick()
         Ui.Pump()
         AssertRow(fm, 10, "P3", 110, 220, 12.5)
@@ -159,7 +147,7 @@ Public Class CalcMenuTests
         fm.M_Calc_3標高.PerformClick()
         Ui.Pump()
         Dim f = fm.Z3calc
-        Front(f)
+        Activate(f)
         DoubleClick(At("A"))
         DoubleClick(At("B"))
         DoubleClick(At("D"))
@@ -172,13 +160,13 @@ Public Class CalcMenuTests
         fm.M_Calc_1座標.PerformClick()
         Ui.Pump()
         Dim f = fm.OnePointDirectionForm
-        Front(f)
+        Activate(f)
         DoubleClick(At("A"))
-        Type(f.Tb_勾配, "15")
-        Type(f.Tb_比高, "2")               ' slope distance 2 × √(1 + 1.5²)
+        TypeEnter(f.Tb_勾配, "15")
+        TypeEnter(f.Tb_比高, "2")               ' slope distance 2 × √(1 + 1.5²)
         Assert.Equal(2 * Math.Sqrt(1 + 1.5 ^ 2), CDbl(f.Tb_斜距離.Text), 3)
         Click(At(106, 208))                 ' direction (0.6, 0.8) from A; run = 15 / 10 × 2 = 3, z = 10 + 2
-        Type(f.Cb_求点, "P5")
+        TypeEnter(f.Cb_求点, "P5")
         f.Bt_新取込み.PerformClick()
         Ui.Pump()
         AssertRow(fm, 9, "P5", 101.8, 202.4, 12)
@@ -191,13 +179,13 @@ Public Class CalcMenuTests
         fm.M_Calc_新点.PerformClick()
         Ui.Pump()
         Dim f = fm.KnownPointForm
-        Front(f)
+        Activate(f)
         DoubleClick(At("A"))
         DoubleClick(At("B"))
         Dim a = At(100, 200), b = At(130, 240)
         Assert.Contains(Doc.AllOf(ZwClassType.ZwClassType_Line), Function(l) Math.Abs(l.X1 - a(0)) < 1 AndAlso Math.Abs(l.Y1 - a(1)) < 1 AndAlso Math.Abs(l.X2 - b(0)) < 1 AndAlso Math.Abs(l.Y2 - b(1)) < 1)
-        Type(f.Tb_距離, "10")               ' from B on along A→B (0.6, 0.8): (136, 248); grade 2 / 50: z = 12 + 0.04 × 10
-        Type(f.Cb_求点, "P6")
+        TypeEnter(f.Tb_距離, "10")               ' from B on along A→B (0.6, 0.8): (136, 248); grade 2 / 50: z = 12 + 0.04 × 10
+        TypeEnter(f.Cb_求点, "P6")
         f.Bt_新取込み.PerformClick()
         Ui.Pump()
         AssertRow(fm, 9, "P6", 136, 248, 12.4)
@@ -210,11 +198,11 @@ Public Class CalcMenuTests
         fm.M_Calc_He_New.PerformClick()
         Ui.Pump()
         Dim f = fm.HeronNewPointForm
-        Front(f)
+        Activate(f)
         Click(At(100, 200))
-        Type(f.Tb_辺長0, "30")
+        TypeEnter(f.Tb_辺長0, "30")
         Click(At(130, 240))
-        Type(f.Tb_辺長1, "40")              ' P0 P1 is 50: a right angle at P2, area 30 × 40 / 2 = 600
+        TypeEnter(f.Tb_辺長1, "40")              ' P0 P1 is 50: a right angle at P2, area 30 × 40 / 2 = 600
         f.CancelButton.PerformClick()         ' the other crossing of the circles: (91.6, 228.8) gives way to (130, 200)
         Ui.Pump()
         f.OkButton.PerformClick()
@@ -236,9 +224,9 @@ Public Class CalcMenuTests
         fm.M_Calc_He_New.PerformClick()
         Ui.Pump()
         Dim f = fm.HeronNewPointForm
-        Front(f)
+        Activate(f)
         Click(At(100, 200))
-        Type(f.Tb_辺長0, "30")
+        TypeEnter(f.Tb_辺長0, "30")
         Click(At(100, 200))
         Assert.Equal("1点目と同じ点は選べません。OK?", f.Lb_Msg.Text)
         Assert.Equal("", f.Lb_P1.Text)
@@ -250,7 +238,7 @@ Public Class CalcMenuTests
         fm.M_Calc_He_NewC.PerformClick()
         Ui.Pump()
         Dim f = fm.HNewCcalc
-        Front(f)
+        Activate(f)
         Click(At(100, 200))
         Click(At(130, 240))
         Click(At(130, 200))                 ' right angle at (130, 200): 40 × 30 / 2 = 600
@@ -279,15 +267,15 @@ Public Class CalcMenuTests
         fm.M_Calc_3Ver.PerformClick()
         Ui.Pump()
         Dim f = fm.Z3calcVer
-        Front(f)
+        Activate(f)
         DoubleClick(At("A"))
         DoubleClick(At("B"))
         DoubleClick(At("C"))
         Dim lines = Doc.AllOf(ZwClassType.ZwClassType_Line).Count
         Click(At(115, 220))                 ' 25 from A: z = 10 + 2 / 50 × 25 = 11
         Assert.True(Doc.AllOf(ZwClassType.ZwClassType_Line).Count > lines)     ' the helper line
-        Type(f.Cb_求点, "P4")
-        Type(f.Tb_比高, "0.5")
+        TypeEnter(f.Cb_求点, "P4")
+        TypeEnter(f.Tb_比高, "0.5")
         f.Bt_新取込み.PerformClick()
         Ui.Pump()
         AssertRow(fm, 10, "P4", 115, 220, 11.5)
@@ -303,14 +291,14 @@ Public Class CalcMenuTests
         fm.M_Calc_D座標.PerformClick()
         Ui.Pump()
         Dim f = fm.CrossSectionCalcForm
-        Front(f)
+        Activate(f)
         DoubleClick({0, 10000})
-        Type(f.Cb_基点１, "L")
+        TypeEnter(f.Cb_基点１, "L")
         DoubleClick({20000, 12000})
-        Type(f.Cb_基点２, "R")
+        TypeEnter(f.Cb_基点２, "R")
         Assert.False(f.Lb_Msg.Visible)
         Click({5000, 13000})                ' 5 m across from L towards R, 3 m above L: (100, 205), z 13
-        Type(f.Cb_求点, "P10")
+        TypeEnter(f.Cb_求点, "P10")
         f.Bt_新取込み.PerformClick()
         Ui.Pump()
         AssertRow(fm, 9, "P10", 100, 205, 13)
@@ -327,7 +315,7 @@ Public Class CalcMenuTests
         fm.M_Calc_He.PerformClick()
         Ui.Pump()
         Dim f = fm.HeronForm
-        Front(f)
+        Activate(f)
         Click(At("A"))
         Click(At("B"))
         Click(At("C"))                      ' right angle at C: 40 × 30 / 2 = 600
@@ -361,14 +349,14 @@ Public Class CalcMenuTests
         fm.M_Calc_1標高.PerformClick()
         Ui.Pump()
         Dim f = fm.Z1calc
-        Front(f)
+        Activate(f)
         DoubleClick(At("A"))
         Click(At(106, 208))
-        Type(f.Cb_求点, "P1")
-        Type(f.Tb_勾配, "5")
+        TypeEnter(f.Cb_求点, "P1")
+        TypeEnter(f.Tb_勾配, "5")
         f.ToZTextBox.Focus()                ' the z it had is kept
         Ui.Pump()
-        Type(f.ToZTextBox, "")
+        TypeEnter(f.ToZTextBox, "")
         Assert.Equal("zの入力に誤りがあります。OK?", f.Lb_Msg.Text)
         Assert.Equal(10.5, CDbl(f.ToZTextBox.Text), 3)
     End Sub
@@ -379,12 +367,12 @@ Public Class CalcMenuTests
         fm.M_Calc_1標高.PerformClick()
         Ui.Pump()
         Dim f = fm.Z1calc
-        Front(f)
+        Activate(f)
         DoubleClick(At("A"))
         Click(At("B"))                      ' 50 from A
         f.Cb_求点.SelectedIndex = 1          ' the user picks B in the list (0 is the bare clicked point)
         Ui.Pump()
-        Type(f.Tb_勾配, "10")               ' z = 10 + 10 / 100 × 50 = 15
+        TypeEnter(f.Tb_勾配, "10")               ' z = 10 + 10 / 100 × 50 = 15
         Assert.False(f.Bt_新取込み.Enabled)
         Ui.AnswerMsg(DialogResult.OK)
         f.Bt_上取込み.PerformClick()
@@ -401,7 +389,7 @@ Public Class CalcMenuTests
         fm.M_Calc_2標高.PerformClick()
         Ui.Pump()
         Dim f = fm.Z2calc
-        Front(f)
+        Activate(f)
         DoubleClick(At("A"))
         DoubleClick(At("B"))
         Dim h = 50 * Math.Sqrt(0.5)

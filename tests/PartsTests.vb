@@ -36,7 +36,7 @@ Public Class PartsTests
         fm.Parts_配置.PerformClick()
         Ui.Pump(200)
         Dim f = fm.PartsSt
-        Front(f)
+        Activate(f)
         f.Cb_部品名.SelectedIndex = 1
         f.TB_配置数量.Text = "3"
         zwDrawCAD.Application.Current.Click(10, 20)
@@ -62,7 +62,7 @@ Public Class PartsTests
         fm.Parts_拾い込み.PerformClick()
         Ui.Pump(200)
         Dim f = fm.PartsGt
-        Front(f)
+        Activate(f)
         zwDrawCAD.Application.Current.Pick(pos)
         Ui.Pump(100)
         Assert.StartsWith("部品を拾い込みます。", f.Lb_Msg2.Text)
@@ -87,7 +87,7 @@ Public Class PartsTests
         fm.Parts_拾い込み.PerformClick()
         Ui.Pump(200)
         Dim f = fm.PartsGt
-        Front(f)
+        Activate(f)
         zwDrawCAD.Application.Current.Pick(text)
         Ui.Pump(100)
         Click(f.Lb_Msg2, MouseButtons.Right)
@@ -110,7 +110,7 @@ Public Class PartsTests
         fm.Parts_削除.PerformClick()
         Ui.Pump(200)
         Dim f = fm.PartsDl
-        Front(f)
+        Activate(f)
         zwDrawCAD.Application.Current.Pick(bolts)
         Ui.Pump(100)
         Click(f.Lb_Msg2)
@@ -136,7 +136,7 @@ Public Class PartsTests
         fm.Parts_TextOut.PerformClick()
         Ui.Pump(200)
         Dim f = fm.TextOt
-        Front(f)
+        Activate(f)
         zwDrawCAD.Application.Current.Click(5, 6)
         Ui.Pump(200)
         zwDrawCAD.Application.Current.Click(7, 8)
@@ -165,7 +165,7 @@ Public Class PartsTests
         fm.Parts_TextGet.PerformClick()
         Ui.Pump(200)
         Dim f = fm.TextGt
-        Front(f)
+        Activate(f)
         zwDrawCAD.Application.Current.Pick(text)
         Ui.Pump(100)
         zwDrawCAD.Application.Current.Pick(dimension)
@@ -197,7 +197,7 @@ Public Class PartsTests
         fm.PartsValueCountItem.PerformClick()
         Ui.Pump(200)
         Dim f = fm.NoAdd
-        Front(f)
+        Activate(f)
         Dim pick = Sub(pos As Integer)
                        zwDrawCAD.Application.Current.Pick(pos)
                        Ui.Pump(100)
@@ -262,18 +262,12 @@ Public Class PartsTests
         Return doc
     End Function
 
-    ''' <summary>The user brings the form to the front (no window manager raises Activated here).</summary>
-    Private Sub Front(f As Form)
-        GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {EventArgs.Empty})
-        Ui.Pump(100)
-    End Sub
-
     ''' <summary>The user ends the job with its exit button and is back at the menu, whose form is active again.</summary>
     Private Sub Quit(fm As fm_main, exitButton As Button)
         exitButton.PerformClick()
         Ui.Pump(100)
         Assert.True(fm.Visible)
-        Front(fm)
+        Activate(fm)
         Assert.False(CType(fm.cadTool, zwDrawCAD.ToolClass).Connected)
         Assert.Empty(Ui.Messages)
     End Sub

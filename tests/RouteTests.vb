@@ -142,7 +142,7 @@ Public Class RouteTests
         Dim rc = OpenRoute(fm)
         Calc(rc)
         rc.DataTabControl.SelectedTab = rc.Pg_結果
-        GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(rc, {EventArgs.Empty})
+        Activate(rc)
         Ui.Pump(50)
         rc.Rb_ｸﾘｯｸ位置.Checked = True
         rc.Bt_Hｾﾝﾀｰ.PerformClick()
@@ -217,15 +217,15 @@ Public Class RouteTests
         fm.HelpMenuButton.PerformClick()
         Ui.Pump(100)
         Dim wp = fm.WorkPlaneForm
-        GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(wp, {EventArgs.Empty})
+        Activate(wp)
         Ui.Pump(50)
         zwDrawCAD.Application.Current.Click(1000, 2000)      ' point 1 in the drawing (mm)
         Ui.Pump(50)
-        Enter(wp.Tb_基点１, "A")
+        TypeEnter(wp.Tb_基点１, "A")
         zwDrawCAD.Application.Current.Click(21000, 2000)     ' point 2, 20 m to the right of it
         Ui.Pump(50)
         Assert.Equal("21.0000 , 2.0000", wp.Lb_CADZ2.Text)
-        Enter(wp.Tb_基点２, "B")
+        TypeEnter(wp.Tb_基点２, "B")
         wp.Bt_ﾛｰｶﾙ平面.PerformClick()
         Ui.Pump(50)
         ' scale: 20 m in the drawing / 10 m surveyed = 2; rotation: the drawing's x is the survey's y
@@ -274,7 +274,7 @@ Public Class RouteTests
     End Function
 
     Private Sub Pick(tool As Form)
-        GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tool, {EventArgs.Empty})
+        Activate(tool)
         Ui.Pump(50)
         For Each y In {0, 10000, 20000}
             zwDrawCAD.Application.Current.Click(0, y)
@@ -384,19 +384,14 @@ Public Class RouteTests
         Ui.Pump(50)
         Activate(fm)                                  ' the main window opens the coordinate capture
         Dim cc = fm.cad_clip
-        GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(cc, {EventArgs.Empty})
+        Activate(cc)
         Ui.Pump(50)
         zwDrawCAD.Application.Current.Click(300000, 500000)     ' drawing (300 m, 500 m) is survey x 500, y 300
         Ui.Pump(50)
         Assert.Equal({"500.0000", "300.0000"}, {cc.Lb_To_x.Text, cc.Lb_To_y.Text})
-        Dim typeName = Sub(n As String)
-                           cc.Cb_求点.Text = n
-                           GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(cc.Cb_求点, {New KeyPressEventArgs(ChrW(13))})
-                           Ui.Pump(50)
-                       End Sub
-        typeName("1")                                 ' "IP1" is on the route already
+        TypeEnter(cc.Cb_求点, "1")                                 ' "IP1" is on the route already
         Assert.Equal("同一IP点名は" & vbCrLf & "設定できません。", cc.Lb_Msg.Text)
-        typeName("IP3")
+        TypeEnter(cc.Cb_求点, "IP3")
         cc.Bt_取込み.PerformClick()
         Ui.Pump(50)
         Dim rs As Excel.Worksheet = fm.xlapp.Sheets(2)
@@ -408,18 +403,6 @@ Public Class RouteTests
         Assert.Equal("BP,IP1,IP2,EP,IP3,", Names(rc.DGView_線形))
         Assert.Equal({500.0, 300.0}, Row(rc.DGView_線形, "IP3").Skip(1).Take(2))
         Assert.EndsWith(",KA2IP2,EP,IP3", Ctls(rc))   ' EP is now a plain angle point, IP3 the end
-    End Sub
-
-    Private Sub Enter(tb As TextBox, text As String)
-        tb.Text = text
-        GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tb, {New KeyPressEventArgs(ChrW(13))})
-        Ui.Pump(50)
-    End Sub
-
-    ' The user brings the main window to the front; with no window manager here Activated is raised as it would be.
-    Private Sub Activate(fm As fm_main)
-        GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fm, {EventArgs.Empty})
-        Ui.Pump(50)
     End Sub
 
     Private ReadOnly licence As 初期設定.定数 = 初期設定.FullFLg

@@ -90,6 +90,20 @@ Friend Module Ui
         Next
     End Function
 
+    ''' <summary>The user brings a window to the front. No window manager runs under Xvfb, so the
+    ''' Activated event it would raise is raised here.</summary>
+    Public Sub Activate(f As Form)
+        f.GetType().GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {EventArgs.Empty})
+        Pump()
+    End Sub
+
+    ''' <summary>The user types text into a field and presses Enter.</summary>
+    Public Sub TypeEnter(c As Control, text As String)
+        c.Text = text
+        c.GetType().GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New KeyPressEventArgs(ChrW(13))})
+        Pump()
+    End Sub
+
     ''' <summary>File > new data file: Excel starts with a new book holding one data sheet.</summary>
     Public Function NewBook(fm As fm_main) As Excel.Worksheet
         fm.xl_get_new.PerformClick()
