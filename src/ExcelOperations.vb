@@ -791,7 +791,7 @@ No_set_File:
         Dim tmpOutP() As Point3D
         Dim pnt As Integer
         Dim tmpP() As Point3D
-        Dim idx As Integer
+        Dim idx, prv As Integer
 
         Try
             '出力用エリアのセット
@@ -808,15 +808,15 @@ No_set_File:
                         pnt = idx
                         tmpP(out_pnt).DtSet(0, 0, 0)
                     Else
-                        ' Source points are read at pnt + out_pnt, not idx. They match only when
-                        ' the ctrl0 = 9 points form one unbroken run starting at pnt.
-                        tmpP(out_pnt).x = tmpP(out_pnt - 1).x + cal_lng(InData(pnt + out_pnt - 1), InData(pnt + out_pnt), False)
+                        ' Each point is measured from the flagged point before it (prv), so
+                        ' unflagged rows between them are skipped.
+                        tmpP(out_pnt).x = tmpP(out_pnt - 1).x + cal_lng(InData(prv), InData(idx), False)
                         ' For example, flagged heights 10, 12 and 11 give y values 0, 2 and 1.
-                        tmpP(out_pnt).y = InData(pnt + out_pnt).z - InData(pnt).z
+                        tmpP(out_pnt).y = InData(idx).z - InData(pnt).z
                         tmpP(out_pnt).z = 0
                     End If
 
-                    tmpOutP(out_pnt) = SwapXY(tmpP(out_pnt), CadParameters.座標系)
+                    tmpOutP(out_pnt) = SwapXY(tmpP(out_pnt), CadParameters.座標系) : prv = idx
 
                     out_pnt += 1
                 End If

@@ -402,8 +402,8 @@ Err_Renamed:
                     If XlEndflg = 0 Then
                         XlEndflg = 2
                         ' A sheet counts as set aside only if the x/y/z header is present and this
-                        ' cell holds EscMsg exactly.
-                        If xlsankei.Value = EscMsg Then     '路線選択ﾌﾗｸﾞ
+                        ' cell ends with EscMsg (座標変換 puts its reason before it).
+                        If xlsankei.Value Like "*" & EscMsg Then     '路線選択ﾌﾗｸﾞ
                             If XlEndflg = 2 Then            '測点のｽﾃｰｼｮﾝﾃﾞｰﾀが見つかった場合
                                 XL_Sheet_Data(i).L2Flg = True   '編集可能シートフラグ設定
                             End If

@@ -687,6 +687,7 @@ Err_cad_open_jmp:
             file = ofOutcsv.FileName
             If file Is Nothing Then
             Else
+                runapp.csvget = -9
                 CsvForm = New spa_csv
                 Call CsvForm.ShowDialog(Me)
                 ' Import runs only if the CSV settings dialog leaves runapp.csvget at 100.
