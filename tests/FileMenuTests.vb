@@ -13,27 +13,6 @@ Public Class FileMenuTests
         Return CType(fm.xlapp.ActiveSheet, Excel.Worksheet).Cells(r, c).Value
     End Function
 
-    ' The user presses Enter in a dialog's text box.
-    Private Sub TypeEnter(tb As TextBox, text As String)
-        tb.Text = text
-        GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tb, {New KeyPressEventArgs(ChrW(13))})
-        Ui.Pump()
-    End Sub
-
-    ' The window comes to the front (the window system's Activated, which Xvfb without a window
-    ' manager does not send).
-    Private Sub Activated(f As Form)
-        GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {EventArgs.Empty})
-        Ui.Pump()
-    End Sub
-
-    ' A click on the manager's sheet button (its Click handler; Mono's RadioButton flips the
-    ' check itself before Click even with AutoCheck off).
-    Private Sub ClickRadio(sm As SheetManager, i As Integer)
-        GetType(SheetManager).GetMethod("RB_Tbl_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(sm, {sm.RB_Tbl(i), EventArgs.Empty})
-        Ui.Pump()
-    End Sub
-
     ' A book whose data sheet holds the typed rows; the index is read again as after typing.
     Private Function BookWith(ParamArray rows As Object()()) As fm_main
         Dim fm = Ui.StartMain()
@@ -172,17 +151,17 @@ Public Class FileMenuTests
         fm.xl_Ctrl_sheet.PerformClick()
         Ui.Pump(100)
         Dim sm = fm.SheetManagerForm
-        Activated(sm)
+        Activate(sm)
         Ui.Pump()
         Assert.Single(sm.RB_Tbl)
         Assert.True(sm.RB_Tbl(0).Checked)
-        ClickRadio(sm, 0)                 ' set aside: banner in row 1
+        sm.RB_Tbl(0).PerformClick() : Ui.Pump()                 ' set aside: banner in row 1
         Ui.Pump()
         Dim sh As Excel.Worksheet = fm.xlapp.Sheets(1)
         Assert.Contains("退避中", CStr(sh.Cells(1, 1).Value))
         Assert.Equal("A", sh.Cells(8, 1).Value)
         Assert.Equal(SheetType.FData, CType(XLIdx(1).ctrl(1), SheetType))
-        ClickRadio(sm, 0)                 ' back: row 1 deleted
+        sm.RB_Tbl(0).PerformClick() : Ui.Pump()                 ' back: row 1 deleted
         Ui.Pump()
         Assert.Equal("CAD作図設定", sh.Cells(1, 1).Value)
         Assert.Equal(SheetType.ZData, CType(XLIdx(1).ctrl(1), SheetType))
@@ -352,9 +331,9 @@ Public Class FileMenuTests
         ' the sheet manager brings the marked source sheet back
         fm.xl_Ctrl_sheet.PerformClick()
         Ui.Pump(100)
-        Activated(fm.SheetManagerForm)
+        Activate(fm.SheetManagerForm)
         Ui.Pump()
-        ClickRadio(fm.SheetManagerForm, 0)
+        fm.SheetManagerForm.RB_Tbl(0).PerformClick()
         Ui.Pump()
         Assert.Equal("CAD作図設定", src.Cells(1, 1).Value)
         Assert.Equal(SheetType.ZData, CType(XLIdx(1).ctrl(1), SheetType))
