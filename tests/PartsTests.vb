@@ -208,7 +208,7 @@ Public Class PartsTests
         Assert.StartsWith("カウント済みです。", f.Lb_Msg.Text)
         Assert.Equal("2", f.CountLabel.Text)
         Click(f.Lb_Msg)
-        f.RB_Red.Checked = True : f.RB_Add.Checked = False  ' subtract (as a click leaves them)
+        f.RB_Red.PerformClick()                            ' subtract
         pick(c)
         Assert.Equal({"13.5000", "3"}, {f.Lb_Fm_合計.Text, f.CountLabel.Text})    ' 15.5 - 2
         f.Bt_Cancel.PerformClick()
