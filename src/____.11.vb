@@ -448,8 +448,8 @@ Partial Public Class 路線計算
                 ElseIf ExOBJPnt.sten = SftLocal(0)(0).sten AndAlso _
                                    ExOBJPnt.x = SftLocal(0)(1).x AndAlso _
                                    ExOBJPnt.y = SftLocal(0)(1).y AndAlso _
-                                   ExOBJPnt.z = -SftLocal(0)(1).z / Math.PI * 180 AndAlso _
-                                   ExOBJPnt.z = SftLocal(0)(0).z Then
+                                   ExOBJPnt.Vec = -SftLocal(0)(1).z / Math.PI * 180 AndAlso _
+                                   ExOBJPnt.r = SftLocal(0)(0).z Then
                 Else
                     wPAT = "出力ｼｰﾄのCAD作図基準点と、出力する座標値のCAD作図基準点が違います。" & vbCrLf & vbCrLf & "既に出力ｼｰﾄにある座標値と、今回出力した座標値の関係を" & vbCrLf & "確認してから作業してください。"
                 End If
