@@ -75,6 +75,10 @@ Public Class RouteTests
         ' write to a new data sheet: header, then the stations from row 7, indexed as a data sheet
         rc.DataTabControl.SelectedTab = rc.Pg_結果
         Ui.Pump(50)
+        ' the result rows copy to the clipboard through the grid's menu コピー
+        g.ClearSelection() : g.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = "1").Selected = True
+        rc.ContMenuAns.Items(0).PerformClick()
+        Assert.StartsWith(vbTab & "1" & vbTab & "20" & vbTab, Clipboard.GetText())   ' (row header), 測点, x, y …
         rc.Bt_出力.PerformClick()
         Ui.Pump(100)
         Dim os As Excel.Worksheet = fm.xlapp.ActiveSheet
