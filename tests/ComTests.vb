@@ -12,12 +12,10 @@ Public Class ComTests
     <Fact>
     Public Sub Receive_PointsFromTheInstrumentGoToANewIndexedSheet()
         File.WriteAllLines(pts, {"P1,10.5,20.25,3", "P2,-1,2,0.5"})
-        Dim inst = Instrument("send", pts)
         Dim fm = Ui.StartMain()
         Dim first = Ui.NewBook(fm).Name
         Dim com = OpenCom(fm)
-        com.GetDt.PerformClick()
-        Ui.Pump(100)
+        Dim inst = Receive(com)
         Dim sh As Excel.Worksheet = fm.xlapp.ActiveSheet
         Assert.NotEqual(first, sh.Name)
         Assert.Equal({"P1", "10.5", "20.25", "3", "P2", "-1", "2", "0.5"}, {sh.Cells(7, 1).Value, sh.Cells(7, 2).Value, sh.Cells(7, 3).Value, sh.Cells(7, 4).Value, sh.Cells(8, 1).Value, sh.Cells(8, 2).Value, sh.Cells(8, 3).Value, sh.Cells(8, 4).Value}.Select(Function(v) CStr(v)))
@@ -32,11 +30,9 @@ Public Class ComTests
     <Fact>
     Public Sub Receive_AFrameWithABadChecksumIsNakedAndTakenWhenResent()
         File.WriteAllLines(pts, {"K1,1,2,3"})
-        Dim inst = Instrument("send", pts, "2")          ' frame 2 (the G of K1) first goes out garbled
         Dim fm = Ui.StartMain()
         Ui.NewBook(fm)
-        OpenCom(fm).GetDt.PerformClick()
-        Ui.Pump(100)
+        Dim inst = Receive(OpenCom(fm), "2")             ' frame 2 (the G of K1) first goes out garbled
         Dim sh As Excel.Worksheet = fm.xlapp.ActiveSheet
         Assert.Equal("K1", CStr(sh.Cells(7, 1).Value))
         Assert.Equal(3.0, CDbl(sh.Cells(7, 4).Value))
@@ -46,7 +42,7 @@ Public Class ComTests
     End Sub
 
     <Fact>
-    Public Sub Send_TheSheetsPointsGoToTheInstrument()
+    Public Sub Send_TheSheetsPointsGoToTheInstrument_AReceiveAfterItStartsClean()
         Dim inst = Instrument("receive", pts)
         Dim fm = Ui.StartMain()
         Ui.NewBook(fm)
@@ -58,6 +54,14 @@ Public Class ComTests
         Assert.Equal({"S1,100.25,200.5,10", "S2,-5,0,1.75"}, File.ReadAllLines(pts))
         Assert.Equal("    2 : S2", com.NumberLabel.Text)
         Assert.True(fm.Visible)                            ' the exchange ended: the menu is back
+        ' the instrument's ACK of the Z came after the port was closed: the next 受信 does not read
+        ' it, and a first frame the instrument garbles is resent, each point taken once
+        File.WriteAllLines(pts, {"R1,1,2,3", "R2,4,5,6"})
+        inst = Receive(OpenCom(fm), "1")
+        Dim sh As Excel.Worksheet = fm.xlapp.ActiveSheet
+        Assert.Equal({"R1", "R2", Nothing}, {sh.Cells(7, 1).Value, sh.Cells(8, 1).Value, sh.Cells(9, 1).Value})
+        Assert.True(inst.WaitForExit(5000))
+        Assert.Equal("NAK 1", inst.StandardOutput.ReadToEnd().Trim())
     End Sub
 
     ''' <summary>File > APA通信, and the line's program end picked in the form's port list.</summary>
@@ -68,14 +72,27 @@ Public Class ComTests
         Return fm.SndGet
     End Function
 
-    ''' <summary>Starts the serial line (socat pty pair) and the instrument's stand-in on its end.</summary>
-    Private Function Instrument(ParamArray args As String()) As Process
+    ''' <summary>The user clicks 受信, then sends the points of pts from the instrument: the port
+    ''' takes only what comes once it is open.</summary>
+    Private Function Receive(com As 通信, ParamArray garble As String()) As Process
+        com.BeginInvoke(New MethodInvoker(AddressOf com.GetDt.PerformClick))
+        Dim inst = Instrument({"send", pts}.Concat(garble).ToArray())
+        Ui.Pump(100)
+        Return inst
+    End Function
+
+    ''' <summary>The serial line (socat pty pair).</summary>
+    Public Sub New()
         Start("socat", "pty,raw,echo=0,link=" & instEnd & " pty,raw,echo=0,link=" & port)
         Dim until = DateTime.Now.AddSeconds(5)
         Do While Not (File.Exists(instEnd) AndAlso File.Exists(port)) AndAlso DateTime.Now < until
             Threading.Thread.Sleep(20)
         Loop
-        Return Start("mono", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Instrument.exe") & " " & args(0) & " " & instEnd & " " & String.Join(" ", args.Skip(1)))
+    End Sub
+
+    ''' <summary>Starts the instrument's stand-in on its end of the line, a moment later.</summary>
+    Private Function Instrument(ParamArray args As String()) As Process
+        Return Start("sh", "-c ""sleep 0.3; exec mono " & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Instrument.exe") & " " & args(0) & " " & instEnd & " " & String.Join(" ", args.Skip(1)) & """")
     End Function
 
     Private Function Start(exe As String, args As String) As Process

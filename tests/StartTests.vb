@@ -1,4 +1,5 @@
 ' Start, exit, help, unlock key and the main form's own controls (issue 15), and the exit of issue 8.
+Imports System.IO
 Imports System.Reflection
 
 Public Class StartTests
@@ -32,20 +33,61 @@ Public Class StartTests
 
     <Fact>
     Public Sub End_WithNothingOpen_SavesTheSettingsAndEnds_TheNextStartReadsThemBack()
-        EmptyStore()
-        Dim fm = Ui.StartMain()
-        fm.CadPointCalcItem.PerformClick()               ' 設定 > 座標系 > 数学座標
-        fm.Close()                                       ' closing the window
-        Ui.Pump()
-        Assert.True(fm.IsDisposed)                       ' the program has ended
-        Store.Reload()                                   ' a new start reads the store
-        fm = Ui.StartMain()
-        Popup(fm.cadpropa)                               ' the user opens 設定
-        Assert.True(fm.CadPointCalcItem.Checked)
-        Assert.False(fm.CadPointSearchItem.Checked)
-        Assert.Empty(Ui.Messages)
-        fm.M_End.PerformClick()                          ' 終了 ends it too
-        Assert.True(fm.IsDisposed)
+        ' Two starts of IxleVan.exe itself (its Main and its config), on a new user's store
+        Dim home = Environment.GetEnvironmentVariable("XDG_DATA_HOME")
+        Dim data = Path.Combine(Path.GetTempPath(), "ixv-home-" & Guid.NewGuid().ToString("N"))
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", data)
+        Try
+            Assert.Null(RunProgram(AddressOf SetMathCoordinatesAndCloseTheWindow))
+            Assert.Null(RunProgram(AddressOf NextStartShowsThemAndEnds))
+        Finally
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", home)
+            If Directory.Exists(data) Then Directory.Delete(data, True)
+        End Try
+    End Sub
+
+    Private Shared Sub SetMathCoordinatesAndCloseTheWindow()
+        WhenUp(Sub(fm)
+                   fm.CadPointCalcItem.PerformClick()    ' 設定 > 座標系 > 数学座標
+                   fm.Close()                            ' closing the window
+               End Sub)
+    End Sub
+
+    Private Shared Sub NextStartShowsThemAndEnds()
+        WhenUp(Sub(fm)
+                   Popup(fm.cadpropa)                    ' the user opens 設定
+                   Assert.True(fm.CadPointCalcItem.Checked)
+                   Assert.False(fm.CadPointSearchItem.Checked)
+                   fm.M_End.PerformClick()               ' 終了 ends it too
+               End Sub)
+    End Sub
+
+    ''' <summary>Runs IxleVan.exe as a start does, in a domain of its own with its config; returns
+    ''' what failed in there, or Nothing once the program has ended. The domain stays loaded: Mono's
+    ''' WinForms brings the test process down when a domain it ran in is unloaded.</summary>
+    Private Shared Function RunProgram(user As CrossAppDomainDelegate) As String
+        Dim bin = AppDomain.CurrentDomain.BaseDirectory
+        Dim d = AppDomain.CreateDomain("IxleVan.exe", Nothing, New AppDomainSetup With {.ApplicationBase = bin, .ConfigurationFile = Path.Combine(bin, "IxleVan.exe.config")})
+        d.DoCallBack(user)
+        d.ExecuteAssembly(Path.Combine(bin, "IxleVan.exe"))
+        Return CStr(d.GetData("failed"))
+    End Function
+
+    ''' <summary>The user's hand on the menu window, once the program has shown it.</summary>
+    Private Shared Sub WhenUp(user As Action(Of fm_main))
+        Dim idle As EventHandler = Nothing
+        idle = Sub()
+                   Dim fm = Application.OpenForms.OfType(Of fm_main)().FirstOrDefault()
+                   If fm Is Nothing OrElse Not fm.Visible Then Return
+                   RemoveHandler Application.Idle, idle
+                   Try
+                       user(fm)
+                   Catch ex As Exception
+                       AppDomain.CurrentDomain.SetData("failed", ex.ToString())
+                       Application.Exit()
+                   End Try
+               End Sub
+        AddHandler Application.Idle, idle
     End Sub
 
     <Fact>

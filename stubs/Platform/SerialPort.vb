@@ -1,9 +1,10 @@
 ' Stand-in for System.IO.Ports.SerialPort, the members IxleVan's form 通信 calls, over Mono's own
-' serial helpers (MonoPosixHelper: open_serial, set_attributes, poll_serial, read_serial,
-' write_serial, close_serial). Mono's SerialPort.Open sets the DTR and RTS lines through ioctl
+' serial helpers (MonoPosixHelper: open_serial, set_attributes, discard_buffer, poll_serial,
+' read_serial, write_serial, close_serial). Mono's SerialPort.Open sets the DTR and RTS lines through ioctl
 ' TIOCMGET, which a Linux pseudo-terminal refuses ("Inappropriate ioctl for device"), so the port
 ' never opens on the pty pair that stands for the serial line here; this class opens the line and
 ' sets speed, data bits, parity and stop bits as Mono does, and leaves the modem lines alone.
+' What arrived while the port was closed is discarded at Open, as on a serial port (a pty keeps it).
 ' Compiled into IxleVan itself: VB binds a type declared in the compilation before the framework's
 ' type of the same full name, so the form's code reaches it unchanged.
 Imports System.Runtime.InteropServices
@@ -53,6 +54,7 @@ Namespace Global.System.IO.Ports
             Dim f = open_serial(name)
             If f = -1 Then Throw New IOException(New ComponentModel.Win32Exception().Message & " " & name)
             If Not set_attributes(f, BaudRate, Parity, DataBits, StopBits, 0) Then close_serial(f) : Throw New IOException(name & ": attributes")
+            discard_buffer(f, True)
             fd = f
         End Sub
 
@@ -90,6 +92,8 @@ Namespace Global.System.IO.Ports
         End Function
         <DllImport("MonoPosixHelper", SetLastError:=True)> Private Shared Function set_attributes(ByVal fd As Integer, ByVal baudRate As Integer, ByVal parity As Parity, ByVal dataBits As Integer, ByVal stopBits As StopBits, ByVal handshake As Integer) As Boolean
         End Function
+        <DllImport("MonoPosixHelper", SetLastError:=True)> Private Shared Sub discard_buffer(ByVal fd As Integer, ByVal input As Boolean)
+        End Sub
         <DllImport("MonoPosixHelper", SetLastError:=True)> Private Shared Function poll_serial(ByVal fd As Integer, ByRef [error] As Integer, ByVal timeout As Integer) As Boolean
         End Function
         <DllImport("MonoPosixHelper", SetLastError:=True)> Private Shared Function read_serial(ByVal fd As Integer, ByVal buffer As Byte(), ByVal offset As Integer, ByVal count As Integer) As Integer
