@@ -36,11 +36,13 @@ Public Class RouteTests
         Ui.Pump(100)
     End Sub
 
-    Private Function Row(g As DataGridView, sten As String) As Object()
+    ' The program's grids are typed by their base here: the program and the framework both name a
+    ' System.Windows.Forms.DataGridView (stubs/Platform).
+    Private Function Row(g As MonoForms.DataGridViewCore, sten As String) As Object()
         Return g.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = sten).Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value).ToArray()
     End Function
 
-    Private Function Names(g As DataGridView) As String
+    Private Function Names(g As MonoForms.DataGridViewCore) As String
         Return String.Join(",", g.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)))
     End Function
 
@@ -76,8 +78,9 @@ Public Class RouteTests
         rc.DataTabControl.SelectedTab = rc.Pg_結果
         Ui.Pump(50)
         ' the result rows copy to the clipboard through the grid's menu コピー
-        g.ClearSelection() : g.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = "1").Selected = True
-        rc.ContMenuAns.Items(0).PerformClick()
+        Dim one = g.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = "1")
+        g.ClearSelection() : one.Selected = True
+        RightClick(g, 1, one.Index).Items(0).PerformClick()
         Assert.StartsWith(vbTab & "1" & vbTab & "20" & vbTab, Clipboard.GetText())   ' (row header), 測点, x, y …
         rc.Bt_出力.PerformClick()
         Ui.Pump(100)
@@ -335,15 +338,53 @@ Public Class RouteTests
     End Sub
 
     ' The user selects rows by their headers, right-clicks a row header and picks a menu item.
-    Private Sub Menu(g As DataGridView, item As String, ParamArray rows As Integer())
+    Private Sub Menu(g As MonoForms.DataGridViewCore, item As String, ParamArray rows As Integer())
         g.ClearSelection()
         For Each r In rows : g.Rows(r).Selected = True : Next
-        Dim e As New DataGridViewCellContextMenuStripNeededEventArgs(-1, rows(0))
-        GetType(DataGridView).GetMethod("OnCellContextMenuStripNeeded", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {e})
-        Dim mi = e.ContextMenuStrip.Items.Cast(Of ToolStripItem).First(Function(i) i.Text = item)
+        Dim mi = RightClick(g, -1, rows(0)).Items.Cast(Of ToolStripItem).First(Function(i) i.Text = item)
         Assert.True(mi.Enabled, item)
         mi.PerformClick()
         Ui.Pump(50)
+    End Sub
+
+    ''' <summary>The user right-clicks a cell (column -1: the row's header) of a grid on its tab; returns
+    ''' the menu that opens.</summary>
+    Private Function RightClick(g As MonoForms.DataGridViewCore, col As Integer, row As Integer) As ContextMenuStrip
+        Dim rc = CType(g.FindForm(), 路線計算)
+        rc.DataTabControl.SelectedTab = CType(g.Parent, TabPage)
+        Ui.Pump(50)
+        Dim r = g.GetCellDisplayRectangle(col, row, False)
+        Dim args As New MouseEventArgs(MouseButtons.Right, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)
+        For Each m In {"OnMouseDown", "OnMouseUp"}
+            GetType(Control).GetMethod(m, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {args})
+        Next
+        Ui.Pump(50)
+        Return {rc.ContMenu, rc.ContMenuAns}.Single(Function(c) c.Visible)
+    End Function
+
+    ''' <summary>The user types into a cell of the grid and moves on to the next cell.</summary>
+    Private Sub TypeInto(g As MonoForms.DataGridViewCore, column As String, row As Integer, text As String)
+        g.CurrentCell = g(column, row)
+        g.BeginEdit(True)
+        g.EditingControl.Text = text
+        g.CurrentCell = g(g.Columns(column).Index + 1, row)
+        Ui.Pump(50)
+    End Sub
+
+    <Fact>
+    Public Sub TypedAlignment_IsChecked_Recalculated_AndOfferedForSavingOnExit()
+        Dim fm = Ui.StartMain()
+        Dim rc = OpenRoute(fm)
+        Dim g = rc.DGView_線形
+        TypeInto(g, "x", 1, "abc")                    ' not a number for IP1's x
+        Assert.Equal("入力値に誤りがあります。OK?", rc.Lb_Msg.Text)
+        Assert.Equal(200.0, CDbl(g("x", 1).Value))    ' the old value stays
+        rc.Lb_Msg_Click(Nothing, Nothing)
+        TypeInto(g, "R", 1, "30")                     ' IP1's curve R 50 → 30: TL 30, BC at x 170
+        Near(170, rc.OutXYZ(1).x)
+        rc.Bt_終了.PerformClick()
+        Ui.Pump(50)
+        Assert.Equal("路線計算を終了します。", rc.Lb_Msg.Text)   ' use, new, discard or cancel
     End Sub
 
     Private Function Ctls(rc As 路線計算) As String
