@@ -101,7 +101,7 @@ Public Class PartsTests
     End Sub
 
     <Fact>
-    Public Sub Delete_SubtractsThePickedQuantityAndRemovesTheText_BelowZeroIsRefused()
+    Public Sub Delete_RightClickCancels_ThenSubtractsThePickedQuantityAndRemovesTheText_BelowZeroIsRefused()
         Dim fm As fm_main = Nothing
         Dim doc = Start(fm, {"ボルト", "M8", "本", 5}, {"ナット", "M8", "個", 2})
         Dim sh As Excel.Worksheet = fm.xlapp.ActiveSheet
@@ -111,6 +111,12 @@ Public Class PartsTests
         Ui.Pump(200)
         Dim f = fm.PartsDl
         Activate(f)
+        zwDrawCAD.Application.Current.Pick(bolts)
+        Ui.Pump(100)
+        Click(f.Lb_Msg2, MouseButtons.Right)
+        Assert.Equal("削除する部品をｸﾘｯｸしてください。", f.Lb_Msg3.Text)
+        Assert.Equal(5.0, CDbl(sh.Cells(2, 4).Value))      ' cancelled: nothing taken
+        Assert.Empty(doc.Removed)
         zwDrawCAD.Application.Current.Pick(bolts)
         Ui.Pump(100)
         Click(f.Lb_Msg2)
@@ -272,10 +278,12 @@ Public Class PartsTests
         Assert.Empty(Ui.Messages)
     End Sub
 
-    ''' <summary>The user clicks a message label (left: confirm; right: cancel).</summary>
+    ''' <summary>The user clicks a message label (left: confirm; right: cancel): the button goes down and up over it, as the window gets them.</summary>
     Private Sub Click(l As Control, Optional button As MouseButtons = MouseButtons.Left)
-        Dim left = button = MouseButtons.Left
-        GetType(Control).GetMethod(If(left, "OnClick", "OnMouseDown"), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(l, {If(left, EventArgs.Empty, New MouseEventArgs(button, 1, 0, 0, 0))})
+        Dim down = If(button = MouseButtons.Left, &H201, &H204)    ' WM_LBUTTONDOWN or WM_RBUTTONDOWN, then its button-up
+        Dim wndProc = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        wndProc.Invoke(l, {Message.Create(l.Handle, down, New IntPtr(If(button = MouseButtons.Left, 1, 2)), IntPtr.Zero)})
+        wndProc.Invoke(l, {Message.Create(l.Handle, down + 1, IntPtr.Zero, IntPtr.Zero)})
         Ui.Pump(100)
     End Sub
 
