@@ -350,21 +350,30 @@ Public Class RouteTests
     ''' <summary>The user right-clicks a cell (column -1: the row's header) of a grid on its tab; returns
     ''' the menu that opens.</summary>
     Private Function RightClick(g As MonoForms.DataGridViewCore, col As Integer, row As Integer) As ContextMenuStrip
+        Press(g, col, row, MouseButtons.Right)
         Dim rc = CType(g.FindForm(), 路線計算)
-        rc.DataTabControl.SelectedTab = CType(g.Parent, TabPage)
-        Ui.Pump(50)
-        Dim r = g.GetCellDisplayRectangle(col, row, False)
-        Dim args As New MouseEventArgs(MouseButtons.Right, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)
-        For Each m In {"OnMouseDown", "OnMouseUp"}
-            GetType(Control).GetMethod(m, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {args})
-        Next
-        Ui.Pump(50)
         Return {rc.ContMenu, rc.ContMenuAns}.Single(Function(c) c.Visible)
     End Function
 
-    ''' <summary>The user types into a cell of the grid and moves on to the next cell.</summary>
+    ''' <summary>The user clicks a cell (column -1: the row's header) of a grid on its tab: the button
+    ''' goes down and up over it, as the grid's window gets them.</summary>
+    Private Sub Press(g As MonoForms.DataGridViewCore, col As Integer, row As Integer, Optional button As MouseButtons = MouseButtons.Left)
+        CType(g.FindForm(), 路線計算).DataTabControl.SelectedTab = CType(g.Parent, TabPage)
+        Ui.Pump(50)
+        Dim r = g.GetCellDisplayRectangle(col, row, False)
+        Dim at As New IntPtr((r.Y + r.Height \ 2) << 16 Or (r.X + r.Width \ 2))
+        Dim down = If(button = MouseButtons.Left, &H201, &H204)    ' WM_LBUTTONDOWN or WM_RBUTTONDOWN, then its button-up
+        For Each m In {Message.Create(g.Handle, down, New IntPtr(If(button = MouseButtons.Left, 1, 2)), at), Message.Create(g.Handle, down + 1, IntPtr.Zero, at)}
+            GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {m})
+        Next
+        Ui.Pump(50)
+    End Sub
+
+    ''' <summary>The user clicks a cell of the grid, types into it and moves on to the next cell. The
+    ''' keys go where the keyboard focus is: the grid must hold it.</summary>
     Private Sub TypeInto(g As MonoForms.DataGridViewCore, column As String, row As Integer, text As String)
-        g.CurrentCell = g(column, row)
+        Press(g, g.Columns(column).Index, row)
+        Assert.True(g.Focused)
         g.BeginEdit(True)
         g.EditingControl.Text = text
         g.CurrentCell = g(g.Columns(column).Index + 1, row)
@@ -376,10 +385,13 @@ Public Class RouteTests
         Dim fm = Ui.StartMain()
         Dim rc = OpenRoute(fm)
         Dim g = rc.DGView_線形
-        TypeInto(g, "x", 1, "abc")                    ' not a number for IP1's x
+        Assert.False(g.Focused)
+        TypeInto(g, "x", 1, "abc")                    ' a click on a cell focuses the grid; not a number for IP1's x
         Assert.Equal("入力値に誤りがあります。OK?", rc.Lb_Msg.Text)
         Assert.Equal(200.0, CDbl(g("x", 1).Value))    ' the old value stays
+        Assert.False(g.ContainsFocus)                 ' the message hid the grid's tab with the editor focused
         rc.Lb_Msg_Click(Nothing, Nothing)
+        Assert.True(g.Focused)                        ' the grid holds the keyboard again
         TypeInto(g, "R", 1, "30")                     ' IP1's curve R 50 → 30: TL 30, BC at x 170
         Near(170, rc.OutXYZ(1).x)
         rc.Bt_終了.PerformClick()

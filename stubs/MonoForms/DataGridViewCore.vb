@@ -7,7 +7,10 @@
 ' - CellValidated comes once the cell holds the new value (Mono raises it before it stores it);
 ' - a right click leaves the selection and the current cell alone, raises CellContextMenuStripNeeded
 '   for the cell or row header under the mouse and shows the menu the handler hands back (Mono
-'   selects on any button and never raises the event).
+'   selects on any button and never raises the event);
+' - Select(), and so a click on a cell, focuses the grid when it does not hold the focus (Mono only
+'   makes it the form's active control, and focuses that only while the form holds the focus: once a
+'   message has hidden the grid's tab with its editor focused, no control of the form did).
 Imports System.Reflection
 
 Public Class DataGridViewCore
@@ -33,6 +36,11 @@ Public Class DataGridViewCore
     Protected Overrides Sub OnCellValidated(ByVal e As DataGridViewCellEventArgs)
         If IsCurrentCellInEditMode Then CurrentCell.Value = CurrentCell.ParseFormattedValue(CurrentCell.EditedFormattedValue, CurrentCell.InheritedStyle, Nothing, Nothing)
         MyBase.OnCellValidated(e)
+    End Sub
+
+    Protected Overrides Sub [Select](ByVal directed As Boolean, ByVal forward As Boolean)
+        MyBase.Select(directed, forward)
+        If Not ContainsFocus Then Focus()
     End Sub
 
     Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
