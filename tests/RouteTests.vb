@@ -280,7 +280,7 @@ Public Class RouteTests
         Return doc
     End Function
 
-    Private Sub Pick(tool As Form)
+    Private Sub Pick(tool As Control)
         Activate(tool)
         Ui.Pump(50)
         For Each y In {0, 10000, 20000}

@@ -8,8 +8,8 @@ Imports System.Reflection
 Friend Module Ui
     ''' <summary>The text of every message box shown, in order.</summary>
     Public ReadOnly Messages As New List(Of String)
-    Private ReadOnly answers As New Queue(Of Func(Of Form, Boolean))
-    Private ReadOnly seen As New HashSet(Of Form)
+    Private ReadOnly answers As New Queue(Of Func(Of Object, Boolean))   ' the framework's forms (the program's Form shadows the name)
+    Private ReadOnly seen As New HashSet(Of Object)
     Private WithEvents tm As Timer
 
     ''' <summary>Runs the message loop for a while, so timers, invokes and events go through.</summary>
@@ -63,7 +63,7 @@ Friend Module Ui
     End Sub
 
     Private Sub tm_Tick(sender As Object, e As EventArgs) Handles tm.Tick
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+        For Each f In Application.OpenForms.Cast(Of Object).ToArray()
             If Not f.Modal OrElse Not f.Visible Then Continue For
             If f.GetType().Name = "MessageBoxForm" Then
                 If seen.Add(f) Then Messages.Add(CStr(Field(f, "msgbox_text")))
@@ -92,7 +92,7 @@ Friend Module Ui
 
     ''' <summary>The user brings a window to the front. No window manager runs under Xvfb, so the
     ''' Activated event it would raise is raised here.</summary>
-    Public Sub Activate(f As Form)
+    Public Sub Activate(f As Control)
         f.GetType().GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {EventArgs.Empty})
         Pump()
     End Sub
@@ -131,7 +131,7 @@ Friend Module Ui
 
     ''' <summary>Puts every window of the test away.</summary>
     Public Sub Cleanup()
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+        For Each f In Application.OpenForms.Cast(Of Control).ToArray()
             Dim fm = TryCast(f, fm_main)
             If fm IsNot Nothing Then        ' the program lets go of Excel and the CAD first
                 fm.xlapp = Nothing
