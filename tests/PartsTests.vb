@@ -278,12 +278,9 @@ Public Class PartsTests
         Assert.Empty(Ui.Messages)
     End Sub
 
-    ''' <summary>The user clicks a message label (left: confirm; right: cancel): the button goes down and up over it, as the window gets them.</summary>
+    ''' <summary>The user clicks a message label (left: confirm; right: cancel).</summary>
     Private Sub Click(l As Control, Optional button As MouseButtons = MouseButtons.Left)
-        Dim down = If(button = MouseButtons.Left, &H201, &H204)    ' WM_LBUTTONDOWN or WM_RBUTTONDOWN, then its button-up
-        Dim wndProc = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        wndProc.Invoke(l, {Message.Create(l.Handle, down, New IntPtr(If(button = MouseButtons.Left, 1, 2)), IntPtr.Zero)})
-        wndProc.Invoke(l, {Message.Create(l.Handle, down + 1, IntPtr.Zero, IntPtr.Zero)})
+        Ui.MouseClick(l, button)
         Ui.Pump(100)
     End Sub
 

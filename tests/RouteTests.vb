@@ -355,18 +355,12 @@ Public Class RouteTests
         Return {rc.ContMenu, rc.ContMenuAns}.Single(Function(c) c.Visible)
     End Function
 
-    ''' <summary>The user clicks a cell (column -1: the row's header) of a grid on its tab: the button
-    ''' goes down and up over it, as the grid's window gets them.</summary>
+    ''' <summary>The user clicks a cell (column -1: the row's header) of a grid on its tab.</summary>
     Private Sub Press(g As MonoForms.DataGridViewCore, col As Integer, row As Integer, Optional button As MouseButtons = MouseButtons.Left)
         CType(g.FindForm(), 路線計算).DataTabControl.SelectedTab = CType(g.Parent, TabPage)
         Ui.Pump(50)
         Dim r = g.GetCellDisplayRectangle(col, row, False)
-        Dim at As New IntPtr((r.Y + r.Height \ 2) << 16 Or (r.X + r.Width \ 2))
-        Dim down = If(button = MouseButtons.Left, &H201, &H204)    ' WM_LBUTTONDOWN or WM_RBUTTONDOWN, then its button-up
-        For Each m In {Message.Create(g.Handle, down, New IntPtr(If(button = MouseButtons.Left, 1, 2)), at), Message.Create(g.Handle, down + 1, IntPtr.Zero, at)}
-            GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {m})
-        Next
-        Ui.Pump(50)
+        Ui.MouseClick(g, button, New Drawing.Point(r.X + r.Width \ 2, r.Y + r.Height \ 2))
     End Sub
 
     ''' <summary>The user clicks a cell of the grid, types into it and moves on to the next cell. The

@@ -97,6 +97,17 @@ Friend Module Ui
         Pump()
     End Sub
 
+    ''' <summary>The user presses a mouse button over a control (at a point of its client area) and
+    ''' lets it go there: the button-down and button-up messages go through the control's window.</summary>
+    Public Sub MouseClick(c As Control, button As MouseButtons, Optional at As Drawing.Point = Nothing)
+        Dim down = If(button = MouseButtons.Left, &H201, &H204)    ' WM_LBUTTONDOWN or WM_RBUTTONDOWN, then its button-up
+        Dim position As New IntPtr(at.Y << 16 Or at.X)
+        Dim wndProc = GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance)
+        wndProc.Invoke(c, {Message.Create(c.Handle, down, New IntPtr(If(button = MouseButtons.Left, 1, 2)), position)})
+        wndProc.Invoke(c, {Message.Create(c.Handle, down + 1, IntPtr.Zero, position)})
+        Pump()
+    End Sub
+
     ''' <summary>The user types text into a field and presses Enter.</summary>
     Public Sub TypeEnter(c As Control, text As String)
         c.Text = text
