@@ -1,7 +1,6 @@
 ' CAD操作 menu jobs (issue 10): open a drawing, draw the data sheet or its selected rows, coordinate
 ' capture, slope-distance label and continuous line, run from fm_main's menu as a user runs them.
 Imports System.IO
-Imports System.Reflection
 Imports zwDrawCAD
 
 Public Class CadMenuTests
@@ -19,11 +18,6 @@ Public Class CadMenuTests
     Private Shared Function Marks(doc As Document) As String()
         Return doc.AllOf(ZwClassType.ZwClassType_Mark).Select(Function(p) $"{p.X1},{p.Y1}").ToArray()
     End Function
-
-    Private Shared Sub ClickLabel(c As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
-        Ui.Pump()
-    End Sub
 
     Private Shared Function Cad() As zwDrawCAD.Application
         Return zwDrawCAD.Application.Current
@@ -368,7 +362,7 @@ Public Class CadMenuTests
         Ui.Pump()
         Assert.StartsWith("破棄終了します。OK?", f.Lb_Msg.Text)
         Assert.Single(Lines(doc))
-        ClickLabel(f.Lb_Msg)                        ' the user confirms by clicking the message
+        Ui.MouseClick(f.Lb_Msg, MouseButtons.Left)      ' the user confirms by clicking the message
         Assert.Empty(Lines(doc))
         Assert.True(fm.Visible)
         Activate(fm)

@@ -101,12 +101,12 @@ Public Class StartTests
         Assert.False(fm.IsDisposed)
         Assert.True(fm.Lb_Msg.Visible)
         Assert.StartsWith("エクセルは終了しません。", fm.Lb_Msg.Text)
-        Mouse(fm.Lb_Msg, MouseButtons.Right)
+        Ui.MouseClick(fm.Lb_Msg, MouseButtons.Right)
         Assert.False(fm.Lb_Msg.Visible)
         Assert.False(fm.IsDisposed)
         fm.M_End.PerformClick()
         Assert.True(fm.Lb_Msg.Visible)
-        Mouse(fm.Lb_Msg, MouseButtons.Left)
+        Ui.MouseClick(fm.Lb_Msg, MouseButtons.Left)
         Assert.True(fm.IsDisposed)
         Assert.Equal(1, excel.Workbooks.Count)           ' the book stays open in Excel
     End Sub
@@ -119,7 +119,7 @@ Public Class StartTests
         Assert.EndsWith(" Help_目次_Click", fm.Lb_Msg.Text)
         fm.Help_Online.PerformClick()
         Assert.EndsWith(" Help_Online_Click", fm.Lb_Msg.Text)
-        Mouse(fm.Lb_Msg, MouseButtons.Left)              ' a left click puts the message away
+        Ui.MouseClick(fm.Lb_Msg, MouseButtons.Left)              ' a left click puts the message away
         Assert.False(fm.Lb_Msg.Visible)
         Assert.False(fm.IsDisposed)
     End Sub
@@ -198,14 +198,6 @@ Public Class StartTests
         Store.ExEProp = ""
         Store.KeyNo = ""
         Store.Save()
-    End Sub
-
-    ''' <summary>The user presses a mouse button on the control and lets go: MouseDown, then Click.</summary>
-    Private Shared Sub Mouse(c As Control, button As MouseButtons)
-        Dim args As New MouseEventArgs(button, 1, 2, 2, 0)
-        Invoke(c, GetType(Control), "OnMouseDown", args)
-        Invoke(c, GetType(Control), "OnClick", args)
-        Ui.Pump()
     End Sub
 
     ''' <summary>The user opens a menu: its Popup event.</summary>
