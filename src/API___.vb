@@ -130,6 +130,7 @@ Module API関係
                 Catch ex As Exception
                     MsgBox(ex.Message + " ForceSetForegroundWindow")
                 End Try
+                AttachThreadInput(hThread, forehThread, False)
             End If
         End If
     End Sub
@@ -141,9 +142,9 @@ Module API関係
 
     Declare Sub FatalExit Lib "KERNEL32" Alias "FatalExit" (ByVal Hwnd As Long)
 
-    Declare Function GetClassName Lib "User32" Alias "GetClassNameA" (ByVal hwnd As Long, ByRef lpClassName As System.Text.StringBuilder, ByVal nMaxCount As Long) As Long
+    Declare Function GetClassName Lib "User32" Alias "GetClassNameA" (ByVal hwnd As Long, ByVal lpClassName As System.Text.StringBuilder, ByVal nMaxCount As Long) As Long
     Declare Function SetFocusAPI Lib "USER32" Alias "SetFocus" (ByVal hWnd As Long) As Long
-    Declare Function GetExitCodeProcess Lib "kernel32" (ByVal hProcess As Long, ByVal lpExitCode As Long) As Long
+    Declare Function GetExitCodeProcess Lib "kernel32" (ByVal hProcess As Long, ByRef lpExitCode As Long) As Long
     Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Long) As Long
     Declare Function GetDesktopWindow Lib "user32" () As Long
     Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As Long, ByVal lpszOp As String, ByVal lpszFile As String, ByVal lpszParams As String, ByVal lpszDir As String, ByVal FsShowCmd As Long) As Long
