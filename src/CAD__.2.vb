@@ -229,7 +229,7 @@ L0:
         Dim pdata As Double
         Dim PrtPP(WrtPP.Length - 1) As Point3D
         Dim c_ang As Double
-        Dim S_Data(2) As Double
+        Dim S_Data(WrtPP.Length - 1) As Double
         Dim S_Int_PP As Point3D
         Dim S_Int_PP1 As Point3D
         Dim downx As Double, downy As Double
@@ -264,12 +264,12 @@ L0:
             End If
         Next
         If WrtPP(0).ctrl0 = 10 Then
-            S_Data(0) = RoundToDecimalPlaces(cal_lng(PrtPP(0), PrtPP(2), Zchk), Keta)
-            pdata = cal_todo(cal_ang(PrtPP(0), PrtPP(2)))
+            S_Data(0) = RoundToDecimalPlaces(cal_lng(PrtPP(0), PrtPP(WrtPP.Length - 1), Zchk), Keta)
+            pdata = cal_todo(cal_ang(PrtPP(0), PrtPP(WrtPP.Length - 1)))
             pdata = CAngle_Chk(pdata)
             cadDoc.AddGroupfixedtext(CADDB, Format(S_Data(0), Fmt),
-                                                (cal_cntr(PrtPP(0), PrtPP(2)).x * CadParameters.X倍率 + downx) * CadParameters.単位,
-                                                (cal_cntr(PrtPP(0), PrtPP(2)).y * CadParameters.Y倍率 + downy) * CadParameters.単位,
+                                                (cal_cntr(PrtPP(0), PrtPP(WrtPP.Length - 1)).x * CadParameters.X倍率 + downx) * CadParameters.単位,
+                                                (cal_cntr(PrtPP(0), PrtPP(WrtPP.Length - 1)).y * CadParameters.Y倍率 + downy) * CadParameters.単位,
                                                 pdata, CAD_Para.文字1)
         End If
 
