@@ -282,12 +282,13 @@ Err_Set_Mrk_Chr_Size:
 		End With
 		
 		GoTo end_CAD_pdrw
-' Resume Next skips any failing statement and carries on with the rest of the loop, so a bad row
-' never stops the drawing.
+' A failing statement shows an error message and ends the drawing, so a bad row is reported
+' rather than drawn.
 err_CAD_pdrw: 
-		Resume Next
+		MsgBox("Error CAD_pdrw(CAD操作) " & Err.Description)
+		Resume end_CAD_pdrw
 end_CAD_pdrw: 
-		Marshal.ReleaseComObject(ActSht)
+		If ActSht IsNot Nothing Then Marshal.ReleaseComObject(ActSht)
 		
 	End Sub
 	Public Sub CAD_Mrk_pdrw(ByVal cadDoc As zwDrawCAD.Document, ByVal msgxlapp As Excel.Application)
@@ -352,9 +353,10 @@ end_CAD_pdrw:
 		
 		GoTo end_CAD_Mrk_pdrw
 err_CAD_pdrw: 
-		Resume Next
+		MsgBox("Error CAD_Mrk_pdrw(CAD操作) " & Err.Description)
+		Resume end_CAD_Mrk_pdrw
 end_CAD_Mrk_pdrw: 
-		Marshal.ReleaseComObject(ActSht)
+		If ActSht IsNot Nothing Then Marshal.ReleaseComObject(ActSht)
 		
 	End Sub
 	Public Sub CAD_Wrt_SLen(ByVal cdDoc As zwDrawCAD.Document, ByVal CADDB As Integer, ByVal p0 As 初期設定.Point3D, ByVal p1 As 初期設定.Point3D, ByVal p2 As 初期設定.Point3D, ByVal S_Len As Double, ByVal L_Flg As Boolean, ByVal ShtIdx As Integer)
