@@ -33,11 +33,11 @@ Module ClothoidHelpers
                     InP(LRId).ctl = InP(LoopId).ctl
                 End If
                 DelLen += 1
+            Else
+                ' LRId moves on only when LoopId is kept, so each point is compared with the
+                ' last kept point in its lane.
+                LRId = LoopId
             End If
-            ' LRId moves on even when LoopId was deleted, so each point is compared with its
-            ' immediate lane predecessor. With a tolerance t and points 0, 1, 2 spaced 0.6t apart,
-            ' points 1 and 2 are both dropped even though point 2 is 1.2t from point 0.
-            LRId = LoopId
         Catch ex As Exception
             MsgBox(ex.Message & " SameP_Id")
         End Try
@@ -142,12 +142,12 @@ Module ClothoidHelpers
                     ' The comparison uses the last kept point, so a run of close stations
                     ' collapses into one entry.
                     If Math.Abs(路線計算部品.StenLen_Get(WkCp(OutLen - 1).sten, Stenlen, 初期設定.Operation.ALL, StenPat) - 路線計算部品.StenLen_Get(InCp(i).sten, Stenlen, 初期設定.Operation.ALL, StenPat)) < 初期設定.CadParameters.精度 * 100 Then
-                        ' The label test and the concatenation use the input neighbour i-1, not
-                        ' the kept entry WkCp(OutLen-1).
-                        If InCp(i - 1).ctl IsNot Nothing And InCp(i - 1).ctl <> "" Then
+                        ' The label test and the concatenation use the kept entry WkCp(OutLen-1).
+                        If WkCp(OutLen - 1).ctl IsNot Nothing And WkCp(OutLen - 1).ctl <> "" Then
                             If InCp(i).ctl IsNot Nothing And InCp(i).ctl <> "" Then
+                                Dim KeptCtl As String = WkCp(OutLen - 1).ctl
                                 WkCp(OutLen - 1) = InCp(i)
-                                WkCp(OutLen - 1).ctl = InCp(i - 1).ctl & InCp(i).ctl
+                                WkCp(OutLen - 1).ctl = KeptCtl & InCp(i).ctl
                             End If
                         ElseIf InCp(i).ctl IsNot Nothing And InCp(i).ctl <> "" Then
                             WkCp(OutLen - 1) = InCp(i)
@@ -391,7 +391,7 @@ Module ClothoidHelpers
                     Calc_Center_Clo_Add()
                     If CalPat = 初期設定.定数.逆転 Then
                         CP(0).ctrl0 = -CP(0).ctrl0
-                        CP(0).Data(3) = IP(2).Data(3) - CloL
+                        CP(0).Data(3) = IP(0).Data(3) - CloL
                     Else
                         CP(0).Data(3) = CloL
                     End If
