@@ -646,8 +646,6 @@ L0:
                 ' Two empty cells in a row end the scan.
                 If Format(NextData.Value, "") = "" Then
                     ope = -9
-                Else
-                    StCell = StCell + 1
                 End If
                 System.Runtime.InteropServices.Marshal.ReleaseComObject(NextData)
             Else
