@@ -184,6 +184,7 @@ L0:
     End Sub
 
     Private Sub Ctl_Box_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
+        EndFlg = -100
         Bt_中止_Click(Nothing, Nothing)
     End Sub
 
