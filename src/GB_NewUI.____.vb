@@ -98,8 +98,10 @@ L0:
 
         Exit Sub
 
-' An error returns here without Jyu_End_Ope, so the tool stays connected.
+' An error shows a message, then ends the operation through Jyu_End_Ope.
 L0:
+        MsgBox(Err.Description & " cad_get_LButtonDown(部品作表)")
+        Jyu_End_Ope(9)
 
     End Sub
 
