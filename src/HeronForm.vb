@@ -727,6 +727,7 @@ L0:
     Private Sub M_Sten_Mov_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles M_Sten_Mov.Click
         On Error GoTo L0
         If workTable.Rows.Count = 0 Then Exit Sub
+        If DBG_Slct_Row + 1 > workTable.Rows.Count Then Exit Sub
 
         Me.TopMost = False
         H_Row_Ope = New RowMoveDeleteForm
@@ -877,8 +878,9 @@ L0:
         End Select
     End Sub
     Private Sub Ctl_Box_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
-        ' Closing the form always goes through the discard path, including its confirmation when
-        ' rows exist.
+        ' Closing the form always goes through the discard path. Its confirmation is skipped,
+        ' because a closed form cannot answer it.
+        F_End_Flg = -100
         Menu_Calc_End_Click(Nothing, Nothing)
     End Sub
     ''' <summary>
