@@ -922,9 +922,10 @@ ErrorHandler:
                 Calc_Data(1)(0) = IN_Tbl(0)(0)
                 Calc_Data(1)(0).r = cal_lng(IN_Tbl(1)(0), IN_Tbl(1)(1), True)
             End If
-            Calc_3_With_2L(Calc_Data)
-            H_Sing_Dou = Dir_Jg_with_XYZ(JG_Tra, Calc_Data)
-            XYZ_Parts_Copy(Calc_Data(2)(H_Sing_Dou), IN_Tbl(0)(Tmp0), "xyz")
+            If Calc_3_With_2L(Calc_Data) = 9 Then
+                H_Sing_Dou = Dir_Jg_with_XYZ(JG_Tra, Calc_Data)
+                XYZ_Parts_Copy(Calc_Data(2)(H_Sing_Dou), IN_Tbl(0)(Tmp0), "xyz")
+            End If
         Catch ex As Exception
             MsgBox(ex.Message + "  Make_Tra_1(ﾍﾛﾝﾌｫｰﾑ部品)")
         End Try
@@ -1040,13 +1041,13 @@ ErrorHandler:
                 H_xlrng(idx + 2, 9).value = workTbl.Rows(idx).ItemArray(15)
             Next
         End With
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(H_xlrng)
 Exit_ErrorHandler:
         ' The exit label is reached on both the normal and the error path, so ScreenUpdating is
         ' restored either way.
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(H_Align)
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(H_xlwst)
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(H_xlshts)
+        If H_xlrng IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(H_xlrng)
+        If H_Align IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(H_Align)
+        If H_xlwst IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(H_xlwst)
+        If H_xlshts IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(H_xlshts)
         H_xlapp.ScreenUpdating = True
         Exit Sub
 ErrorHandler:
