@@ -476,6 +476,7 @@ L0:
 
 
             If Same_PSet_Chk(.workTable, .H_ans) = -9 Then
+                .PtenNo -= 1
                 .Activate()
                 Msg_Box(.Lb_Msg, "同一三角形があります。OK?", 0)
                 Exit Sub
@@ -929,8 +930,9 @@ L0:
     End Sub
 
     Private Sub Ctl_Box_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
-        ' Closing the form takes the same path as the discard menu, so the prompt and the CAD
-        ' cleanup still run.
+        ' Closing the form takes the same path as the discard menu without the prompt, so the CAD
+        ' cleanup still runs.
+        F_End_Flg = -100
         Call Menu_Calc_End_Click(Nothing, Nothing)
     End Sub
 
