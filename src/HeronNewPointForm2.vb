@@ -310,6 +310,8 @@ ErrSb:
                     PtenNo += 1
                     NewFlg = 9
                     Tmp_Data_xyz(0).sten = Format$(PtenNo)
+                ElseIf InpStep < 4 Or H_ans.CadDbId = 0 Then
+                    NewFlg = -9
                 End If
 
                 Select Case InpStep
@@ -909,8 +911,10 @@ err_sb:
 
     Private Sub Ctl_Box_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         ' Closing runs the same discard path as the menu, so with rows present the
-        ' confirmation overlay appears first.
+        ' confirmation overlay appears first and the close waits for it.
+        Dim Asked As Boolean = (Me.F_End_Flg = 9)
         Me.Menu_Calc_End_Click(Nothing, Nothing)
+        If Not Asked AndAlso Me.F_End_Flg = 9 Then e.Cancel = True
     End Sub
 
     Friend Sub Lb_Msg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Lb_Msg.Click
