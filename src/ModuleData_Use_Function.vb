@@ -958,8 +958,8 @@ ErrHand:
         Next i : InCnt = cnt - 1
         ' When more than MxIdx+1 non-empty entries remain, the array is cut to MxIdx+1 entries.
         If InCnt > MxIdx Then
-            For j = InCnt + 1 To MxIdx
-                TBL(InCnt) += TBL(j)
+            For j = MxIdx + 1 To InCnt
+                TBL(MxIdx) += TBL(j)
             Next j : ReDim Preserve TBL(MxIdx)
         Else : ReDim Preserve TBL(InCnt)
         End If
