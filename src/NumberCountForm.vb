@@ -137,6 +137,10 @@ L0:
         If lStatus = 1 Then
             Dim pri As zwDrawCAD.Primitive
             pri = GetSelectPrimitive(vw)
+            If pri Is Nothing Then
+                Call Change_Mode(Me.cad_get, TMP_vw, Z1cddoc)
+                Exit Sub
+            End If
             ' CAD_DB was just set by GetSelectPrimitive, so this duplicate test must follow that
             ' call; -9 means the same position is already in Add_Red.
             If CAD_DB_Chk() = -9 Then
@@ -351,7 +355,7 @@ L1:
             Me.Lb_Fm_合計.Text = ""
             Me.CountLabel.Text = ""
         Else
-            AllNo = RoundToDecimalPlaces(AllNo, XlsSettings.桁数)
+            AllNo = RoundToDecimalPlaces(AllNo, 4)
             Me.Lb_Fm_合計.Text = Format(AllNo, MakeFormatPattern(XlsSettings.桁数))
             Me.CountLabel.Text = Format(Add_Red.Length(), "")
         End If
