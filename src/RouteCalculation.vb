@@ -51,12 +51,13 @@ Module RouteCalculation
                 Dim SSok() As Double = Nothing
                 If SSten <> Nothing Then
                     SSok = StenLen_Get_InDsp_Double(LineXYZ, SSten)
+                    If SSok Is Nothing Then Continue For
                     For j As Integer = i + 1 To DgView.RowCount - 1
                         Dim ESok() As Double = Nothing
                         Dim ESten As String = DgView(0, j).Value
                         If ESten <> Nothing Then
                             ESok = StenLen_Get_InDsp_Double(LineXYZ, ESten)
-                            If SSok(0) = ESok(0) Then
+                            If ESok IsNot Nothing AndAlso SSok(0) = ESok(0) Then
                                 If Math.Round(SSok(1), HMenKeta, _
                                     MidpointRounding.AwayFromZero) = Math.Round(ESok(1), HMenKeta, _
                                                 MidpointRounding.AwayFromZero) Then
@@ -222,7 +223,7 @@ Module RouteCalculation
             ''*************************************
             '  入力がない時ＯＫ
             If DGCbECtl.EditingControlFormattedValue = "" Then
-                Return Mret
+                Return Operation.OK
             End If
             ''*************************************
             ''同じ文字がある時番号にする
@@ -476,7 +477,7 @@ Module RouteCalculation
                             If WS(1).ctrl3 = 50 Then
                                 ang1 = cal_ang(InData(i - 1), InData(i))
                                 ang2 = cal_ang(InData(i), InData(i + 1))
-                                If Math.Abs(ang1 - ang2) > CadParameters.精度 * 10 Then
+                                If Math.Abs(Math.IEEERemainder(ang1 - ang2, 2 * Math.PI)) > CadParameters.精度 * 10 Then
                                     _check = True
                                 End If
                             End If
@@ -866,7 +867,7 @@ Module RouteCalculation
             Dim para, ang1, ang2 As Double
             ang1 = cal_ang(InData, P1)
             ang2 = cal_ang(InData, P2)
-            para = (ang1 + ang2) / 2
+            para = ang1 + Math.IEEERemainder(ang2 - ang1, 2 * Math.PI) / 2
 
             Dim P3 As Point3D
 
@@ -1563,18 +1564,18 @@ Module RouteCalculation
             '数値を求める
             Dim Rep As String = Nothing
 
-            ' Each Replace works on the original Sok, so only the last of VB, VS and VE found is
+            ' Each Replace works on what the previous one left, so every VB, VS and VE found is
             ' removed, and the result is True only when what remains is a number. Example: VB12.5
             ' gives True. A plain 12.5 gives False, because Rep stays Nothing and Double.Parse
             ' throws.
             If Sok.Contains("VB") Then
-                Rep = Sok.Replace("VB", "")
+                Rep = If(Rep, Sok).Replace("VB", "")
             End If
             If Sok.Contains("VS") Then
-                Rep = Sok.Replace("VS", "")
+                Rep = If(Rep, Sok).Replace("VS", "")
             End If
             If Sok.Contains("VE") Then
-                Rep = Sok.Replace("VE", "")
+                Rep = If(Rep, Sok).Replace("VE", "")
             End If
 
             Try
@@ -2116,12 +2117,13 @@ NextP:
                                 Exit Try
                             End If
                         End If
-                        Chkd(0) = Math.Abs(Math.Round(JudgePointOnLine(Cp, LineXYZ(j)), HMenKeta + 1, MidpointRounding.AwayFromZero))
+                        Chkd(0) = Math.Round(JudgePointOnLine(Cp, LineXYZ(j)), HMenKeta + 1, MidpointRounding.AwayFromZero)
                         If Chkd(0) = -9 Then
                             MRet = False
                             ErrIP = i
                             Exit Try
                         End If
+                        Chkd(0) = Math.Abs(Chkd(0))
                         If W_LineCtl_Chk(LineXYZ(j)) = True Then
                             Exit For
                         End If
