@@ -75,10 +75,20 @@ Err_Renamed:
                             .CADXY_Tbl(i) = Nothing
                         End If
                     End If
+                    If Not .Sten_Tbl Is Nothing Then
+                        If Not .Sten_Tbl(i) Is Nothing Then .Sten_Tbl(i).Dispose()
+                        If Not .Ang_Tbl(i) Is Nothing Then .Ang_Tbl(i).Dispose()
+                        If Not .Scale_Tbl(i) Is Nothing Then .Scale_Tbl(i).Dispose()
+                    End If
 
                 Next i
                 .RB_Tbl = Nothing
                 .CADXY_Tbl = Nothing
+                .Sten_Tbl = Nothing
+                .Ang_Tbl = Nothing
+                .Scale_Tbl = Nothing
+                .Height = .OpenFormSize
+                .Lb_Msg.Height = .OpenLbSize
 
             End If
             .M_form.Visible = True
@@ -136,6 +146,7 @@ Err_Renamed:
         Dim i As Integer
 
         With Me
+            If .RB_Tbl Is Nothing Then Exit Sub
             ' Controls are disabled while the window is inactive. RB_Set enables them again on the
             ' next activation.
             For i = 0 To .RB_Tbl.Length - 1
@@ -353,6 +364,7 @@ Err_Renamed:
                 ExlEvnt_ONF.Invoke(True)                            'Excelイベント開始
             End If
         Catch ex As Exception
+            ExlEvnt_ONF.Invoke(True)                                'Excelイベント開始
             Msg_Box(Lb_Msg, ex.Message & " RB_Tbl_Click(ｼｰﾄ管理)", 1)
         End Try
     End Sub
@@ -424,12 +436,13 @@ NextType:
 Err_Renamed:
         ' An error before the x/y/z header check passes sets the flag to 1, and one after it sets
         ' 3; both resume with the next statement. A second error on the same sheet leaves the flag
-        ' at 1 or 3 and ends the whole read.
+        ' at 1 or 3 and resumes too, so the read goes on to the next sheet.
         Select Case XlEndflg '状況に応じて移動
             Case 0                '終了状態を調べる
                 XlEndflg = 1
                 Resume Next
-            Case 1
+            Case 1, 3
+                Resume Next
             Case 2
                 XlEndflg = 3
                 Resume Next
@@ -448,7 +461,7 @@ EndSub:
         Dim ReadFlg As Integer = -100
 
         ' On the first activation there is no snapshot, so the rows are always built.
-        If Tmp_XL_Sheet_Data Is Nothing Then
+        If Tmp_XL_Sheet_Data Is Nothing OrElse RB_Tbl Is Nothing Then
             Return 5
         End If
         If XL_Sheet_Data.Length <> Tmp_XL_Sheet_Data.Length Then
