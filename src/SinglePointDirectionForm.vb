@@ -371,6 +371,7 @@ L1:
                     Me._targetPoints(0).z = TmpSpa.z
                     Me.H_GetPoi(1)(0).z = TmpSpa.z
 
+                    Me.Cb_求点.SelectedIndex = -1
                     Me.Cb_求点.SelectedIndex = 0
                     Me.Cb_求点.Select()
 
@@ -661,6 +662,7 @@ L0:
             Case 1
                 Call Msg_Box(Lb_Msg, "斜距離の入力に誤りがあります。OK?", 0)
                 Tb_斜距離.Text = "0"
+                Exit Sub
 
             Case 2
 
@@ -756,6 +758,7 @@ L0:
 
         Exit Sub
 L0:
+        M_form.IntStep = 100
         Call Msg_Box(Lb_Msg, "Error Bt_上取込み_Click(１点から座標計算_方向)", 1)
 
     End Sub
@@ -823,6 +826,7 @@ L0:
 
         Exit Sub
 L0:
+        M_form.IntStep = 100
         Call Msg_Box(Lb_Msg, "Error Bt_新取込み_Click(１点から座標計算_方向)" & JmpErrMsg.ErrMsg, 1)
     End Sub
 
