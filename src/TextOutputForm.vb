@@ -229,10 +229,9 @@ Jmp1:
             ActX = (xlRnM.Column + SX)
             ActY = (xlRnM.Row + SY)
             System.Runtime.InteropServices.Marshal.ReleaseComObject(xlRnM)
-            ' The next cell is selected on a separate thread. ActX and ActY must be set before
-            ' Start because XLSelect reads them.
-            Dim th As New System.Threading.Thread(AddressOf Me.XLSelect)
-            th.Start()
+            ' The next cell is selected here, on the form's thread, so the next click reads the
+            ' moved active cell. ActX and ActY must be set first because XLSelect reads them.
+            Call XLSelect()
         End If
 
     End Sub
@@ -395,7 +394,12 @@ EndLine:
     Private Sub TB_ang_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TB_ang.KeyPress
         If e.KeyChar = vbCr Then
             e.Handled = True
-            CadParameters.TxOutTexAng = Integer.Parse(TB_ang.Text)
+            Dim intAng As Integer
+            If Integer.TryParse(TB_ang.Text, intAng) Then
+                CadParameters.TxOutTexAng = intAng
+            Else
+                TB_ang.Text = CadParameters.TxOutTexAng
+            End If
             Select Case CadParameters.TxOutTexAng
                 Case 0
                     Call RB_ang0_click(Nothing, Nothing)
