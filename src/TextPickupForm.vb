@@ -162,6 +162,10 @@ L0:
         Me.TMP_vw = vw
         If lStatus = 1 Then
             tmp = GetSelectPrimitive(vw)
+            If tmp Is Nothing Then
+                Call Change_Mode(Me.cad_get, Me.TMP_vw, Me.Z1cddoc)
+                Exit Sub
+            End If
 
             EntType = tmp.ClassType
 
@@ -217,6 +221,7 @@ L0:
 
         Exit Sub
 L1:
+        If M_form.IntStep = -100 Then M_form.IntStep = 100
         Msg_Box(Me.Lb_Msg, "Error cad_get_StatusChange(ﾃｷｽﾄ拾い)", 1)
     End Sub
 
