@@ -297,9 +297,10 @@ L1:
             Call Dsp_Fm_Data(Tmp_Data_xyz, Cb_求点, Lb_To_x, Lb_To_y, Lb_To_z, Sp_yyyymmddhhmmss, False, 0)
 
             H_GetPoi(3) = Tmp_Data_xyz
+            Call Enable_Ctrl("0,0,1,1")
         End If
 
-        ' This is only stored here. It takes effect when Enable_Ctrl is next called.
+        ' For an existing station this is only stored here. It takes effect when Enable_Ctrl is next called.
         Key_EnableCtrl = "0,0,1,1"
 
         Cb_求点.SelectedIndex = 0
@@ -1003,6 +1004,7 @@ L0:
 
         Exit Sub
 L0:
+        If M_form.IntStep = -100 Then M_form.IntStep = 100
         Msg_Box(Lb_Msg, "Error Bt_新取込み_Click(３点から座標計算)" & JmpErrMsg.ErrMsg, 1)
     End Sub
 
