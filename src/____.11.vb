@@ -502,7 +502,7 @@ Partial Public Class 路線計算
                 Exit Sub
             End If
 
-            If DGView_結果.RowCount <= 1 Then
+            If DGView_結果.RowCount <= 1 OrElse OffsetPoints Is Nothing Then
                 Line_Lb_Msg("出力するﾃﾞｰﾀがありません。" & vbCrLf & _
                             "計算ﾀﾌﾞの計算ﾎﾞﾀﾝをｸﾘｯｸして、ﾃﾞｰﾀを作成してください。OK?", MessageControl.通常ｴﾗｰ)
                 Exit Sub
@@ -542,6 +542,7 @@ Partial Public Class 路線計算
 
             ' IntStep is held at -100 while the sheet is written and formatted, then set to 100.
             M_form.IntStep = -100  'オートの計測ルーチン
+            Try
             estenCell.Value = OutDA
             XL_H_Align(Z1xlapp, wEx.Index, "a", Excel.XlHAlign.xlHAlignCenter)        '全体の左寄せを解除するためどうしても必要
             NCellRange = wEx.Range("1:2")             'Marshal
@@ -553,7 +554,9 @@ Partial Public Class 路線計算
             ' above.
             Range_Merge(Z1xlapp, wEx.Index, "c1:e1")                     'e.Row_Merge(行からの表示セル範囲)
             Range_Merge(Z1xlapp, wEx.Index, "f1:h1")                     'e.Row_Merge(行からの表示セル範囲)
-            M_form.IntStep = 100
+            Finally
+                M_form.IntStep = 100
+            End Try
             XLS_shtidex_read(DeleTimerON, DeleTimerOFF, Z1xlapp, wEx.Index, Operation.CHG)
             System.Runtime.InteropServices.Marshal.ReleaseComObject(NCellRange)
             System.Runtime.InteropServices.Marshal.ReleaseComObject(estenCell)
