@@ -53,7 +53,7 @@ Partial Public Class 路線計算
 
             ' For example, 20 m between stations split into 4 gives 5 m sections, and these must
             ' not be shorter than DivLen.
-            If Slen / Snum < DivLen Then
+            If Snum = 0 OrElse Slen / Snum < DivLen Then
                 Line_Lb_Msg("測点分割の最小区間が " &
                             DivLen.ToString &
                             "m 以上になるように、分割数を設定してください。OK?" &
@@ -81,7 +81,7 @@ Partial Public Class 路線計算
         'テキストボックスに数値以外が入力された場合、入力を無効にする
         'Enterキー時　検討の次の処理の移動
         If e.KeyChar = vbCr OrElse
-           Char.IsDigit(e.KeyChar) = False Then
+           (Char.IsDigit(e.KeyChar) = False AndAlso Char.IsControl(e.KeyChar) = False) Then
             'Enterキーの処理を完了したとする
             Bt_calc.Select()
             e.Handled = True
@@ -259,7 +259,7 @@ Partial Public Class 路線計算
                             If StrTop.Contains("*") Then   ''左　に対象があるか？
                                 Select Case .Columns(e.ColumnIndex).Name
                                     Case "入側A"
-                                        Dim StrSub As String = CStr(.Item(e.ColumnIndex + 1, e.RowIndex).Value)
+                                        Dim StrSub As String = Convert.ToString(.Item(e.ColumnIndex + 1, e.RowIndex).Value)
                                         If StrSub.Contains("*") Then
                                             Line_Lb_Msg("入力値に誤りがあります。OK?", MessageControl.通常ｴﾗｰ)
                                             .CancelEdit()
@@ -267,7 +267,7 @@ Partial Public Class 路線計算
                                         End If
 
                                     Case "出側A"
-                                        Dim Str As String = CStr(.Item(e.ColumnIndex - 1, e.RowIndex).Value)
+                                        Dim Str As String = Convert.ToString(.Item(e.ColumnIndex - 1, e.RowIndex).Value)
                                         If Str.Contains("*") Then
                                             Line_Lb_Msg("入力値に誤りがあります。OK?", MessageControl.通常ｴﾗｰ)
                                             .CancelEdit()
@@ -431,6 +431,7 @@ Partial Public Class 路線計算
         Catch ex As Exception
             Line_Lb_Msg(ex.Message & " DGView_線形_Leave", MessageControl.異常ｴﾗｰ)
         Finally
+            _lineOperationState = Operation.NUN      ''run ope end
             DGVEvWorkFlg = True
         End Try
     End Sub
