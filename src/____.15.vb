@@ -244,7 +244,7 @@ Handles Bt_横断出力.Click
     Private Sub LButtonDown(ByVal vw As zwDrawCAD.View, ByVal DownPoint As zwDrawCAD.DPoint)
         '座標点は中心杭を仮定
         Dim stlen As Double
-        Dim SokuType As Integer
+        Dim SokuType As Integer = CadParameters.座標系
         ' Errors in this handler jump to lblerr rather than a Try block. A FormatException from
         ' Double.Parse on a non-numeric Tb_StenLen.Text ends up there too.
         On Error GoTo lblerr
@@ -299,6 +299,7 @@ Handles Bt_横断出力.Click
         End If
         Exit Sub
 lblerr: 'On Error GoTo の行き先
+        CadParameters.座標系 = SokuType
         If JmpErrMsg.ErrMsg = "" Then
             Call Line_Lb_Msg("Error cad_get_LButtonDown", MessageControl.異常ｴﾗｰ)
         Else
