@@ -277,6 +277,8 @@ Partial Module 路線計算部品
                                 Else
                                     k += 1
                                 End If
+                            Else
+                                k += 1
                             End If
 Tobasu:
                             If RData(k - 1).Data Is Nothing Then                                 'はじめて見つかる管
@@ -341,6 +343,7 @@ Tobasu:
             ReDim Preserve RData(0 To k - 1)
         Catch ex As Exception
             MsgBox(ex.Message & " Merge_NSok")
+            Exit Function
         End Try
         Merge_NSok = RData
     End Function
