@@ -191,6 +191,7 @@ L0:     ''エラー処理
         If lStatus = 1 Then
             Dim gdat As Primitive
             gdat = Me.GetSelectPrimitive(vw)
+            If gdat Is Nothing Then Call CadPartDrawing.Change_Mode(Me.cad_get, TMP_vw, Z1cddoc) : Exit Sub
             ' These types carry text used as the key into the parts list; dimensions need their
             ' value extracted. Any other type only resets the tool mode.
             Select Case gdat.ClassType
@@ -374,6 +375,7 @@ L0:     ''エラー処理
             End If
             M_form.IntStep = 100
         Catch ex As Exception
+            M_form.IntStep = 100
             Call Msg_Box(Lb_Msg, ex.Message & " Parts_Dell(部品削除)", 1)
         End Try
     End Function
@@ -396,9 +398,10 @@ L0:     ''エラー処理
     ''----------------------------------------------------------------------------------------
     Private Sub Lb_Msg2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Lb_Msg2.Click
         Me.Lb_Msg2.Visible = False
-        If Parts_Dell() = 9 Then
+        Dim Rtn As Integer = Parts_Dell()
+        If Rtn = 9 Then
             Call Msg_Box(Lb_Msg3, "削除する部品をｸﾘｯｸしてください。", 0)
-        Else
+        ElseIf Rtn = -9 Then
             Call Msg_Box(Lb_Msg, "[ " & Cb_部品名.Text & " ] の数量がﾏｲﾅｽになります。" & vbCrLf & _
             "部品表の数量に誤りがあります。OK?", 1)
         End If
