@@ -310,17 +310,20 @@ L0:
                         ' Excel events are switched off while the route sheet is written and
                         ' switched on again at the end.
                         ExlEvnt_ONF.Invoke(False)
-                        If Sten_Flg <> -9 Then
-                            .cad_get.RemoveAllPointMark()  'CADマーキング点消去
-                            CAD_Wrt_MkStn(Z1cddoc, IPGetSftId, ChangedExcelData)
-                        End If
-                        ' The route data is read again after writing so the next Line_SameP check
-                        ' sees the new IP point.
-                        LineData = XLS_Sht_Rng_Read_L(Z1xlapp, IPGetLineShtId)
-                        SetLineNo = Get_Set_LineNo(LineData)
-                        xls_wrt_Line_cddt(Z1xlapp, ChangedExcelData, SetLineNo)
-                        LineData = XLS_Sht_Rng_Read_L(Z1xlapp, IPGetLineShtId)
-                        ExlEvnt_ONF.Invoke(True)
+                        Try
+                            If Sten_Flg <> -9 Then
+                                .cad_get.RemoveAllPointMark()  'CADマーキング点消去
+                                CAD_Wrt_MkStn(Z1cddoc, IPGetSftId, ChangedExcelData)
+                            End If
+                            ' The route data is read again after writing so the next Line_SameP check
+                            ' sees the new IP point.
+                            LineData = XLS_Sht_Rng_Read_L(Z1xlapp, IPGetLineShtId)
+                            SetLineNo = Get_Set_LineNo(LineData)
+                            xls_wrt_Line_cddt(Z1xlapp, ChangedExcelData, SetLineNo)
+                            LineData = XLS_Sht_Rng_Read_L(Z1xlapp, IPGetLineShtId)
+                        Finally
+                            ExlEvnt_ONF.Invoke(True)
+                        End Try
                     End If
 
                 Else
@@ -361,6 +364,7 @@ L0:
                 Exit Sub
             End With
         Catch ex As Exception
+            If M_form.IntStep = -100 Then M_form.IntStep = 100
             Msg_Box(Lb_Msg, ex.Message & " Bt_新取込み_Click0" & JmpErrMsg.ErrMsg, 1)
         Finally
             If xlsheet IsNot Nothing Then Marshal.ReleaseComObject(xlsheet)
