@@ -20,6 +20,8 @@ Public Class 部品配置
     Dim CAD_Char As 初期設定.CADChar
     Dim SetNo As Double
     Dim SetIdx As Integer
+    Dim TexSetOK As Boolean
+    Dim CanUndo As Boolean
 
     Public Sub New()
         MyBase.New()
@@ -209,11 +211,12 @@ L0:
             ' The text is added to the drawing before the sheet count is written. Tex_Set also
             ' stores SetNo and SetIdx for undo.
             .Tex_Set()
+            If .TexSetOK = False Then Exit Sub
             .Bt_配置_Click()
         End With
         set_propa(Z1cddoc.Application)
         ' Undo becomes available only after a placement.
-        Bt_取り消し.Enabled = True
+        Bt_取り消し.Enabled = True : CanUndo = True
         Exit Sub
 L0:
         ' An empty ErrMsg means the failure did not come with a message, so a generic one is
@@ -284,6 +287,7 @@ L1:
 
     Private Sub Tex_Set()
         On Error GoTo L0
+        TexSetOK = False
         ' If the quantity is not a number, Parse fails, L0 reports the error, and no text is
         ' added.
         SetNo = Double.Parse(TB_配置数量.Text)
@@ -292,6 +296,7 @@ L1:
         SetIdx = Cb_部品名.SelectedIndex
         CAD_DB = Ret_Grp_DB(Z1cddoc)
         Z1cddoc.AddGroupfixedtext(CAD_DB, PartsMake(), CAD_Char.CharBasePoi.x, CAD_Char.CharBasePoi.y, CadParameters.TxOutTexAng, CadParameters.TxOutTexPos)
+        TexSetOK = True
         Exit Sub
 L0:
         Msg_Box(Lb_Msg, "Error Tex_Set(部品配置)")
@@ -326,7 +331,7 @@ L0:
     Private Sub Bt_取り消し_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Bt_取り消し.Click
         ' Only one step can be undone: the button is disabled again right after.
         CAD_DB = CadPartDrawing.CADRemoveAt(Z1cddoc, CAD_DB)
-        Bt_取り消し.Enabled = False : TB_配置数量.Select()
+        Bt_取り消し.Enabled = False : CanUndo = False : TB_配置数量.Select()
         M_form.IntStep = -100
         XLParts = XL_Line_Write(Z1xlapp, "ｶﾞﾌﾞ部品表", XL_Parts(SetIdx), SetNo, -1)
         M_form.IntStep = 100
@@ -448,7 +453,8 @@ L0:
     Private Sub TB_ang_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TB_ang.KeyPress
         If CStr(e.KeyChar) = vbCr Then
             e.Handled = True
-            CadParameters.TxOutTexAng = Integer.Parse(TB_ang.Text)
+            Dim Ang As Integer
+            If Integer.TryParse(TB_ang.Text, Ang) Then CadParameters.TxOutTexAng = Ang Else TB_ang.Text = CStr(CadParameters.TxOutTexAng)
             ' An angle other than 0, 45 or 90 is still used, but all three radio buttons are left
             ' unchecked.
             Select Case CadParameters.TxOutTexAng
@@ -467,7 +473,7 @@ L0:
                 .GB_配置設定.Enabled = True
                 .GB_TexPos.Enabled = True
                 .Cb_部品名.Enabled = True
-                .Bt_取り消し.Enabled = True
+                .Bt_取り消し.Enabled = CanUndo
                 '配置数量
                 .TB_配置数量.Select()
             End With
