@@ -213,7 +213,7 @@ L0:     Msg_Box(Lb_Msg, "Error Len_Ang(座標変換)", 1)
 
                 ' Rows 7 to ctrl(0)+1 map to indexes 0 to ctrl(0)-6. For example, ctrl(0)=20
                 ' covers rows 7..21, which fill Tmp_Data_xyz(0..14).
-                ReDim Tmp_Data_xyz(XLIdx(Index).ctrl(0) - 6)
+                ReDim Tmp_Data_xyz(Math.Max(XLIdx(Index).ctrl(0) - 6, 0))
                 cp_In.z = 0 : cp_ta.z = 0
                 Dim o As Integer
                 For o = 7 To XLIdx(Index).ctrl(0) + 1
@@ -254,6 +254,7 @@ L0:     Msg_Box(Lb_Msg, "Error Len_Ang(座標変換)", 1)
                     StaEndLabel_Hold = StaEndLabel
                     StaEndLabel = Lb_Msg
                     Call StaEnd_LB_Ctrl("座標変換中", 500, In_Timer)
+                    Try
                     ' IntStep stays -100 while the sheet is rewritten and becomes 100 afterwards.
                     M_form.IntStep = -100
                     xlapp.ScreenUpdating = False
@@ -285,11 +286,16 @@ L0:     Msg_Box(Lb_Msg, "Error Len_Ang(座標変換)", 1)
                     Call Out_KDT_Xls_Sheet(xlapp, Tmp_Data_xyz)
                     Public_Timer_Msg.Label = Lb_Msg
                     Call DAO関係.XLS_idx_add(DeleTimerON, DeleTimerOFF, xlapp)
+                    Catch
+                    xlapp.ScreenUpdating = True
+                    Throw
+                    Finally
                     M_form.IntStep = 100
                     In_Timer.Dispose() : In_Timer = Nothing
                     Lb_Msg.Text = ""
                     Lb_Msg.Visible = False
                     StaEndLabel = StaEnd_LabelHold
+                    End Try
                 End If
             Else
                 Msg_Box(Lb_Msg, "ﾃﾞｰﾀｼｰﾄではありません。OK?", 0)
