@@ -269,8 +269,8 @@ ErrorHandle:
     '　　　　[In]e As system.EventArgs：イベント情報
     '************************************************************************
     Private Sub Ctl_Box_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
-        ' Closing the form runs the same end path, including the question when two or more points
-        ' are held.
+        ' Closing the form runs the same end path, without the question, since the form is gone.
+        EndFlg = -100
         Call M_Jyu_End_Click(Nothing, Nothing)
     End Sub
 
@@ -526,6 +526,8 @@ ErrorHandle:
         On Error GoTo ErrorHandle
         ' Nothing has been picked yet, so there is nothing to undo.
         If InpStep = 1 Then Exit Sub
+        ' Undo is ignored while waiting for the placement click.
+        If JyuSet = 10 Then Exit Sub
 
         With Me
             .cad_get.RemoveAllPointMark()
