@@ -113,6 +113,11 @@ End_sub:
                 ' workbook changes made while the form was inactive.
                 If Me.Tb_基点１.Text <> "" Then
                     GetSten = ExcelParts.Same_Sten_Get_Tbl(xlapp, Me.Tb_基点１.Text)
+                    If GetSten Is Nothing = True Then
+                        Dim Typed As String = Me.Tb_基点１.Text
+                        Call Form_Clear()
+                        Me.Tb_基点１.Text = Typed
+                    End If
                 End If
                 Call RB_Set()
                 With Me
