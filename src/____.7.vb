@@ -240,7 +240,8 @@ L0:
     Private Sub Ctl_Box_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
 
 
-        ' Closing goes through the same end path as the menu, including the discard prompt.
+        ' Closing goes through the same end path as the menu, without the discard prompt.
+        Me.EndFlg = -100
         Call M_Jyu_End_Click(Nothing, Nothing)
     End Sub
 
@@ -769,7 +770,6 @@ L0:
             ' Returns to the sheet that was active before the output.
             xlsheets(XLINDEXNME).select()
 
-            Marshal.ReleaseComObject(xlsheet)
             Marshal.ReleaseComObject(xlsheets)
 
             Me.M_form.IntStep = 100
