@@ -99,6 +99,7 @@ Partial Public Class 路線計算
                 IPGetLineShtId = -9
                 IPGetSftId = -9
             Else
+                If LineSheetIdx = -999 Then LineSheetIdx = ShtExist_Chk(Z1xlapp, RouteSheetComboBox.Text)
                 IPGetLineShtId = LineSheetIdx
                 IPGetSftId = ShiftId
                 Dim o As BindingSource = CType(Me.DGView_線形.DataSource, BindingSource)
@@ -148,6 +149,7 @@ Partial Public Class 路線計算
         Bt_終了.Visible = True
         DataTabControl.Visible = True
         Me.ControlBox = True
+        LineIPGetFlg = 処理種別.処理無
     End Sub
     ''' <summary>
     ''' The four end buttons are stacked in a column, each twice as wide as 終了 and sharing its right
@@ -223,12 +225,15 @@ Partial Public Class 路線計算
             ' Excel events are switched off while the route sheet is selected, so selecting it
             ' raises no workbook event handlers.
             ExlEvnt_ONF(False)
-            Dim Sheets As Excel.Sheets = CType(Z1xlapp.Sheets, Excel.Sheets)
-            Dim Sheet As Excel.Worksheet = CType(Sheets.Item(LineSheetIdx), Excel.Worksheet)
-            Sheet.Select(Missing.Value)
-            Marshal.ReleaseComObject(Sheet)
-            Marshal.ReleaseComObject(Sheets)
-            ExlEvnt_ONF(True)
+            Try
+                Dim Sheets As Excel.Sheets = CType(Z1xlapp.Sheets, Excel.Sheets)
+                Dim Sheet As Excel.Worksheet = CType(Sheets.Item(LineSheetIdx), Excel.Worksheet)
+                Sheet.Select(Missing.Value)
+                Marshal.ReleaseComObject(Sheet)
+                Marshal.ReleaseComObject(Sheets)
+            Finally
+                ExlEvnt_ONF(True)
+            End Try
 
             ' The mode is set before Bt_終了_Click, so that call takes the 座標取得 branch. It writes
             ' straight to the route sheet without showing the end buttons.
@@ -250,12 +255,15 @@ Partial Public Class 路線計算
             End If
 
             ExlEvnt_ONF(False)
-            Dim Sheets As Excel.Sheets = CType(Z1xlapp.Sheets, Excel.Sheets)
-            Dim Sheet As Excel.Worksheet = CType(Sheets.Item(LineSheetIdx), Excel.Worksheet)
-            Sheet.Select(Missing.Value)
-            Marshal.ReleaseComObject(Sheet)
-            Marshal.ReleaseComObject(Sheets)
-            ExlEvnt_ONF(True)
+            Try
+                Dim Sheets As Excel.Sheets = CType(Z1xlapp.Sheets, Excel.Sheets)
+                Dim Sheet As Excel.Worksheet = CType(Sheets.Item(LineSheetIdx), Excel.Worksheet)
+                Sheet.Select(Missing.Value)
+                Marshal.ReleaseComObject(Sheet)
+                Marshal.ReleaseComObject(Sheets)
+            Finally
+                ExlEvnt_ONF(True)
+            End Try
 
             ' Bt_終了_Click has no branch for 測点取得, so the save choice still applies. End_Ope then
             ' keeps this mode and the sheet index.
@@ -335,6 +343,8 @@ Partial Public Class 路線計算
             Z1xlapp.ScreenUpdating = True
             M_form.IntStep = 100
         Catch ex As Exception
+            Z1xlapp.ScreenUpdating = True
+            M_form.IntStep = 100
             Line_Lb_Msg(ex.Message & " " & "Out_Line_Data_to_Excel", MessageControl.異常ｴﾗｰ)
         End Try
         ' Released outside the Try, so the cell and sheet references are freed even when writing
