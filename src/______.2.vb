@@ -119,6 +119,8 @@ L0:
                 ' An empty sten means the section is incomplete. Exit Function then returns an
                 ' empty point and skips the height step.
                 If H_GP(1)(0).sten = "" Then Exit Function
+                ' With two points the end is point 2, so the end reference is measured as point 2.
+                If i = 2 And KJ = 3 Then KJ = 2
                 BD_Len = cal_lng(H_GP(0)(H_GP(0)(0).ctrl0), H_GP(1)(H_GP(1)(0).ctrl0), False)
                 PG.X = H_Len
                 If i = 3 Then
@@ -351,6 +353,7 @@ L1:
         Select Case LCF
             Case 50
                 If H_GP(1)(0).sten = "" Then Exit Function
+                If i = 2 And KJ = 3 Then KJ = 2
                 ' These section lengths repeat those in Get_XYZ_K_to_S, so the slope conversion
                 ' uses the same section limits.
                 BD_Len = cal_lng(H_GP(0)(H_GP(0)(0).ctrl0), H_GP(1)(H_GP(1)(0).ctrl0), False)
