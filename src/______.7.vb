@@ -313,12 +313,12 @@ Partial Module 路線計算部品
         Dim LC, SC, TC, SKEI, Flg As Integer
         Dim no As Boolean = False
 
-        LC = CInt(GetCp.ctrl2 / 100000)
+        LC = CInt(Fix(GetCp.ctrl2 / 100000))
         '１００位台     １０００位台     １００００位台      1000000
-        SC = CInt((GetCp.ctrl2 Mod 100000) / 10000)
-        TC = CInt(((GetCp.ctrl2 Mod 100000) Mod 10000) / 1000)
-        SKEI = CInt((((GetCp.ctrl2 Mod 100000) Mod 10000) Mod 1000) / 100)
-        Flg = CInt(((((GetCp.ctrl2 Mod 100000) Mod 10000) Mod 1000) Mod 100) / 10)
+        SC = CInt(Fix((GetCp.ctrl2 Mod 100000) / 10000))
+        TC = CInt(Fix(((GetCp.ctrl2 Mod 100000) Mod 10000) / 1000))
+        SKEI = CInt(Fix((((GetCp.ctrl2 Mod 100000) Mod 10000) Mod 1000) / 100))
+        Flg = CInt(Fix(((((GetCp.ctrl2 Mod 100000) Mod 10000) Mod 1000) Mod 100) / 10))
         Dim Soy As Integer = CInt((((((GetCp.ctrl2 Mod 100000) Mod 10000) Mod 1000) Mod 100) Mod 10) / 1)
 
         Try
@@ -466,7 +466,11 @@ Partial Module 路線計算部品
                 SK = CInt(Fix(Double.Parse(Sten)))
                 TSten = Double.Parse(Sten)
                 If SK = TSten Then
-                    StenLen_Get = Double.Parse(Sten) * StenLen
+                    If Pat = Operation.BOT Then
+                        StenLen_Get = 0.0
+                    Else
+                        StenLen_Get = Double.Parse(Sten) * StenLen
+                    End If
                     OKNG = Operation.OK
                 Else
                     OKNG = Operation.NG
