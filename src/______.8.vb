@@ -614,6 +614,7 @@ Partial Module 路線計算部品
                     End If
                 End If
 
+                EdID(Wdga) = UsID(Wdga)
                 DGVStock(Wdga)(UsID(Wdga)) = Wxyz
 
 
@@ -636,8 +637,8 @@ Partial Module 路線計算部品
                 Dim Wdga As Integer = DGVId(InDGV)
                 If Pat = 初期設定.定数.順転 Then
                     If UsID(Wdga) = EdID(Wdga) Then
-                        ' -9 marks that there is no further step, and Nothing is returned.
-                        UsID(Wdga) = -9
+                        ' There is no further step, so Nothing is returned.
+                        Return Nothing
                     ElseIf EdID(Wdga) > UsID(Wdga) Then
                         UsID(Wdga) += 1
                     Else
@@ -649,7 +650,7 @@ Partial Module 路線計算部品
                     End If
                 Else
                     If UsID(Wdga) = StID(Wdga) Then
-                        UsID(Wdga) = -9
+                        Return Nothing
                     ElseIf StID(Wdga) < UsID(Wdga) Then
                         UsID(Wdga) -= 1
                     Else
