@@ -486,6 +486,7 @@ L0:
             Exit Sub
 
         Catch ex As Exception
+            ExlEvnt_ONF(True)
             Msg_Box(Lb_Msg, ex.Message & " Bt_SetWrite_Click", 1)
         Finally
             If R1 IsNot Nothing Then
