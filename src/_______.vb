@@ -1269,6 +1269,7 @@ L0:
         End If
         Exit Sub
 L0:
+        If M_form.IntStep = -100 Then M_form.IntStep = 100
         With Me
             Msg_Box(.Lb_Msg, "Error Bt_新取込み_Click(既知点から新点)" & JmpErrMsg.ErrMsg, 1)
         End With
@@ -1307,9 +1308,9 @@ L0:
             If ln_KTen < 0 Or ln_KiJyun1 < 0 Or ln_KiJyun3 < 0 Then GoTo ErrJmpound
             Rtn(2) = H_GetPoi(2)(ln_KiJyun3)
         End If
-        Rtn(0).ctrl0 = 9        '有効な基点が取得できた時(Seek_search用)
         Rtn(0) = H_GetPoi(0)(ln_KTen)
         Rtn(1) = H_GetPoi(1)(ln_KiJyun1)
+        Rtn(0).ctrl0 = 9        '有効な基点が取得できた時(Seek_search用)
         Return Rtn
 L1:
         With Me
