@@ -784,6 +784,7 @@ L0:
 
         Exit Sub
 L0:
+        M_form.IntStep = 100
 
         Msg_Box(Lb_Msg, "Error Bt_新取込み_Click(断面から座標計算)" & JmpErrMsg.ErrMsg, 1)
 
