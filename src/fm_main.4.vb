@@ -422,7 +422,7 @@ ErrorHandler:
         If retry <= 0 Then
             EndProcess()
             retry += 1
-            GoTo RetryStart
+            Resume RetryStart
         End If
         Msg_Box(Lb_Msg, "Error CADNewTool(Eldatec2)", 1)
 
