@@ -318,8 +318,9 @@ ErrTp:
             If Me.InvokeRequired = True Then
                 Dim Ddeleg As New Sft_Set_Delegate(AddressOf Sft_Set_Ctl)
                 Me.Invoke(Ddeleg, (New Object() {Operation.NG, xlapp}))
+            Else
+                Call Sft_Set_Ctl(Operation.NG, xlapp)
             End If
-            Call Sft_Set_Ctl(Operation.NG, xlapp)
         End If
 
         ' The title set here is the text that xlapp_NewWorkbook and xlapp_WorkbookOpen pass to
@@ -674,7 +675,7 @@ ErrTp:
             Call ExlSht_Make(Nothing)
             Call ExlKmK_Write(xlapp, -999) '関数入力
             ' Excel event handling is switched off while the index is built and switched back on
-            ' below only when no exception occurs.
+            ' below, also when an exception occurs.
             ExlEvnt_ONF(False)
             Public_Timer_Msg.Label = Msg_Label_Get()
 
@@ -688,6 +689,7 @@ ErrTp:
 
             Exit Sub
         Catch ex As Exception
+            ExlEvnt_ONF(True)
             ' When a message is already present, ErrNo keeps whatever value was set with it.
             If JmpErrMsg.ErrMsg = "" Then
                 JmpErrMsg.ErrMsg = " xl_make_sheet_Click"
