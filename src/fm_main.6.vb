@@ -119,7 +119,7 @@ Err_xlapp_WorkbookNewSheet:
 
         Dim wksK As Excel.Worksheet
 
-        wksK = xlapp.ActiveSheet
+        wksK = Sh
         DeActShtName = wksK.Name
         Marshal.ReleaseComObject(wksK)
 
@@ -211,6 +211,7 @@ Err_xlapp_WorkbookNewSheet:
                 End If
             End If
         End If
+        XLcnt = 0
 
         Public_Timer_Msg.Label = Msg_Label_Get()
         DeleTimerON = New Dele_Timer_ON(AddressOf Idx_Make_Timer_ON)
@@ -348,6 +349,8 @@ Err_FileMenuPopup:
             Marshal.ReleaseComObject(XlWksht)
             Marshal.ReleaseComObject(XlSts)
         Catch oExcept As Exception
+            IntStep = 100
+            xlapp.ScreenUpdating = True
             MsgBox(oExcept.Message & " ExlSht_Make")
         End Try
     End Sub
