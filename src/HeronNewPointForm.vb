@@ -592,6 +592,7 @@ L0:
     Private Sub M_Sten_Mov_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles M_Sten_Mov.Click
         On Error GoTo L0
         If workTable.Rows.Count = 0 Then Exit Sub
+        If DBG_Slct_Row + 1 > workTable.Rows.Count Then Exit Sub
 
 
         Me.TopMost = False

@@ -733,6 +733,7 @@ err_sb:
     Private Sub M_Sten_Mov_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles M_Sten_Mov.Click
         On Error GoTo err_sb
         If Me.workTable.Rows.Count = 0 Then Exit Sub
+        If DBG_Slct_Row + 1 > Me.workTable.Rows.Count Then Exit Sub
         Me.TopMost = False
         H_Row_Ope = New RowMoveDeleteForm
         With H_Row_Ope
