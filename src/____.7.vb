@@ -600,6 +600,8 @@ L0:
         If Me.InpStep = 1 Then
             Exit Sub
         End If
+        ' Undo is ignored while waiting for the placement click.
+        If Me.JyuSet = 10 Then Exit Sub
 
         Call cad_get.RemoveAllPointMark()
 
