@@ -587,9 +587,9 @@ Partial Public Class 路線計算
 
     Private Sub Tb_StenLen_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Tb_StenLen.KeyPress
 
-        ' Every non-digit key, including Enter, is swallowed and moves focus on. As a result, only
-        ' digits can be typed, and a decimal point cannot be entered.
-        If CType(e.KeyChar, String) = vbCr OrElse Char.IsDigit(e.KeyChar) = False Then
+        ' Enter and every other non-digit key but the control keys, such as Backspace, are swallowed
+        ' and move focus on. As a result, a decimal point cannot be entered.
+        If CType(e.KeyChar, String) = vbCr OrElse (Char.IsDigit(e.KeyChar) = False AndAlso Char.IsControl(e.KeyChar) = False) Then
             Cb_測点関係.Select()
             e.Handled = True
 
