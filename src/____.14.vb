@@ -361,11 +361,11 @@ Partial Public Class 路線計算
             ' ctrl2 packs six decimal digits, one per station type in the order of ctrl2List, from
             ' the hundred-thousands place down. For example 100023 gives 1,0,0,0,2,3: a 線形測点 that
             ' also carries 標高 digit 2 and 幅員 digit 3.
-            ctrl2List(0) = CInt(OutData.ctrl2 / 100000)                              '線形測点
-            ctrl2List(1) = CInt((OutData.ctrl2 Mod 100000) / 10000)                  'No測点
-            ctrl2List(2) = CInt(((OutData.ctrl2 Mod 100000) Mod 10000) / 1000)       '分割測点
-            ctrl2List(3) = CInt((((OutData.ctrl2 Mod 100000) Mod 10000) Mod 1000) / 100)  '任意測点
-            ctrl2List(4) = CInt(((((OutData.ctrl2 Mod 100000) Mod 10000) Mod 1000) Mod 100) / 10)  '標高測点
+            ctrl2List(0) = CInt(Fix(OutData.ctrl2 / 100000))                              '線形測点
+            ctrl2List(1) = CInt(Fix((OutData.ctrl2 Mod 100000) / 10000))                  'No測点
+            ctrl2List(2) = CInt(Fix(((OutData.ctrl2 Mod 100000) Mod 10000) / 1000))       '分割測点
+            ctrl2List(3) = CInt(Fix((((OutData.ctrl2 Mod 100000) Mod 10000) Mod 1000) / 100))  '任意測点
+            ctrl2List(4) = CInt(Fix(((((OutData.ctrl2 Mod 100000) Mod 10000) Mod 1000) Mod 100) / 10))  '標高測点
             ctrl2List(5) = CInt((((((OutData.ctrl2 Mod 100000) Mod 10000) Mod 1000) Mod 100) Mod 10) / 1) '幅員測点
 
             If Rb_線形測点.Checked = True And ctrl2List(0) > 0 Then ChkF = True
@@ -416,11 +416,11 @@ Partial Public Class 路線計算
 
             ' Same six-digit decoding as Dsp_Data_Chk. Keep the two in step if the layout of ctrl2
             ' changes.
-            ctrl2List(0) = CInt(OutData.ctrl2 / 100000)                              '線形測点
-            ctrl2List(1) = CInt((OutData.ctrl2 Mod 100000) / 10000)                  'No測点
-            ctrl2List(2) = CInt(((OutData.ctrl2 Mod 100000) Mod 10000) / 1000)       '分割測点
-            ctrl2List(3) = CInt((((OutData.ctrl2 Mod 100000) Mod 10000) Mod 1000) / 100)  '任意測点
-            ctrl2List(4) = CInt(((((OutData.ctrl2 Mod 100000) Mod 10000) Mod 1000) Mod 100) / 10)  '標高測点
+            ctrl2List(0) = CInt(Fix(OutData.ctrl2 / 100000))                              '線形測点
+            ctrl2List(1) = CInt(Fix((OutData.ctrl2 Mod 100000) / 10000))                  'No測点
+            ctrl2List(2) = CInt(Fix(((OutData.ctrl2 Mod 100000) Mod 10000) / 1000))       '分割測点
+            ctrl2List(3) = CInt(Fix((((OutData.ctrl2 Mod 100000) Mod 10000) Mod 1000) / 100))  '任意測点
+            ctrl2List(4) = CInt(Fix(((((OutData.ctrl2 Mod 100000) Mod 10000) Mod 1000) Mod 100) / 10))  '標高測点
             ctrl2List(5) = CInt((((((OutData.ctrl2 Mod 100000) Mod 10000) Mod 1000) Mod 100) Mod 10) / 1) '幅員測点
 
             Select Case Pat
