@@ -189,6 +189,7 @@ ErrorHandler:
 
         If lStatus = 1 Then
             p = Me.GetSelectPrimitive(vw)
+            If p Is Nothing Then Call CadPartDrawing.Change_Mode(Me.cad_get, Me.TMP_vw, Z1cddoc) : Exit Sub
             ' CAD_DB_Chk compares Me.CAD_DB, which GetSelectPrimitive sets, so the pick must be
             ' read first.
             If Me.CAD_DB_Chk = -9 Then
