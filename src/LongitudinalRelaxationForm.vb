@@ -956,6 +956,7 @@ L0:
         End If
 
 L0:
+        If M_form.IntStep = -100 Then M_form.IntStep = 100
         Msg_Box(Lb_Msg, "Error Bt_新取込み_Click(３点から座標_縦断緩和)" & JmpErrMsg.ErrMsg, 1)
     End Sub
 

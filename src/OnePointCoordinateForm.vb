@@ -727,6 +727,7 @@ Err_proc:
         Exit Sub
 
 Err_proc:
+        If M_form.IntStep = -100 Then M_form.IntStep = 100
 		Call Msg_Box(Me.Lb_Msg, "Error Bt_新取込み_Click(１点から座標計算)" & JmpErrMsg.ErrMsg, 1)
 
     End Sub

@@ -735,6 +735,7 @@ L0:
         End If
 
 L0:
+        If M_form.IntStep = -100 Then M_form.IntStep = 100
         Msg_Box(Lb_Msg, "Error Bt_新取込み_Click(２点から座標計算)" & JmpErrMsg.ErrMsg, 1)
     End Sub
 
