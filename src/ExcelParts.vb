@@ -70,6 +70,7 @@ Module ExcelParts
             ExlEvnt_ONF(True)
 
         Catch ex As Exception
+            ExlEvnt_ONF(True)
             MsgBox(ex.Message & " ExlKmK_Write")
         End Try
     End Sub

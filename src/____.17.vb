@@ -239,6 +239,7 @@ err0:
                     Runtime.InteropServices.Marshal.ReleaseComObject(sheet)
                 End With
             Catch exc1 As Exception
+                ExlEvnt_ONF(True)
                 MsgBox(exc1.Message & " Out_KDT_Xls_Sheet1")
             Finally
                 ' Runs even when writing fails.

@@ -294,6 +294,7 @@ L0:
 
         Exit Sub
 L0:
+        ExlEvnt_ONF(True)
         MsgBox("Error Out_J_Xls_Sheet(縦断出力部品)")
     End Sub
 

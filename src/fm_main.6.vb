@@ -318,6 +318,7 @@ Err_FileMenuPopup:
             Marshal.ReleaseComObject(XlWksht)
             IntStep = 100
         Catch oExcept As Exception
+            IntStep = 100
             MsgBox(oExcept.Message & " ExlSht_Id_Dsp")
         End Try
     End Sub
@@ -823,6 +824,7 @@ Cancel_catch:
             xl_kan_wrt(xlapp, komok, SetPos.y + 1, SetPos.x, 2)
             ExlEvnt_ONF.Invoke(True)
         Catch ex As Exception
+            ExlEvnt_ONF.Invoke(True)
             Msg_Box(Lb_Msg, ex.Message & " xl_add_k_Click", 1)
         End Try
     End Sub

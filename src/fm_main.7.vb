@@ -631,6 +631,7 @@ L0:
             初期設定.ExlEvnt_ONF(True)
 
         Catch ex As Exception
+            初期設定.ExlEvnt_ONF(True)
             Msg_Box(Lb_Msg, ex.Message & " xl_J_conv_Click", 1)
         End Try
     End Sub
@@ -750,6 +751,7 @@ L0:
         ' On success this skips the error message but still falls through to the releases at L1.
         GoTo L1
 L0:
+        ExlEvnt_ONF_Ope(True)
         Msg_Box(Lb_Msg, "Error Parts_ｼｰﾄ作成_Click", 1)
 L1:
         ' Both COM references are released on the creation path. L0 also falls through to here,
