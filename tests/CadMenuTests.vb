@@ -368,6 +368,19 @@ Public Class CadMenuTests
         Activate(fm)
         Assert.Null(fm.LCDraw)
         Assert.True(f.IsDisposed)
+        fm.CAD_LC_Draw.PerformClick()                   ' closing the window with points held ends the same way
+        Ui.Pump()
+        f = fm.LCDraw
+        Activate(f)
+        Cad().Click(0, 0) : Ui.Pump()
+        Cad().Click(10000, 0) : Ui.Pump()
+        f.Close()
+        Ui.Pump()
+        Assert.Empty(Lines(doc))
+        Assert.True(fm.Visible)
+        Assert.False(CType(fm.cadTool, zwDrawCAD.ToolClass).Connected)
+        Activate(fm)
+        Assert.Null(fm.LCDraw)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

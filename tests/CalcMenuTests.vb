@@ -244,6 +244,11 @@ Public Class CalcMenuTests
         Click(At(130, 200))                 ' right angle at (130, 200): 40 × 30 / 2 = 600
         f.OkButton.PerformClick()
         Ui.Pump()
+        f.Close()                           ' closing asks first and waits; a right click cancels
+        Ui.Pump()
+        Assert.False(f.IsDisposed)
+        Assert.StartsWith("計算ﾃﾞｰﾀを破棄終了します。OK?", f.Lb_Msg.Text)
+        Ui.MouseClick(f.Lb_Msg, MouseButtons.Right)
         Click(At(100, 240))                 ' the next triangle on an edge of the first: 30 × 40 / 2 = 600 again
         f.OkButton.PerformClick()
         Ui.Pump()

@@ -32,11 +32,13 @@ Public Class PartsTests
         Dim fm As fm_main = Nothing
         Dim doc = Start(fm, {"ボルト", "M8", "本", 5}, {"ナット", "M8", "個", 1})
         Dim sh As Excel.Worksheet = fm.xlapp.ActiveSheet
+        sh.Cells(5, 1).Value = "座金"                       ' after one blank row
         CadParameters.PtSetStd = 110                        ' the settings: unit and spec with the name
         fm.Parts_配置.PerformClick()
         Ui.Pump(200)
         Dim f = fm.PartsSt
         Activate(f)
+        Assert.Equal({"ボルト", "ナット", "座金"}, f.Cb_部品名.Items.Cast(Of String))
         f.Cb_部品名.SelectedIndex = 1
         f.TB_配置数量.Text = "3"
         zwDrawCAD.Application.Current.Click(10, 20)
@@ -149,6 +151,8 @@ Public Class PartsTests
         Ui.Pump(200)
         Assert.Equal({"ボルト@5,6", "ナット@7,8"}, doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Text).Select(Function(p) p.Text & "@" & p.X1 & "," & p.Y1))
         Assert.Equal("$A$4", fm.xlapp.ActiveCell.Address)   ' A2 down twice
+        Ui.TypeEnter(f.TB_ang, "x")                         ' not an angle: the set one comes back
+        Assert.Equal(CStr(CadParameters.TxOutTexAng), f.TB_ang.Text)
         f.Bt_Cancel.PerformClick()
         Ui.Pump(100)
         Assert.Equal({"ボルト"}, doc.AllOf(zwDrawCAD.ZwClassType.ZwClassType_Text).Select(Function(p) p.Text))
@@ -221,6 +225,15 @@ Public Class PartsTests
         Assert.Equal({"15.5000", "2"}, {f.Lb_Fm_合計.Text, f.CountLabel.Text})
         f.Bt_Clear.PerformClick()
         Assert.Equal({"", ""}, {f.Lb_Fm_合計.Text, f.CountLabel.Text})
+        Dim digits = XlsSettings.桁数
+        XlsSettings.桁数 = 1                               ' the settings: one decimal shown; the total keeps four
+        For Each t In {"0.14", "0.14", "0.14"}
+            pick(doc.AddGroupfixedtext(0, t, 0, 0, 0, 0))
+        Next
+        f.Bt_Cancel.PerformClick()
+        f.Bt_Cancel.PerformClick()
+        XlsSettings.桁数 = digits
+        Assert.Equal({"-0.1", "1"}, {f.Lb_Fm_合計.Text, f.CountLabel.Text})    ' -0.14, not -0.3 + 0.14
         Quit(fm, f.Bt_終了)
         Assert.Null(fm.NoAdd)
     End Sub

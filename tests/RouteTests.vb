@@ -203,6 +203,17 @@ Public Class RouteTests
         Assert.Equal("幅員、勾配を """ & t.Name & """ に出力しました。", rc.Lb_Msg.Text)
         ' No.1: centre z 11; left 3 m at -2 % → 11 - 0.06; right 4 m at -3 % → 11 - 0.12
         Assert.Equal({"1", "11", "3", "-0.02", "10.94", "4", "-0.03", "10.88"}, Enumerable.Range(1, 8).Select(Function(c) CStr(Math.Round(Val(CStr(t.Cells(4, c).Value)), 6))))
+        rc.Lb_Msg_Click(Nothing, Nothing)
+        rc.Tb_StenLen.Text = "0"                      ' a refused calculation leaves the old rows shown
+        Calc(rc)
+        rc.Lb_Msg_Click(Nothing, Nothing)
+        Dim sheets = fm.xlapp.Sheets.Count
+        rc.DataTabControl.SelectedTab = rc.Pg_結果
+        Ui.Pump(50)
+        rc.Bt_幅員勾配.PerformClick()
+        Ui.Pump(100)
+        Assert.StartsWith("出力するﾃﾞｰﾀがありません。", rc.Lb_Msg.Text)
+        Assert.Equal(sheets, fm.xlapp.Sheets.Count)
     End Sub
 
     <Fact>
@@ -327,6 +338,8 @@ Public Class RouteTests
         Assert.Equal(4, dm.InpStep)                     ' three points taken
         dm.WriteButton.PerformClick()                   ' the picking lines go, the next click places
         Ui.Pump(50)
+        dm.断面出力_NG.PerformClick()                   ' undo waits: the points stay for the placement
+        Ui.Pump(50)
         Assert.Equal("配置点をクリックして下さい。", dm.MainMessageLabel.Text)
         Assert.Empty(doc.Items)
         zwDrawCAD.Application.Current.Click(50000, 0)
@@ -421,6 +434,11 @@ Public Class RouteTests
         Menu(g, "ReDo", 0)
         Assert.Equal("BP,IP1,IP2,EP,", Names(g))
         Assert.Equal(full, Ctls(rc))
+        Menu(g, "UnDo", 0) : Menu(g, "UnDo", 0)
+        Assert.Equal("BP,IP1,IP2,EP,", Names(g))
+        Menu(g, "切り取り", 2)                       ' a new edit after an undo ends the redo chain
+        Assert.Equal("BP,IP1,EP,", Names(g))
+        Assert.False(RightClick(g, -1, 0).Items.Cast(Of ToolStripItem).First(Function(i) i.Text = "ReDo").Enabled)
         Menu(rc.DGView_標高, "並べ替え", 0)
         Assert.Equal("0,5,10,", Names(rc.DGView_標高))
     End Sub
