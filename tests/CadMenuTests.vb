@@ -1,4 +1,4 @@
-' CAD操作 menu jobs (issue 10): open a drawing, draw the data sheet or its selected rows, coordinate
+' CAD操作 menu jobs: open a drawing, draw the data sheet or its selected rows, coordinate
 ' capture, slope-distance label and continuous line, run from fm_main's menu as a user runs them.
 Imports System.IO
 Imports zwDrawCAD

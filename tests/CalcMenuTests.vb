@@ -1,4 +1,4 @@
-' The 計算 menu's jobs (issue 11): points computed from stations picked in the drawing (the CAD
+' The 計算 menu's jobs: points computed from stations picked in the drawing (the CAD
 ' stand-in's user side), written to the data sheet and marked in the drawing.
 Imports System.Reflection
 Imports zwDrawCAD

@@ -1,4 +1,4 @@
-' File > APA通信 (job of issue 14): points exchanged with the instrument's stand-in
+' File > APA通信: points exchanged with the instrument's stand-in
 ' (stubs/Instrument) over a serial line made of a socat pty pair whose program end is /dev/ttyS9….
 Imports System.IO
 

@@ -1,4 +1,4 @@
-' Start, exit, help, unlock key and the main form's own controls (issue 15), and the exit of issue 8.
+' Start, exit, help, unlock key and the main form's own controls.
 Imports System.IO
 Imports System.Reflection
 
