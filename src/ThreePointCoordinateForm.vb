@@ -249,7 +249,7 @@ L1:
 
         If Cb_基点１.Text = "" Or Cb_基点２.Text = "" Or Cb_基点３.Text = "" Then Exit Sub
 
-        Dim Sp_yyyymmddhhmmss As String
+        Dim LenKeta As String
         Dim Wk_Data_xyz() As Point3D
 
         cad_get.RemoveAllPointMark()    '点種削除
@@ -265,7 +265,7 @@ L1:
 
         cad_get.AddPointMark(CType(1, zwDrawCAD.ZwPointMarkType), DownPoint, Z1cddoc)         'CADに点種表示
 
-        Sp_yyyymmddhhmmss = MakeFormatPattern(XlsSettings.桁数)
+        LenKeta = MakeFormatPattern(XlsSettings.桁数)
 
         Public_Timer_Msg.Label = Lb_Msg
 
@@ -277,7 +277,7 @@ L1:
             Wk_Data_xyz(0) = ToPoint3D(chgxldata)
             Copy_Matrix(Wk_Data_xyz, 1, Tmp_Data_xyz)
 
-            Call Dsp_Fm_Data(Wk_Data_xyz, Cb_求点, Lb_To_x, Lb_To_y, Lb_To_z, Sp_yyyymmddhhmmss, False, 0)
+            Call Dsp_Fm_Data(Wk_Data_xyz, Cb_求点, Lb_To_x, Lb_To_y, Lb_To_z, LenKeta, False, 0)
 
             H_GetPoi(3) = Wk_Data_xyz
         Else
@@ -294,7 +294,7 @@ L1:
                 .z = 0
             End With
 
-            Call Dsp_Fm_Data(Tmp_Data_xyz, Cb_求点, Lb_To_x, Lb_To_y, Lb_To_z, Sp_yyyymmddhhmmss, False, 0)
+            Call Dsp_Fm_Data(Tmp_Data_xyz, Cb_求点, Lb_To_x, Lb_To_y, Lb_To_z, LenKeta, False, 0)
 
             H_GetPoi(3) = Tmp_Data_xyz
             Call Enable_Ctrl("0,0,1,1")
@@ -332,7 +332,7 @@ L1:
     Private Sub LButtonDblck(ByVal vw As zwDrawCAD.View, ByVal DownPoint As zwDrawCAD.DPoint)
 
         Dim XlID As Integer
-        Dim Sp_yyyymmddhhmmss As String
+        Dim LenKeta As String
         Dim ret As Integer
         Dim Tmp_Data_xyz2()() As Point3D
 
@@ -352,7 +352,7 @@ L1:
 
         chgxldata = cdget_xldat(DownPoint, XlID)
 
-        Sp_yyyymmddhhmmss = MakeFormatPattern(XlsSettings.桁数)
+        LenKeta = MakeFormatPattern(XlsSettings.桁数)
 
         Public_Timer_Msg.Label = Lb_Msg
         DeleTimerON = AddressOf Idx_Make_Timer_ON
@@ -366,7 +366,7 @@ L1:
                     Key_EnableCtrl = "0,0,0,0"
                     Call Enable_Ctrl(Key_EnableCtrl)
                     Call Form_Clear(0)
-                    Call Dsp_Fm_Data(Tmp_Data_xyz, Cb_基点１, Lb_Fm1_x, Lb_Fm1_y, Lb_Fm1_z, Sp_yyyymmddhhmmss, True, 0)
+                    Call Dsp_Fm_Data(Tmp_Data_xyz, Cb_基点１, Lb_Fm1_x, Lb_Fm1_y, Lb_Fm1_z, LenKeta, True, 0)
                     H_GetPoi(0) = Tmp_Data_xyz
                     Cb_基点１.SelectedIndex = 0
                     基点_Get_Pos = 1
@@ -380,7 +380,7 @@ L1:
                         Msg_Box(Lb_Msg, "同一基点は選べません。OK?", 0)
                         Exit Select
                     End If
-                    Call Dsp_Fm_Data(Tmp_Data_xyz, Cb_基点２, Lb_Fm2_x, Lb_Fm2_y, Lb_Fm2_z, Sp_yyyymmddhhmmss, True, 0)
+                    Call Dsp_Fm_Data(Tmp_Data_xyz, Cb_基点２, Lb_Fm2_x, Lb_Fm2_y, Lb_Fm2_z, LenKeta, True, 0)
 
                     H_GetPoi(1) = Tmp_Data_xyz
 
@@ -418,7 +418,7 @@ L1:
                             Msg_Box(Lb_Msg, "同一直線上の点は選べません。OK?", 0)
                         Else
 
-                            Call Dsp_Fm_Data(Tmp_Data_xyz, Cb_基点３, Lb_Fm3_x, Lb_Fm3_y, Lb_Fm3_z, Sp_yyyymmddhhmmss, True, 0)
+                            Call Dsp_Fm_Data(Tmp_Data_xyz, Cb_基点３, Lb_Fm3_x, Lb_Fm3_y, Lb_Fm3_z, LenKeta, True, 0)
                             Cb_基点３.SelectedIndex = 0
                             基点_Get_Pos = 0
 
