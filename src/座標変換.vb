@@ -255,46 +255,46 @@ L0:     Msg_Box(Lb_Msg, "Error Len_Ang(座標変換)", 1)
                     StaEndLabel = Lb_Msg
                     Call StaEnd_LB_Ctrl("座標変換中", 500, In_Timer)
                     Try
-                    ' IntStep stays -100 while the sheet is rewritten and becomes 100 afterwards.
-                    M_form.IntStep = -100
-                    xlapp.ScreenUpdating = False
-                    Dim xlrng As Excel.Range, xlrng1 As Excel.Range
-                    Dim XlInt As Excel.Interior
-                    ' The new row 1 carries a banner saying the sheet is set aside from the data
-                    ' sheets until that row is deleted. The sheet index is re-read with CHG after
-                    ' the banner is written.
-                    xlrng = XL_sht.Rows(1)
-                    xlrng.Insert(Excel.XlDirection.xlDown)
-                    xlrng1 = CType(XL_sht.Rows(1), Excel.Range)
-                    XlInt = xlrng1.Interior
-                    XlInt.ColorIndex = 40
-                    XlInt.Pattern = Excel.XlPattern.xlPatternSolid
-                    XlInt.PatternColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
-                    Dim Xlrng00 As Excel.Range = XL_sht.Cells(1, 1)
-                    Dim Xlrng01 As Excel.Range = XL_sht.Cells(2, 1)
-                    Xlrng00.Value = "同一測点名の座標変換ｼｰﾄがあるため、ﾃﾞｰﾀｼｰﾄから退避中です。" & "(復帰させるには、この行を削除してください。)"
-                    Xlrng00.HorizontalAlignment = Excel.XlHAlign.xlHAlignLeft
-                    Xlrng01.Select()
-                    DeleTimerON = AddressOf Idx_Make_Timer_ON
-                    DeleTimerOFF = AddressOf Idx_Make_Timer_OFF
-                    Call DAO関係.XLS_shtidex_read(DeleTimerON, DeleTimerOFF, xlapp, XL_sht.Index, Operation.CHG)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(Xlrng01)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(Xlrng00)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(XlInt)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(xlrng1)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(xlrng)
-                    Call Out_KDT_Xls_Sheet(xlapp, Tmp_Data_xyz)
-                    Public_Timer_Msg.Label = Lb_Msg
-                    Call DAO関係.XLS_idx_add(DeleTimerON, DeleTimerOFF, xlapp)
+                        ' IntStep stays -100 while the sheet is rewritten and becomes 100 afterwards.
+                        M_form.IntStep = -100
+                        xlapp.ScreenUpdating = False
+                        Dim xlrng As Excel.Range, xlrng1 As Excel.Range
+                        Dim XlInt As Excel.Interior
+                        ' The new row 1 carries a banner saying the sheet is set aside from the data
+                        ' sheets until that row is deleted. The sheet index is re-read with CHG after
+                        ' the banner is written.
+                        xlrng = XL_sht.Rows(1)
+                        xlrng.Insert(Excel.XlDirection.xlDown)
+                        xlrng1 = CType(XL_sht.Rows(1), Excel.Range)
+                        XlInt = xlrng1.Interior
+                        XlInt.ColorIndex = 40
+                        XlInt.Pattern = Excel.XlPattern.xlPatternSolid
+                        XlInt.PatternColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic
+                        Dim Xlrng00 As Excel.Range = XL_sht.Cells(1, 1)
+                        Dim Xlrng01 As Excel.Range = XL_sht.Cells(2, 1)
+                        Xlrng00.Value = "同一測点名の座標変換ｼｰﾄがあるため、ﾃﾞｰﾀｼｰﾄから退避中です。" & "(復帰させるには、この行を削除してください。)"
+                        Xlrng00.HorizontalAlignment = Excel.XlHAlign.xlHAlignLeft
+                        Xlrng01.Select()
+                        DeleTimerON = AddressOf Idx_Make_Timer_ON
+                        DeleTimerOFF = AddressOf Idx_Make_Timer_OFF
+                        Call DAO関係.XLS_shtidex_read(DeleTimerON, DeleTimerOFF, xlapp, XL_sht.Index, Operation.CHG)
+                        System.Runtime.InteropServices.Marshal.ReleaseComObject(Xlrng01)
+                        System.Runtime.InteropServices.Marshal.ReleaseComObject(Xlrng00)
+                        System.Runtime.InteropServices.Marshal.ReleaseComObject(XlInt)
+                        System.Runtime.InteropServices.Marshal.ReleaseComObject(xlrng1)
+                        System.Runtime.InteropServices.Marshal.ReleaseComObject(xlrng)
+                        Call Out_KDT_Xls_Sheet(xlapp, Tmp_Data_xyz)
+                        Public_Timer_Msg.Label = Lb_Msg
+                        Call DAO関係.XLS_idx_add(DeleTimerON, DeleTimerOFF, xlapp)
                     Catch
-                    xlapp.ScreenUpdating = True
-                    Throw
+                        xlapp.ScreenUpdating = True
+                        Throw
                     Finally
-                    M_form.IntStep = 100
-                    In_Timer.Dispose() : In_Timer = Nothing
-                    Lb_Msg.Text = ""
-                    Lb_Msg.Visible = False
-                    StaEndLabel = StaEnd_LabelHold
+                        M_form.IntStep = 100
+                        In_Timer.Dispose() : In_Timer = Nothing
+                        Lb_Msg.Text = ""
+                        Lb_Msg.Visible = False
+                        StaEndLabel = StaEnd_LabelHold
                     End Try
                 End If
             Else

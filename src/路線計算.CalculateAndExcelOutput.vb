@@ -543,17 +543,17 @@ Partial Public Class 路線計算
             ' IntStep is held at -100 while the sheet is written and formatted, then set to 100.
             M_form.IntStep = -100  'オートの計測ルーチン
             Try
-            estenCell.Value = OutDA
-            XL_H_Align(Z1xlapp, wEx.Index, "a", Excel.XlHAlign.xlHAlignCenter)        '全体の左寄せを解除するためどうしても必要
-            NCellRange = wEx.Range("1:2")             'Marshal
-            NCellRange.HorizontalAlignment = Excel.XlHAlign.xlHAlignCenter
-            XL_C_Format(Z1xlapp, wEx.Index, "b,c,d,e,f,g,h", "0_ ", XlsSettings.桁数)
-            Range_Merge(Z1xlapp, wEx.Index, "a1:a2")                     'e.Row_Merge(行からの表示セル範囲)
-            Range_Merge(Z1xlapp, wEx.Index, "b1:b2")                     'e.Row_Merge(行からの表示セル範囲)
-            ' The merged cells c1:e1 and f1:h1 head the two three-column groups b to h formatted
-            ' above.
-            Range_Merge(Z1xlapp, wEx.Index, "c1:e1")                     'e.Row_Merge(行からの表示セル範囲)
-            Range_Merge(Z1xlapp, wEx.Index, "f1:h1")                     'e.Row_Merge(行からの表示セル範囲)
+                estenCell.Value = OutDA
+                XL_H_Align(Z1xlapp, wEx.Index, "a", Excel.XlHAlign.xlHAlignCenter)        '全体の左寄せを解除するためどうしても必要
+                NCellRange = wEx.Range("1:2")             'Marshal
+                NCellRange.HorizontalAlignment = Excel.XlHAlign.xlHAlignCenter
+                XL_C_Format(Z1xlapp, wEx.Index, "b,c,d,e,f,g,h", "0_ ", XlsSettings.桁数)
+                Range_Merge(Z1xlapp, wEx.Index, "a1:a2")                     'e.Row_Merge(行からの表示セル範囲)
+                Range_Merge(Z1xlapp, wEx.Index, "b1:b2")                     'e.Row_Merge(行からの表示セル範囲)
+                ' The merged cells c1:e1 and f1:h1 head the two three-column groups b to h formatted
+                ' above.
+                Range_Merge(Z1xlapp, wEx.Index, "c1:e1")                     'e.Row_Merge(行からの表示セル範囲)
+                Range_Merge(Z1xlapp, wEx.Index, "f1:h1")                     'e.Row_Merge(行からの表示セル範囲)
             Finally
                 M_form.IntStep = 100
             End Try
