@@ -350,8 +350,7 @@ Err_FileMenuPopup:
             Marshal.ReleaseComObject(XlWksht)
             Marshal.ReleaseComObject(XlSts)
         Catch oExcept As Exception
-            IntStep = 100
-            xlapp.ScreenUpdating = True
+            ExlEvnt_ONF_Ope(True)
             MsgBox(oExcept.Message & " ExlSht_Make")
         End Try
     End Sub

@@ -286,11 +286,8 @@ L0:     Msg_Box(Lb_Msg, "Error Len_Ang(座標変換)", 1)
                         Call Out_KDT_Xls_Sheet(xlapp, Tmp_Data_xyz)
                         Public_Timer_Msg.Label = Lb_Msg
                         Call DAO関係.XLS_idx_add(DeleTimerON, DeleTimerOFF, xlapp)
-                    Catch
-                        xlapp.ScreenUpdating = True
-                        Throw
                     Finally
-                        M_form.IntStep = 100
+                        ExlEvnt_ONF(True)
                         In_Timer.Dispose() : In_Timer = Nothing
                         Lb_Msg.Text = ""
                         Lb_Msg.Visible = False

@@ -343,8 +343,7 @@ Partial Public Class 路線計算
             Z1xlapp.ScreenUpdating = True
             M_form.IntStep = 100
         Catch ex As Exception
-            Z1xlapp.ScreenUpdating = True
-            M_form.IntStep = 100
+            ExlEvnt_ONF(True)
             Line_Lb_Msg(ex.Message & " " & "Out_Line_Data_to_Excel", MessageControl.異常ｴﾗｰ)
         End Try
         ' Released outside the Try, so the cell and sheet references are freed even when writing
