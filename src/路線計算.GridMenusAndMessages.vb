@@ -161,7 +161,7 @@ Partial Public Class 路線計算
             ' Each station is compared with the one before it in sorted order. A range runs from
             ' distance minus Vec/2 to distance plus Vec/2. For example, 100 with Vec 40 ends at
             ' 120, and 130 with Vec 30 starts at 115, so that pair is reported.
-            For i As Integer = 1 To StenBuf.Length - 2
+            For i As Integer = 1 To StenBuf.Length - 1
                 Dim StenLen0 As Double = StenLen_Get(StenBuf(i - 1).sten, Penr, Operation.ALL, StenOpe)
                 Dim StenLen1 As Double = StenLen_Get(StenBuf(i).sten, Penr, Operation.ALL, StenOpe)
                 If StenLen0 + StenBuf(i - 1).Vec / 2.0# > StenLen1 - StenBuf(i).Vec / 2.0# Then

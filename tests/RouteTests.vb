@@ -216,12 +216,16 @@ Public Class RouteTests
         Assert.Equal(sheets, fm.xlapp.Sheets.Count)
     End Sub
 
-    <Fact>
-    Public Sub Calc_SameIPNameTwice_IsRefused()
+    ' IP2 typed as IP1 a second time; No.8's vertical curve (100 m, from 110 to 210 m) runs past
+    ' No.10 at 200 m, the last elevation point.
+    <Theory>
+    <InlineData("線形ﾃﾞｰﾀに重複しているIP点名があります。", "A8=IP1")>
+    <InlineData("ﾊﾞｰﾁｶﾙ範囲同志が重なっています。", "H8=8", "I8=15", "J8=100")>
+    Public Sub Calc_SameIPNameTwice_OrOverlappingVerticalCurves_IsRefused(message As String, ParamArray cells As String())
         Dim fm = Ui.StartMain()
-        Dim rc = OpenRoute(fm, "A8=IP1")            ' IP2 typed as IP1 a second time
+        Dim rc = OpenRoute(fm, cells)
         Calc(rc)
-        Assert.Contains("線形ﾃﾞｰﾀに重複しているIP点名があります。", rc.Lb_Msg.Text)
+        Assert.Contains(message, rc.Lb_Msg.Text)
         Assert.Equal(0, rc.DGView_結果.RowCount)
     End Sub
 
