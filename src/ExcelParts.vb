@@ -105,9 +105,9 @@ Module ExcelParts
         Catch ex As Exception
             MsgBox(ex.Message & " XL_Line_INOUT")
         Finally
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(wRows)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(wRng)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(wSht)
+            If wRows IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(wRows)
+            If wRng IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(wRng)
+            If wSht IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(wSht)
         End Try
     End Sub
 
@@ -285,7 +285,7 @@ Module ExcelParts
         If LocalAreaSetFlg Then
             Exit Sub
         End If
-        If ShtCount > XLIdx.Length - 1 Then
+        If XLIdx IsNot Nothing AndAlso ShtCount > XLIdx.Length - 1 Then
             Exit Sub
         End If
         If XLIdx Is Nothing OrElse ShtCount < 1 Then
