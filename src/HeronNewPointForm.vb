@@ -628,6 +628,8 @@ L0:
         Me.OkButton.Enabled = False
         Me.CancelButton.Enabled = False
         Me.Calc_DtGrid.Enabled = False
+        ' While the entry is open the box shows the start, the first row's number.
+        If workTable.Rows.Count > 0 Then Me.Calc_Sten.Text = CStr(workTable.Rows(0).ItemArray(1))
         Me.Calc_Sten.Select()
     End Sub
     Private Sub Calc_Sten_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Calc_Sten.KeyPress
@@ -640,9 +642,9 @@ L0:
             Dim DT_RC_Ct As Integer = workTable.Rows.Count
             If workTable.Rows.Count > 0 Then
                 Dim Dt_top_Sten As Integer = Integer.Parse(workTable.Rows(0).ItemArray(1))
-                ' If the start station is unchanged, nothing is redrawn and only the controls are
-                ' unlocked.
-                If Dt_top_Sten = Integer.Parse(Calc_Sten.Text) Then GoTo L1
+                ' If the start station is unchanged, nothing is redrawn: the next number goes back
+                ' in the box and only the controls are unlocked.
+                If Dt_top_Sten = Integer.Parse(Calc_Sten.Text) Then Calc_Sten.Text = Format(Integer.Parse(workTable.Rows(workTable.Rows.Count - 1).ItemArray(1) + 1)) : GoTo L1
 
                 ' The old drawing is removed before the rows are renumbered and written back to
                 ' CAD, so stale labels do not remain.

@@ -766,6 +766,8 @@ err_sb:
         OkButton.Enabled = False
         CancelButton.Enabled = False
         Calc_DtGrid.Enabled = False
+        ' While the entry is open the box shows the start, the first row's number.
+        If workTable.Rows.Count > 0 Then Calc_Sten.Text = CStr(workTable.Rows(0).ItemArray(1))
         Calc_Sten.Select()
     End Sub
 
@@ -784,7 +786,8 @@ err_sb:
                 Dim tmpInt As Integer = Integer.Parse(workTable.Rows(0).ItemArray(1))
                 ' Only a changed start number redraws. The CAD entries are removed, then the
                 ' table is renumbered from the new start and redrawn. The next number is start
-                ' plus row count: start 10 with 3 rows gives 13.
+                ' plus row count: start 10 with 3 rows gives 13. An unchanged start puts the next
+                ' number back in the box.
                 If tmpInt <> Integer.Parse(Me.Calc_Sten.Text) Then
                     CAD_WrkTbl_Del(Me.Hcddoc, CAD_DB_NLC)
                     Dim H_Ansint As New H_Anser
@@ -794,6 +797,8 @@ err_sb:
                     GetTbl_CAD_Wrt(Me.workTable, Me.Hcddoc, Get_ActId(Me.Hxlapp), Me.Z_Check, Int32.Parse(TBox_Keta.Text), CAD_DB_NLC)
                     Me.Calc_Sten.Text = CStr(Integer.Parse(Calc_Sten.Text) + Me.workTable.Rows.Count)
                     H_Ansint.Dispose()
+                Else
+                    Me.Calc_Sten.Text = Format$(Int32.Parse(workTable.Rows(workTable.Rows.Count - 1).ItemArray(1) + 1))
                 End If
             End If
             GoTo L1

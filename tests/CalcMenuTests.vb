@@ -211,6 +211,9 @@ Public Class CalcMenuTests
         Assert.Equal(600, CDbl(f.Calc_AllArea.Text), 3)
         Dim p1 = At(130, 240), p2 = At(130, 200)
         Assert.Contains(Doc.AllOf(ZwClassType.ZwClassType_Line), Function(l) Math.Abs(l.X1 - p2(0)) < 1 AndAlso Math.Abs(l.Y1 - p2(1)) < 1 AndAlso Math.Abs(l.X2 - p1(0)) < 1 AndAlso Math.Abs(l.Y2 - p1(1)) < 1)
+        f.M_Stn_Bgn.PerformClick()              ' 開始測点 shows the start, 1; Enter on it keeps the number
+        TypeEnter(f.Calc_Sten, f.Calc_Sten.Text)
+        Assert.Equal("2", f.Calc_Sten.Text)
         f.Menu_Calc_Get.PerformClick()          ' 取込終了: the table goes to a new sheet
         Ui.Pump()
         Dim sh As Excel.Worksheet = fm.xlapp.ActiveSheet
@@ -257,6 +260,15 @@ Public Class CalcMenuTests
         ' drawn: the first triangle's 3 sides and the second's 2 new ones, the triangles' numbers
         Assert.Equal(5, Doc.AllOf(ZwClassType.ZwClassType_Line).Count)
         Assert.Equal({"1", "2"}, Doc.AllOf(ZwClassType.ZwClassType_Balloon).Select(Function(b) b.Text).ToArray())
+        ' 開始測点 shows the start; Enter on it as shown keeps the numbers, a new start renumbers them
+        f.M_Stn_Bgn.PerformClick()
+        TypeEnter(f.Calc_Sten, f.Calc_Sten.Text)
+        Assert.Equal({"1", "2"}, Doc.AllOf(ZwClassType.ZwClassType_Balloon).Select(Function(b) b.Text).ToArray())
+        Assert.Equal("3", f.Calc_Sten.Text)
+        f.M_Stn_Bgn.PerformClick()
+        TypeEnter(f.Calc_Sten, "11")
+        Assert.Equal({"11", "12"}, Doc.AllOf(ZwClassType.ZwClassType_Balloon).Select(Function(b) b.Text).ToArray())
+        Assert.Equal("13", f.Calc_Sten.Text)
         f.Menu_Calc_Get.PerformClick()
         Ui.Pump()
         Dim sh As Excel.Worksheet = fm.xlapp.ActiveSheet
