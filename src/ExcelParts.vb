@@ -565,7 +565,7 @@ L0:
         Catch ex As Exception
             MsgBox(ex.Message & " xl_line_get(ｴｸｾﾙ部品)")
         Finally
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(wSht)
+            If wSht IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(wSht)
         End Try
 
         Return RtnSht
@@ -1103,7 +1103,7 @@ L1:
             End If
             CheckLineState = Operation.NG
         Finally
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(wSht)
+            If wSht IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(wSht)
         End Try
     End Function
 
